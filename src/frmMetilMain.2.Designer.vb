@@ -1,0 +1,54 @@
+Partial Class frmMetilMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewGrid As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTool As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolTestView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolOption As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpIndex As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHelpAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnConv As System.Windows.Forms.Button
+    Friend WithEvents btnOutput As System.Windows.Forms.Button
+    Friend WithEvents labOutput As System.Windows.Forms.Label
+    Friend WithEvents labInput As System.Windows.Forms.Label
+    Friend WithEvents btnInput As System.Windows.Forms.Button
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents gridDir As System.Windows.Forms.DataGridView
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents btnPrev As System.Windows.Forms.Button
+    Friend WithEvents btnNext As System.Windows.Forms.Button
+    Friend WithEvents pnlView As System.Windows.Forms.Panel
+    Friend WithEvents btnStop As System.Windows.Forms.Button
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents cmbNombreMode As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbScanMode As System.Windows.Forms.ComboBox
+    Friend WithEvents tabEditMode As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage_Group As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage_Line As System.Windows.Forms.TabPage
+    Friend WithEvents grpGroupType As System.Windows.Forms.GroupBox
+    Friend WithEvents radGroupType_pic As System.Windows.Forms.RadioButton
+    Friend WithEvents radGroupType_yoko As System.Windows.Forms.RadioButton
+    Friend WithEvents radGroupType_tate As System.Windows.Forms.RadioButton
+    Friend WithEvents radGroupType_nombre As System.Windows.Forms.RadioButton
+    Friend WithEvents btnRescan_Group As System.Windows.Forms.Button
+    Friend WithEvents radGroupType_none As System.Windows.Forms.RadioButton
+    Friend WithEvents numGroupH As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents numGroupW As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents numGroupY As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents numGroupX As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuViewZoomFit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewZoom200 As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,502 @@
+Imports System.IO
+Imports System.Text
+
+Partial Public Class frmMetilMain
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Win32 high-resolution counter; LoadRelocation divides the tick difference by the frequency
+    ''' to get seconds, e.g. 3,000,000 ticks at 10,000,000 ticks per second gives 0.3.
+    ''' </summary>
+    Declare Function QueryPerformanceCounter Lib "Kernel32" (ByRef X As Long) As Short
+    Declare Function QueryPerformanceFrequency Lib "Kernel32" (ByRef X As Long) As Short
+
+    ''' <summary>
+    ''' 一応、記録用
+    ''' </summary>
+    ''' <remarks></remarks>
+    <Xml.Serialization.XmlArrayItem(GetType(CMeTilAnalyze))> _
+    Private m_AnalyzeList As System.Collections.ArrayList
+
+    ''' <summary>
+    ''' Reads a Shift-JIS project file in three parts: a header of key,value lines ending at
+    ''' FileCount, then exactly that many grid rows, then nested analysis records up to an EOF line.
+    ''' It returns False without touching the grid or labels if the file cannot be opened, the first
+    ''' field is not MeTilTran, or no positive FileCount is found.
+    ''' </summary>
+    Private Function LoadRelocation(ByVal Filename As String) As Boolean
+
+        Dim s As StreamReader
+        Dim work() As String
+        Dim Mode As Integer = 0
+        Dim counter As Integer = 0
+        Dim str_in As String = ""
+        Dim str_out As String = ""
+        Dim value As String
+        Dim time0 As Long
+        Dim time1 As Long
+        Dim time2 As Long
+
+        ' The frequency is read before opening the file so time0 is ready when the elapsed ticks
+        ' are divided.
+        QueryPerformanceFrequency(time0)
+
+        ' Lets pending paint and input messages run before the blocking read starts.
+        Application.DoEvents()
+        Dim EncodingSets As Encoding = Encoding.GetEncoding("Shift-JIS")
+        Try
+            s = My.Computer.FileSystem.OpenTextFileReader(Filename, EncodingSets)
+        Catch ex As Exception
+            Return False
+        End Try
+
+        QueryPerformanceCounter(time1)
+
+        ' The header line is MeTilTran followed by the format mode, which later picks one of four
+        ' row layouts.
+        work = Split(s.ReadLine, ",")
+        If work(0) = "MeTilTran" Then
+            Mode = CInt(work(1))
+        Else
+            s.Close()
+            Return False
+        End If
+        Do Until s.EndOfStream
+            value = s.ReadLine()
+            ' Lines without a comma are skipped, and unknown keys are ignored.
+            If InStr(value, ",") > 0 Then
+                work = Split(value, ",")
+                Select Case work(0)
+                    Case "Input"
+                        str_in = work(1)
+                        ' The lowercased extension picks the archive mode, so "Book.ZIP" gives
+                        ' ".zip" and Zip; any other extension, or none, means plain files.
+                        Select Case LCase(Path.GetExtension(str_in))
+                            Case ".lzh"
+                                m_ArcMode = Arc.eArcMode.Lha
+                            Case ".zip"
+                                m_ArcMode = Arc.eArcMode.Zip
+                            Case ".rar"
+                                m_ArcMode = Arc.eArcMode.Rar
+                            Case Else
+                                m_ArcMode = Arc.eArcMode.File
+                        End Select
+                    Case "Output"
+                        str_out = work(1)
+                    Case "FileCount"
+                        counter = CInt(work(1))
+                        ' FileCount must be the last header key, because the grid rows are read
+                        ' directly after it.
+                        Exit Do
+                End Select
+            End If
+        Loop
+        ' m_ArcMode may already have been changed by an Input line even when this returns False.
+        If counter <= 0 Then
+            s.Close()
+            Return False
+        End If
+
+        ' bLoading stays True from here until the grid is rebound and the file closed.
+        bLoading = True
+        labInput.Text = str_in
+        labOutput.Text = str_out
+        SetButton(False)
+
+        Dim data As DataTable
+        data = CreateGridTable()
+        Dim i As Integer
+        Dim j As Integer
+        Dim k As Integer
+        For i = 0 To counter - 1
+            work = SplitEX(s.ReadLine)
+
+            ' Short rows are padded with empty strings up to index 13, so a row of 8 fields
+            ' (UBound 7) gets work(8) to work(13) set to "" and every mode can index without
+            ' running past the array.
+            If UBound(work) < 13 Then
+                j = UBound(work)
+                ReDim Preserve work(13)
+                For k = j + 1 To 13
+                    work(k) = ""
+                Next
+            End If
+
+            ' Every mode yields 14 values per row; mode 0 fills column 11 with the Input path, 12
+            ' with "0" and 13 with "-", mode 1 moves field 11 into column 5, and mode 2 shifts
+            ' fields 3 to 9 one column right.
+            Select Case Mode
+                Case 0
+                    data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", "", work(3), work(4), work(5), work(6), work(7), str_in, "0", "-"})
+                Case 1
+                    data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(Me.CELL_PATH), work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(Me.CELL_NOMBRE)})
+                Case 2
+                    data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(Me.CELL_NOMBRE), work(Me.CELL_PATH)})
+                Case 3
+                    ' Mode 3 stores the split line as the row unchanged.
+                    data.Rows.Add(work)
+                Case Else
+                    'バージョン認証で区別すべき。
+            End Select
+        Next
+        Me.labMessage.Text = "プロジェクト読み込み中"
+        Me.labMessage.Visible = True
+        ' A fully transparent label docked to fill the form covers it while the analysis records
+        ' load.
+        Me.labMessage.BackColor = Color.FromArgb(0, 0, 0, 0)
+        Me.labMessage.Dock = DockStyle.Fill
+        ' The bar counts bytes of the file; LoadAnalyze sets it to the stream position, which
+        ' moves in buffer-sized steps, so progress advances in jumps.
+        Me.ProgressBar1.Maximum = CInt(s.BaseStream.Length)
+        Me.ProgressBar1.Value = 0
+        ' The old analysis list is dropped and collected before the new one is built.
+        Me.m_AnalyzeList = Nothing
+        GC.Collect()
+        Me.m_AnalyzeList = New System.Collections.ArrayList
+        ' Only AnalyzeCount and EOF lines are acted on; the loop has no other exit than an EOF
+        ' line.
+        Do
+            Dim value_1 As String = s.ReadLine
+            work = value_1.Split(","c)
+            Select Case Trim(work(0))
+                Case "AnalyzeCount"
+                    LoadAnalyze(s, CInt(work(1)), Me.m_AnalyzeList)
+                Case "EOF"
+                    Exit Do
+            End Select
+        Loop
+        s.Close()
+        s = Nothing
+
+        QueryPerformanceCounter(time2)
+        Dim timer As Double
+        timer = (time2 - time1) / time0
+
+        ' Autosizing is off and layout suspended while binding and colouring, then turned back on
+        ' so rows and columns are measured once at ResumeLayout.
+        With gridDir
+            .SuspendLayout()
+            .DataSource = Nothing
+            .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
+            .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
+            BindGridTable(data)
+            SetCellColor(False)
+            .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+            .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
+            .ResumeLayout(True)
+        End With
+
+        Me.m_Filename = Filename
+        bLoading = False
+        Me.ProgressBar1.Value = 0
+        SetDocInfo()
+        ' Uses the same arguments btnConv_Click uses after conversion, so the view is refreshed in
+        ' the same way after a load.
+        SetSelectedRowChange(True, False, 0, 127, 255, True)
+        SetEditing(False)
+        SetButton(True)
+        Me.labMessage.Visible = False
+
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads Count Analyze lines, each giving in field 2 the number of Group records that follow
+    ''' it, and appends one ArrayList of CGroup per Analyze line to AnalyzeList; nothing is read
+    ''' when Count is zero, leaving the next line for the caller.
+    ''' </summary>
+    Private Function LoadAnalyze(ByRef fn As StreamReader, ByVal Count As Integer, ByRef AnalyzeList As ArrayList) As Boolean
+        Dim i As Integer
+        If Count = 0 Then Return True
+        Dim x As ArrayList() = New ArrayList(Count - 1) {}
+        Dim value As String
+        Dim work() As String
+
+        For i = 0 To Count - 1
+            value = fn.ReadLine()
+            work = value.Split(","c)
+            If Trim(work(0)) = "Analyze" Then
+                x(i) = New ArrayList
+                Me.LoadGroup(fn, CInt(Str2Val(work(2))), x(i))
+                ' Progress is updated once per Analyze record, and DoEvents keeps the form
+                ' repainting during long loads.
+                Me.ProgressBar1.Value = CInt(fn.BaseStream.Position)
+                Application.DoEvents()
+            Else
+                Debugger.Break()
+            End If
+        Next
+        ' Capacity is set before AddRange so the list grows only once.
+        AnalyzeList.Capacity = Count
+        AnalyzeList.AddRange(x)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Each Group line carries its rectangle in field 2, status, two flags, and in fields 6 to 8
+    ''' the counts of its PreTategaki, PreYokogaki and CompTategaki records; for counts 2, 1 and 3
+    ''' the next lines are two PreTategaki, one PreYokogaki, then three CompTategaki each followed
+    ''' by its own sub-records.
+    ''' </summary>
+    Private Function LoadGroup(ByRef fn As StreamReader, ByVal Count As Integer, ByRef GroupList As ArrayList) As Boolean
+        Dim i As Integer
+        If Count = 0 Then Return True
+        Dim x As CGroup() = New CGroup(Count - 1) {}
+        Dim value As String
+        Dim work() As String
+
+        For i = 0 To Count - 1
+            value = fn.ReadLine()
+            work = value.Split(","c)
+            If Trim(work(0)) = "Group" Then
+                x(i) = New CGroup
+                With x(i)
+                    .Rect = Me.Text2Rectangle(work(2))
+                    .GroupStatus = Me.Str2GroupStatus(work(3))
+                    .bYokogaki = CBool(Str2Val(work(4)))
+                    .IsDangumi = CBool(Str2Val(work(5)))
+                End With
+                ' The three loaders must run in this order, because the file stores the child
+                ' records in exactly this sequence and each loader consumes its lines from the
+                ' shared reader.
+                Me.LoadPreTategaki(fn, CInt(Str2Val(work(6))), x(i))
+                Me.LoadPreYokogaki(fn, CInt(Str2Val(work(7))), x(i))
+                Me.LoadCompTategaki(fn, CInt(Str2Val(work(8))), x(i))
+            Else
+                Debugger.Break()
+                Return False
+            End If
+        Next
+        GroupList.Capacity = Count
+        GroupList.AddRange(x)
+
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads Count PreTategaki lines: rectangle in field 2, then the angle flag, angle value and
+    ''' three flags; CBool turns any nonzero value into True.
+    ''' </summary>
+    Private Function LoadPreTategaki(ByRef fn As StreamReader, ByVal Count As Integer, ByRef newGroup As CGroup) As Boolean
+        Dim i As Integer
+        If Count = 0 Then Return True
+        Dim x As CPreTate() = New CPreTate(Count - 1) {}
+        Dim work As String()
+        Dim value As String
+
+        For i = 0 To Count - 1
+            value = fn.ReadLine
+            work = value.Split(","c)
+            If Trim(work(0)) = "PreTategaki" Then
+                x(i) = New CPreTate
+                With x(i)
+                    .Rect = Text2Rectangle(work(2))
+                    .bAngle = CBool(Str2Val(work(3)))
+                    .Angle = CDbl(Str2Val(work(4)))
+                    .IsRubi = CBool(Str2Val(work(5)))
+                    .IsTitle = CBool(Str2Val(work(6)))
+                    .IsVisible = CBool(Str2Val(work(7)))
+                End With
+            Else
+                Debugger.Break()
+                Return False
+            End If
+        Next
+        newGroup.PreTategaki.Capacity = Count
+        newGroup.PreTategaki.AddRange(x)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Uses the same field layout as LoadPreTategaki but expects PreYokogaki lines and fills
+    ''' PreYokogaki.
+    ''' </summary>
+    Private Function LoadPreYokogaki(ByRef fn As StreamReader, ByVal Count As Integer, ByRef newGroup As CGroup) As Boolean
+        Dim i As Integer
+        If Count = 0 Then Return True
+        Dim x As CPreYoko() = New CPreYoko(Count - 1) {}
+        Dim work As String()
+        Dim value As String
+
+        For i = 0 To Count - 1
+            value = fn.ReadLine
+            work = value.Split(","c)
+            If Trim(work(0)) = "PreYokogaki" Then
+                x(i) = New CPreYoko
+                With x(i)
+                    .Rect = Me.Text2Rectangle(work(2))
+                    .bAngle = CBool(Str2Val(work(3)))
+                    .Angle = CDbl(Str2Val(work(4)))
+                    .IsRubi = CBool(Str2Val(work(5)))
+                    .IsTitle = CBool(Str2Val(work(6)))
+                    .IsVisible = CBool(Str2Val(work(7)))
+                End With
+            Else
+                Debugger.Break()
+                Return False
+            End If
+        Next
+        newGroup.PreYokogaki.Capacity = Count
+        newGroup.PreYokogaki.AddRange(x)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads Count CompTategaki lines with the rectangle in field 2 and seven flags in fields 3 to
+    ''' 9, and each line is immediately followed by its CompMoji lines.
+    ''' </summary>
+    Private Function LoadCompTategaki(ByRef fn As StreamReader, ByVal Count As Integer, ByRef newGroup As CGroup) As Boolean
+        Dim i As Integer
+        If Count = 0 Then Return True
+
+        Dim x As CCompTate() = New CCompTate(Count - 1) {}
+        Dim work As String()
+        Dim value As String
+
+        For i = 0 To Count - 1
+            value = fn.ReadLine
+            work = value.Split(","c)
+            If Trim(work(0)) = "CompTategaki" Then
+                x(i) = New CCompTate
+                With x(i)
+                    .Rect = Text2Rectangle(work(2))
+                    .IsHead = CBool(Str2Val(work(3)))
+                    .IsFoot = CBool(Str2Val(work(4)))
+                    .IsAddCr = CBool(Str2Val(work(5)))
+                    .IsPageHead = CBool(Str2Val(work(6)))
+                    .IsPageFoot = CBool(Str2Val(work(7)))
+                    .IsDown = CBool(Str2Val(work(8)))
+                    .IsVisible = CBool(Str2Val(work(9)))
+                    ' Field 10 is the picture flag and field 11 the number of CompMoji lines that
+                    ' follow.
+                    .IsPicture = CBool(Str2Val(work(Me.CELL_NOMBRE)))
+                End With
+                LoadCompMoji(fn, CInt(Str2Val(work(Me.CELL_PATH))), x(i))
+            Else
+                Debugger.Break()
+            End If
+        Next
+        newGroup.CompTategaki.Capacity = Count
+        newGroup.CompTategaki.AddRange(x)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads Count CompMoji lines, each with a rectangle, five flags and in field 8 the number of
+    ''' Rubi lines that follow it.
+    ''' </summary>
+    Private Function LoadCompMoji(ByRef fn As StreamReader, ByVal Count As Integer, ByRef newCompTate As CCompTate) As Boolean
+        Dim i As Integer
+        If Count = 0 Then Return True
+
+        Dim x As CCompMoji() = New CCompMoji(Count - 1) {}
+        Dim work() As String
+        Dim value As String
+
+        For i = 0 To Count - 1
+            value = fn.ReadLine
+            work = value.Split(","c)
+            If Trim(work(0)) = "CompMoji" Then
+                x(i) = New CCompMoji
+                With x(i)
+                    .Rect = Text2Rectangle(work(2))
+                    .IsNull = CBool(Str2Val(work(3)))
+                    .IsUpKinsoku = CBool(Str2Val(work(4)))
+                    .IsDownKinsoku = CBool(Str2Val(work(5)))
+                    .IsLast = CBool(Str2Val(work(6)))
+                    .IsVisble = CBool(Str2Val(work(7)))
+                End With
+                Me.LoadRubi(fn, CInt(Str2Val(work(8))), x(i))
+            Else
+                Debugger.Break()
+            End If
+        Next
+        newCompTate.MojiList.Capacity = Count
+        newCompTate.MojiList.AddRange(x)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads Count Rubi lines; unlike the other records the rectangle is in field 1.
+    ''' </summary>
+    Private Function LoadRubi(ByRef fn As StreamReader, ByVal Count As Integer, ByRef newMoji As CCompMoji) As Boolean
+        Dim i As Integer
+        If Count = 0 Then Return True
+
+        Dim x As COnceMoji() = New COnceMoji(Count - 1) {}
+        Dim work() As String
+        Dim value As String
+
+        For i = 0 To Count - 1
+            value = fn.ReadLine
+            work = value.Split(","c)
+            If Trim(work(0)) = "Rubi" Then
+                x(i) = New COnceMoji(Me.Text2Rectangle(work(1)), False)
+            Else
+                Debugger.Break()
+            End If
+        Next
+        newMoji.RubiList.Capacity = Count
+        newMoji.RubiList.AddRange(x)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' 「変換→」ボタン
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub btnConv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditConv.Click, btnConv.Click
+        ' Nothing happens unless at least one grid row is selected.
+        If Me.gridDir.SelectedRows.Count = 0 Then Exit Sub
+        Dim frm As New frmOutput
+        frm.ShowDlg(Me)
+        frm.Dispose()
+        ' After the dialog closes, the selection display is refreshed and the preview repainted.
+        Me.SetSelectedRowChange(True, False, 0, 127, 255, True)
+        Me.picView.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' ファイル変換を実行し、結果を表示する
+    ''' </summary>
+    ''' <param name="StartIndex"></param>
+    ''' <param name="EndIndex"></param>
+    ''' <param name="rProgressBar1"></param>
+    ''' <remarks></remarks>
+    Public Sub SetConvCiNonome(ByVal StartIndex As Integer, ByVal EndIndex As Integer, ByRef rProgressBar1 As ProgressBar)
+
+        ' Passing -1 for both bounds converts every grid row.
+        If StartIndex = -1 And EndIndex = -1 Then
+            StartIndex = 0
+            EndIndex = gridDir.Rows.Count - 1
+        End If
+
+        Dim item As DataGridViewRow
+        Dim i As Integer
+        ' One CiNonome, sized from the output image size setting, is shared by every row, and the
+        ' same instance is handed to frmArrenView at the end.
+        Dim png As CiNonome = New CiNonome(Me.m_Setting, Me.m_Option, Me.DOC_DocInfo, m_Setting.出力画像サイズ.Width, m_Setting.出力画像サイズ.Height)
+        With gridDir
+            For i = StartIndex To EndIndex
+                item = .Rows(i)
+                SetConvCiNonome(item, png)
+                ' The caller must size rProgressBar1 so its Maximum covers one step per converted
+                ' row, or assigning Value past it throws.
+                rProgressBar1.Value += 1
+                Application.DoEvents()
+                ' DoEvents lets a stop click set bStop; it is checked after each row, so the
+                ' current row always finishes before stopping.
+                If bStop Then
+                    MsgBox("変換を中断しました。", MsgBoxStyle.Exclamation, "停止ボタン")
+                    Exit For
+                End If
+            Next
+        End With
+        ' The result view opens even after a stop, showing the rows converted so far.
+        Dim GridPage As frmArrenView = New frmArrenView
+        GridPage.ShowDlg(Me, png)
+    End Sub
+
+End Class
