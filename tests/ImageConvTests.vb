@@ -56,27 +56,22 @@ Public Class ImageConvTests
         End Using
     End Sub
 
+    Private Shared Function Whites(ByVal r As Bitmap) As Integer
+        For y As Integer = 0 To 3
+            For x As Integer = 0 To 3
+                If r.GetPixel(x, y).R = 255 Then Whites += 1
+            Next
+        Next
+    End Function
+
     <Fact>
     Public Sub PatternDitherMixesMidGreyWhilePlainThresholdDoesNot()
         Dim grey As Bitmap = Filled(Color.FromArgb(130, 130, 130))
-        Dim whites As Integer
         Using r As Bitmap = CImageConv.ConvImage(grey, 1, CImageConv.eディザ.パターンディザ, 3)
-            whites = 0
-            For y As Integer = 0 To 3
-                For x As Integer = 0 To 3
-                    If r.GetPixel(x, y).R = 255 Then whites += 1
-                Next
-            Next
-            Assert.InRange(whites, 1, 15)
+            Assert.InRange(Whites(r), 1, 15)
         End Using
         Using r As Bitmap = CImageConv.ConvImage(grey, 1, CImageConv.eディザ.ディザなし, 3)
-            whites = 0
-            For y As Integer = 0 To 3
-                For x As Integer = 0 To 3
-                    If r.GetPixel(x, y).R = 255 Then whites += 1
-                Next
-            Next
-            Assert.Equal(16, whites)
+            Assert.Equal(16, Whites(r))
         End Using
     End Sub
 
