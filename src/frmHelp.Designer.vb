@@ -22,6 +22,7 @@ Partial Class frmHelp
     'コード エディタを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmHelp))
         Me.TextBox1 = New System.Windows.Forms.TextBox
         Me.SuspendLayout()
         '
@@ -37,6 +38,7 @@ Partial Class frmHelp
         Me.TextBox1.Size = New System.Drawing.Size(375, 450)
         Me.TextBox1.TabIndex = 0
         Me.TextBox1.TabStop = False
+        Me.TextBox1.Text = resources.GetString("TextBox1.Text")
         '
         'frmHelp
         '

@@ -67,6 +67,30 @@ Public Class frmHist
 #End Region
 
 #Region "イベントプロシージャ"
+    ''' <summary>
+    ''' Draws bin i as a bar at x = i + 5 standing on y 130, scaled so the fullest bin is 125 high,
+    ''' and under it each level as a marker over x level..level+10, y 135-140, where MouseDown
+    ''' picks it up (black, gray, then white on top, in the order MouseDown checks them).
+    ''' </summary>
+    Private Sub pnlHist_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+        If bBusy Then Exit Sub
+        Dim i As Integer
+        Dim nMax As Long = 1
+        For i = 0 To 255
+            If hist(i) > nMax Then nMax = hist(i)
+        Next
+        For i = 0 To 255
+            e.Graphics.DrawLine(Pens.DimGray, i + 5, 130, i + 5, 130 - CInt(hist(i) * 125 / nMax))
+        Next
+        Dim lv() As Integer = {m_Level.Black, m_Level.Gray, m_Level.White}
+        Dim br() As Brush = {Brushes.Black, Brushes.Gray, Brushes.White}
+        For i = 0 To 2
+            Dim pts() As Point = {New Point(lv(i) + 5, 135), New Point(lv(i), 140), New Point(lv(i) + 10, 140)}
+            e.Graphics.FillPolygon(br(i), pts)
+            e.Graphics.DrawPolygon(Pens.Black, pts)
+        Next
+    End Sub
+
     Private Sub pnlHist_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pnlHist.MouseDown
         ' Markers occupy y 135 to 140 and x from the level to 10 pixels right of it; where they
         ' overlap, the later check wins, so white beats gray and gray beats black.

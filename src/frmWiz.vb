@@ -87,6 +87,58 @@ Public Class frmWiz
         objTestView = Nothing
     End Sub
 
+    ''' <summary>
+    ''' The inverse of the estimate in ShowDlg: characters run down the height and lines from right
+    ''' to left, in layout pixels (output pixels × 100 / zoom). What height is left goes half to the
+    ''' top and half to the bottom margin; what width is left goes to the gaps between lines and to
+    ''' the two side margins, each margin weighing cmbWaitLR percent of a gap (at 50 both margins
+    ''' make one gap, so ShowDlg's estimate gives the same counts back). With chk90 the left and
+    ''' bottom margins keep 75%, room for the rearranger's break tests. Writes the nine settings
+    ''' ShowDlg backs up, shows them and redraws the preview; when the counts cannot fit it returns
+    ''' False and writes nothing.
+    ''' </summary>
+    Private Function SetCalc() As Boolean
+        Dim iZoom As Integer = Val(cmbZoom.Text)
+        Dim dWait As Double = Val(cmbWaitLR.Text) / 100
+        If iZoom <= 0 Or dWait <= 0 Then Return False
+        Dim dZoom As Double = 100 / iZoom
+        Dim iLine As Integer = numLineCount.Value
+        Dim iMoji As Integer = numMojiCount.Value
+        Dim dFreeW As Double = numWitdh.Value * dZoom - iLine * iMojiWidth
+        Dim dFreeH As Double = numHeight.Value * dZoom - iMoji * iMojiWidth
+        If dFreeW < 0 Or dFreeH < 0 Then Return False
+
+        ' The gap is a whole percentage of the character width, rounded down; the margins take
+        ' what the rounding leaves.
+        Dim iGyo As Integer = Int(dFreeW / (iLine - 1 + dWait * 2) * 100 / iMojiWidth)
+        Dim dYohakuLR As Double = (dFreeW - (iLine - 1) * iMojiWidth * iGyo / 100) / 2 / dZoom
+        Dim dYohakuUD As Double = dFreeH / 2 / dZoom
+        Dim dAsobi As Double = IIf(chk90.Checked, 0.75, 1)
+
+        With objOwner.m_Setting
+            ._出力画像サイズ = New Size(numWitdh.Value, numHeight.Value)
+            ._出力画像拡大率 = iZoom
+            ._出力余白左 = Int(dYohakuLR * dAsobi)
+            ._出力余白右 = Int(dYohakuLR)
+            ._出力余白上 = Int(dYohakuUD)
+            ._出力余白下 = Int(dYohakuUD * dAsobi)
+            ._行間割合 = iGyo
+            ._行間タイプ = CMeTilSetting.e行間タイプ.文字割合
+            ._ルーラー配置 = cmbRuler.SelectedIndex
+
+            labYohakuL.Text = ._出力余白左
+            labYohakuR.Text = ._出力余白右
+            labYohakuU.Text = ._出力余白上
+            labYohakuD.Text = ._出力余白下
+            labGyo.Text = ._行間割合
+        End With
+
+        Me.Cursor = Cursors.WaitCursor
+        objTestView.Rearrenge()
+        Me.Cursor = Cursors.Default
+        Return True
+    End Function
+
 
     Private Sub btnConv_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConv.Click
         ' A False result from SetCalc only produces a warning; the dialog stays open.

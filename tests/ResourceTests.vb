@@ -21,4 +21,13 @@ Public Class ResourceTests
         Dim obj As Object = New Resources.ResourceManager(baseName, GetType(CLevel).Assembly).GetObject(key)
         Assert.True(TypeOf obj Is Icon OrElse TypeOf obj Is Bitmap)
     End Sub
+
+    <Fact>
+    Public Sub HelpWindowShowsTheUsageText()
+        Using frm As New frmHelp
+            Dim txt As String = frm.Controls(0).Text
+            Assert.Contains("再配置", txt)
+            Assert.Contains(vbCrLf, txt)
+        End Using
+    End Sub
 End Class
