@@ -7,7 +7,7 @@ Public Class DialogTests
         Return obj.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
     End Function
 
-    Private Shared Function Ctl(Of T As Control)(ByVal frm As Form, ByVal name As String) As T
+    Private Shared Function Ctl(Of T As Windows.Forms.Control)(ByVal frm As Windows.Forms.Form, ByVal name As String) As T
         Return CType(frm.Controls.Find(name, True)(0), T)
     End Function
 
@@ -20,7 +20,7 @@ Public Class DialogTests
             Field(frm, "hist").SetValue(frm, hist)
             Field(frm, "m_Level").SetValue(frm, New CLevel(20, 128, 230))
             Field(frm, "bBusy").SetValue(frm, False)
-            Dim pnl As Panel = Ctl(Of Panel)(frm, "pnlHist")
+            Dim pnl As Windows.Forms.Panel = Ctl(Of Windows.Forms.Panel)(frm, "pnlHist")
             Using bmp As New Bitmap(pnl.Width, pnl.Height)
                 pnl.DrawToBitmap(bmp, New Rectangle(Point.Empty, pnl.Size))
                 Dim dark = Function(x As Integer, y As Integer) bmp.GetPixel(x, y).GetBrightness() < 0.6
@@ -48,14 +48,14 @@ Public Class DialogTests
         Field(wiz, "objOwner").SetValue(wiz, owner)
         Field(wiz, "objTestView").SetValue(wiz, view)
         Field(wiz, "iMojiWidth").SetValue(wiz, 20)
-        Ctl(Of NumericUpDown)(wiz, "numWitdh").Value = 600
-        Ctl(Of NumericUpDown)(wiz, "numHeight").Value = 800
-        Ctl(Of ComboBox)(wiz, "cmbZoom").Text = "100"
-        Ctl(Of ComboBox)(wiz, "cmbWaitLR").Text = "50"
-        Ctl(Of ComboBox)(wiz, "cmbRuler").SelectedIndex = CMeTilSetting.eルーラー種類.下棒
-        Ctl(Of CheckBox)(wiz, "chk90").Checked = bAsobi
-        Ctl(Of NumericUpDown)(wiz, "numLineCount").Value = lines
-        Ctl(Of NumericUpDown)(wiz, "numMojiCount").Value = moji
+        Ctl(Of Windows.Forms.NumericUpDown)(wiz, "numWitdh").Value = 600
+        Ctl(Of Windows.Forms.NumericUpDown)(wiz, "numHeight").Value = 800
+        Ctl(Of Windows.Forms.ComboBox)(wiz, "cmbZoom").Text = "100"
+        Ctl(Of Windows.Forms.ComboBox)(wiz, "cmbWaitLR").Text = "50"
+        Ctl(Of Windows.Forms.ComboBox)(wiz, "cmbRuler").SelectedIndex = CMeTilSetting.eルーラー種類.下棒
+        Ctl(Of Windows.Forms.CheckBox)(wiz, "chk90").Checked = bAsobi
+        Ctl(Of Windows.Forms.NumericUpDown)(wiz, "numLineCount").Value = lines
+        Ctl(Of Windows.Forms.NumericUpDown)(wiz, "numMojiCount").Value = moji
         Return wiz
     End Function
 
@@ -97,7 +97,7 @@ Public Class DialogTests
                 Assert.Equal(36, (800 - ._出力余白上 - ._出力余白下) \ 20)
                 Assert.Equal(18, CInt((600 - ._出力余白左 - ._出力余白右) / (20 + 20 * ._行間割合 / 100)))
             End With
-            Assert.Equal(1, Ctl(Of ComboBox)(view, "cmbPage").Items.Count)
+            Assert.Equal(1, Ctl(Of Windows.Forms.ComboBox)(view, "cmbPage").Items.Count)
         End Using
     End Sub
 
