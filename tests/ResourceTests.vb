@@ -7,7 +7,7 @@ Public Class ResourceTests
     Public Sub EveryMyResourcesImageLoads()
         Dim t As Type = GetType(CLevel).Assembly.GetType("MeTilTran.My.Resources.Resources")
         Dim props = t.GetProperties(Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Where(Function(p) p.PropertyType Is GetType(Bitmap)).ToList()
-        Assert.True(props.Count >= 29)
+        Assert.Equal(30, props.Count)
         For Each p In props
             Assert.IsType(Of Bitmap)(p.GetValue(Nothing))
         Next
