@@ -17,43 +17,39 @@ Public Class ArcTests
     <InlineData("9")>
     <InlineData("0")>
     Public Sub ZipWrittenByCompressReadsBackByteForByte(ByVal level As String)
-        Dim d As String = TestFiles.NewTempDir()
-        Try
-            Dim arcFile As String = Path.Combine(d, "book.zip")
-            Dim pages As New Dictionary(Of String, Byte()) From {{"00001.jpg", Lines("")}, {"00002_第一章.png", Lines("two ")}}
-            For Each p In pages
-                Dim src As String = Path.Combine(d, p.Key)
-                File.WriteAllBytes(src, p.Value)
-                Assert.Equal(0, Arc.Compress(Arc.eArcMode.Zip, IntPtr.Zero, "-u -D -j -q -" & level & " """ & arcFile & """ """ & src & """", Nothing, 0))
-            Next
-            Assert.Equal({"|00001.jpg|1620", "|00002_第一章.png|1860"}, Entries(Arc.eArcMode.Zip, arcFile))
-            For Each p In pages
-                Assert.Equal(p.Value, Arc.GetArchiveMem(Arc.eArcMode.Zip, 0, arcFile, "", p.Key, 0, False))
-            Next
-        Finally
-            Directory.Delete(d, True)
-        End Try
+        TestFiles.InTempDir(
+            Sub(d)
+                Dim arcFile As String = Path.Combine(d, "book.zip")
+                Dim pages As New Dictionary(Of String, Byte()) From {{"00001.jpg", Lines("")}, {"00002_第一章.png", Lines("two ")}}
+                For Each p In pages
+                    Dim src As String = Path.Combine(d, p.Key)
+                    File.WriteAllBytes(src, p.Value)
+                    Assert.Equal(0, Arc.Compress(Arc.eArcMode.Zip, IntPtr.Zero, "-u -D -j -q -" & level & " """ & arcFile & """ """ & src & """", Nothing, 0))
+                Next
+                Assert.Equal({"|00001.jpg|1620", "|00002_第一章.png|1860"}, Entries(Arc.eArcMode.Zip, arcFile))
+                For Each p In pages
+                    Assert.Equal(p.Value, Arc.GetArchiveMem(Arc.eArcMode.Zip, 0, arcFile, "", p.Key, 0, False))
+                Next
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub LzhWrittenByCompressMemReadsBackAndPassesLhasa()
-        Dim d As String = TestFiles.NewTempDir()
-        Try
-            Dim arcFile As String = Path.Combine(d, "book.lzh")
-            Dim pages As New Dictionary(Of String, Byte()) From {{"00001.jpg", Lines("")}, {"00002_第一章.png", Lines("two ")}}
-            For Each p In pages
-                Assert.Equal(0, Arc.CompressMem(Arc.eArcMode.Lha, IntPtr.Zero, "-n -jm2 """ & arcFile & """ """ & p.Key & """", p.Value, p.Value.Length, 0, 0, 0))
-            Next
-            Assert.Equal({"|00001.jpg|1620", "|00002_第一章.png|1860"}, Entries(Arc.eArcMode.Lha, arcFile))
-            For Each p In pages
-                Assert.Equal(p.Value, Arc.GetArchiveMem(Arc.eArcMode.Lha, 0, arcFile, "", p.Key, 0, False))
-            Next
-            ' lhasa checks the header checksums and the data CRCs.
-            Dim o As String = "", e As String = ""
-            Assert.Equal(0, TestFiles.Run("lha", "t """ & arcFile & """", o, e))
-        Finally
-            Directory.Delete(d, True)
-        End Try
+        TestFiles.InTempDir(
+            Sub(d)
+                Dim arcFile As String = Path.Combine(d, "book.lzh")
+                Dim pages As New Dictionary(Of String, Byte()) From {{"00001.jpg", Lines("")}, {"00002_第一章.png", Lines("two ")}}
+                For Each p In pages
+                    Assert.Equal(0, Arc.CompressMem(Arc.eArcMode.Lha, IntPtr.Zero, "-n -jm2 """ & arcFile & """ """ & p.Key & """", p.Value, p.Value.Length, 0, 0, 0))
+                Next
+                Assert.Equal({"|00001.jpg|1620", "|00002_第一章.png|1860"}, Entries(Arc.eArcMode.Lha, arcFile))
+                For Each p In pages
+                    Assert.Equal(p.Value, Arc.GetArchiveMem(Arc.eArcMode.Lha, 0, arcFile, "", p.Key, 0, False))
+                Next
+                ' lhasa checks the header checksums and the data CRCs.
+                Dim o As String = "", e As String = ""
+                Assert.Equal(0, TestFiles.Run("lha", "t """ & arcFile & """", o, e))
+            End Sub)
     End Sub
 
     <Theory>

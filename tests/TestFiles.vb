@@ -7,10 +7,31 @@ Public Class TestFiles
         Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name)
     End Function
 
-    Public Shared Function NewTempDir() As String
+    ''' <summary>
+    ''' Runs work in a new temporary folder and deletes the folder afterwards.
+    ''' </summary>
+    Public Shared Sub InTempDir(ByVal work As Action(Of String))
         Dim d As String = Path.Combine(Path.GetTempPath(), "metil_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(d)
-        Return d
+        Try
+            work(d)
+        Finally
+            Directory.Delete(d, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Book details with a Japanese title and author, as frmDocInfo would set them.
+    ''' </summary>
+    Public Shared Function BookInfo() As CDocInfo.sDocInfo
+        Dim doc As CDocInfo.sDocInfo
+        doc.Version = "1.1"
+        doc.Title = "吾輩は猫である"
+        doc.TitleReading = "ワガハイハネコデアル"
+        doc.Author = "夏目漱石"
+        doc.ISBNValue = "9784003101018"
+        doc.Producer = "No.722 MeTiltran"
+        Return doc
     End Function
 
     ''' <summary>

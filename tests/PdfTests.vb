@@ -1,0 +1,56 @@
+''' <summary>
+''' CPDF as CImage2Doc drives it: SetPageInfo per page, StartPDF, Image2Doc per page, EndPDF.
+''' </summary>
+Public Class PdfTests
+    ''' <summary>
+    ''' 16 x 8 grey ramp: pixel (x, y) has the level x * 15 + y.
+    ''' </summary>
+    Private Shared Function Ramp() As Bitmap
+        Dim b As New Bitmap(16, 8, Imaging.PixelFormat.Format24bppRgb)
+        For y As Integer = 0 To 7
+            For x As Integer = 0 To 15
+                b.SetPixel(x, y, Color.FromArgb(x * 15 + y, x * 15 + y, x * 15 + y))
+            Next
+        Next
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub TwoPagePdfWithJapaneseTitleAndBookmarkIsReadByPoppler()
+        TestFiles.InTempDir(
+            Sub(d)
+                Dim fn As String = Path.Combine(d, "book.pdf")
+                Dim pdf As New CPDF
+                pdf.SetPageInfo("第一章", 16, 8)
+                pdf.SetPageInfo("", 16, 8)
+                Assert.True(pdf.StartPDF(TestFiles.BookInfo(), True, fn))
+                pdf.Image2Doc(Ramp(), CImageConv.eMime.PNG, 80, 8, CImageConv.eディザ.ディザなし, 3)
+                pdf.Image2Doc(Ramp(), CImageConv.eMime.JPEG, 90, 24, CImageConv.eディザ.ディザなし, 3)
+                pdf.EndPDF()
+
+                Dim o As String = "", e As String = ""
+                Assert.Equal(0, TestFiles.Run("pdfinfo", """" & fn & """", o, e))
+                Assert.Equal("", e)
+                Assert.Matches("Pages:\s+2\n", o)
+                Assert.Matches("Page size:\s+16 x 8 pts", o)
+                Assert.Matches("Title:\s+吾輩は猫である\n", o)
+                Assert.Matches("Author:\s+夏目漱石\n", o)
+                ' The outline of the incremental update: one item, for page 1.
+                Assert.Equal(0, TestFiles.Run("pdftohtml", "-xml -i -stdout """ & fn & """", o, e))
+                Assert.Matches("<outline>\s*<item page=""1"">第一章</item>\s*</outline>", o)
+                ' Both pages render.
+                Assert.Equal(0, TestFiles.Run("pdftoppm", "-r 72 -gray """ & fn & """ """ & Path.Combine(d, "p") & """", o, e))
+                Assert.Equal("", e)
+                Assert.Equal(2, Directory.GetFiles(d, "p-*.pgm").Length)
+
+                ' Page 1 is a Flate stream holding the page's grey levels row by row; page 2 is JPEG.
+                Dim bytes() As Byte = File.ReadAllBytes(fn)
+                Dim raw As String = System.Text.Encoding.GetEncoding(28591).GetString(bytes)
+                Dim flate As Integer = raw.IndexOf("stream" & vbCrLf, raw.IndexOf("/FlateDecode")) + 8
+                Dim pixels() As Byte = TestFiles.Inflate(bytes, flate)
+                Assert.Equal(Enumerable.Range(0, 8).SelectMany(Function(y) Enumerable.Range(0, 16).Select(Function(x) CByte(x * 15 + y))).ToArray, pixels)
+                Dim dct As Integer = raw.IndexOf("stream" & vbCrLf, raw.IndexOf("/DCTDecode")) + 8
+                Assert.Equal({&HFF, &HD8}, {bytes(dct), bytes(dct + 1)})
+            End Sub)
+    End Sub
+End Class
