@@ -224,7 +224,7 @@ Public Class CImage2Doc
                 ' ZIP goes through a file. The page is written to a "tmp" folder under the
                 ' application path, created on demand, then added to the archive. The file is
                 ' deleted whether or not the archiver succeeds.
-                Dim sTmpPath As String = YenMark(g.GetAppPath) & "tmp"
+                Dim sTmpPath As String = YenMark(frmMetilMain.GetAppPath) & "tmp"
                 If Dir(sTmpPath, FileAttribute.Directory) = "" Then
                     MkDir(sTmpPath)
                 End If
@@ -253,7 +253,7 @@ Public Class CImage2Doc
                     intDocCount += 1
                 End If
                 ' Same temporary-file route as ZIP, using the 7z archiver.
-                Dim sTmpPath As String = YenMark(g.GetAppPath) & "tmp"
+                Dim sTmpPath As String = YenMark(frmMetilMain.GetAppPath) & "tmp"
                 If Dir(sTmpPath, FileAttribute.Directory) = "" Then
                     MkDir(sTmpPath)
                 End If
@@ -341,9 +341,8 @@ Public Class CImage2Doc
             Case Else
                 Return False
         End Select
-        ' The buffer is passed by its first element plus its length, so buff must hold at least
-        ' one byte. A return code of 0 means success.
-        rCode = Arc.CompressMem(rArcMode, New IntPtr(0), tmpStr, buff(0), buff.Length, 0, 0, 0)
+        ' The buffer is passed with its length. A return code of 0 means success.
+        rCode = Arc.CompressMem(rArcMode, New IntPtr(0), tmpStr, buff, buff.Length, 0, 0, 0)
         If rCode = 0 Then Return True
         Return False
     End Function
