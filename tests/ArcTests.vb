@@ -27,6 +27,8 @@ Public Class ArcTests
                     Assert.Equal(0, Arc.Compress(Arc.eArcMode.Zip, IntPtr.Zero, "-u -D -j -q -" & level & " """ & arcFile & """ """ & src & """", Nothing, 0))
                 Next
                 Assert.Equal({"|00001.jpg|1620", "|00002_第一章.png|1860"}, Entries(Arc.eArcMode.Zip, arcFile))
+                ' Level 0 stores (the archive outgrows the 3480 bytes of data); 9 deflates.
+                Assert.Equal(level = "0", New FileInfo(arcFile).Length > 3480)
                 For Each p In pages
                     Assert.Equal(p.Value, Arc.GetArchiveMem(Arc.eArcMode.Zip, 0, arcFile, "", p.Key, 0, False))
                 Next
