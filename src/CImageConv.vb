@@ -176,7 +176,7 @@ Public Class CImageConv
 	''' <summary>
 	''' Performs the same conversion as ConvImage but returns packed pixel bytes with no row
 	''' padding, each row taking zz bytes. Depth 2 here packs four pixels per byte. Depth 24 returns
-	''' the stride-padded 24bpp copy.
+	''' R, G, B bytes per pixel.
 	''' </summary>
 	Public Shared Function ConvBuff(ByRef tempImage As Bitmap, ByVal Depth As Integer, ByVal Dither As eディザ, ByVal GrayMode As Integer) As Byte()
 		'ビットマップをロック
@@ -195,7 +195,14 @@ Public Class CImageConv
 			Dim tmp(y - 1) As Byte
 			Marshal.Copy(srcPtr, tmp, 0, y)
 			.UnlockBits(srcData)
-			If Depth = 24 Then Return tmp
+			If Depth = 24 Then
+				' Rows of R, G, B without padding, as PDF's DeviceRGB reads them; the bitmap holds B, G, R.
+				Dim rgb(wid * 3 * hei - 1) As Byte
+				For i As Integer = 0 To rgb.Length - 1
+					rgb(i) = tmp(srcByp * (i \ (wid * 3)) + i Mod (wid * 3) + 2 - 2 * (i Mod 3))
+				Next
+				Return rgb
+			End If
 
 			'画像データをロック
 			Dim w As Integer, o As Integer
@@ -256,7 +263,7 @@ Public Class CImageConv
 								tmp2(yLine) = tmp2(yLine) Or (Color)
 							End If
 						Case Else	'256階調グレースケール
-							tmp2(yLine) = tmp(w)
+							tmp2(yLine) = Gray
 					End Select
 				Next
 			Next

@@ -15,6 +15,18 @@ Public Class PdfTests
         Return b
     End Function
 
+    ''' <summary>
+    ''' Where the data of the first stream after the given filter name starts.
+    ''' </summary>
+    Private Shared Function StreamStart(ByVal bytes() As Byte, ByVal filter As String) As Integer
+        Dim raw As String = System.Text.Encoding.GetEncoding(28591).GetString(bytes)
+        Return raw.IndexOf("stream" & vbCrLf, raw.IndexOf(filter)) + 8
+    End Function
+
+    Private Shared Function FlatePixels(ByVal bytes() As Byte) As Byte()
+        Return TestFiles.Inflate(bytes, StreamStart(bytes, "/FlateDecode"))
+    End Function
+
     <Fact>
     Public Sub TwoPagePdfWithJapaneseTitleAndBookmarkIsReadByPoppler()
         TestFiles.InTempDir(
@@ -45,12 +57,37 @@ Public Class PdfTests
 
                 ' Page 1 is a Flate stream holding the page's grey levels row by row; page 2 is JPEG.
                 Dim bytes() As Byte = File.ReadAllBytes(fn)
-                Dim raw As String = System.Text.Encoding.GetEncoding(28591).GetString(bytes)
-                Dim flate As Integer = raw.IndexOf("stream" & vbCrLf, raw.IndexOf("/FlateDecode")) + 8
-                Dim pixels() As Byte = TestFiles.Inflate(bytes, flate)
-                Assert.Equal(Enumerable.Range(0, 8).SelectMany(Function(y) Enumerable.Range(0, 16).Select(Function(x) CByte(x * 15 + y))).ToArray, pixels)
-                Dim dct As Integer = raw.IndexOf("stream" & vbCrLf, raw.IndexOf("/DCTDecode")) + 8
+                Assert.Equal(Enumerable.Range(0, 8).SelectMany(Function(y) Enumerable.Range(0, 16).Select(Function(x) CByte(x * 15 + y))).ToArray, FlatePixels(bytes))
+                Dim dct As Integer = StreamStart(bytes, "/DCTDecode")
                 Assert.Equal({&HFF, &HD8}, {bytes(dct), bytes(dct + 1)})
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A colour page 15 pixels wide (rows of 45 bytes, padded to 48 in the bitmap): 24 bits give
+    ''' R, G, B per pixel, 8 bits the grey channel asked for (2 = red).
+    ''' </summary>
+    <Theory>
+    <InlineData(24, 3)>
+    <InlineData(8, 2)>
+    Public Sub FlateStreamHoldsThePagePixels(ByVal depth As Integer, ByVal grayMode As Integer)
+        TestFiles.InTempDir(
+            Sub(d)
+                Dim fn As String = Path.Combine(d, "colour.pdf")
+                Dim b As New Bitmap(15, 4, Imaging.PixelFormat.Format24bppRgb)
+                For y As Integer = 0 To 3
+                    For x As Integer = 0 To 14
+                        b.SetPixel(x, y, Color.FromArgb(x * 15, y * 60, 200))
+                    Next
+                Next
+                Dim pdf As New CPDF
+                pdf.SetPageInfo("", 15, 4)
+                Assert.True(pdf.StartPDF(TestFiles.BookInfo(), False, fn))
+                pdf.Image2Doc(b, CImageConv.eMime.PNG, 80, depth, CImageConv.eディザ.ディザなし, grayMode)
+                pdf.EndPDF()
+                Dim expected = Enumerable.Range(0, 4).SelectMany(Function(y) Enumerable.Range(0, 15).SelectMany( _
+                                   Function(x) If(depth = 24, {CByte(x * 15), CByte(y * 60), CByte(200)}, {CByte(x * 15)})))
+                Assert.Equal(expected.ToArray, FlatePixels(File.ReadAllBytes(fn)))
             End Sub)
     End Sub
 End Class
