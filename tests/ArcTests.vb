@@ -54,16 +54,19 @@ Public Class ArcTests
             End Sub)
     End Sub
 
+    ' Fixtures made by Debian's jlha (jlha-utils): header levels 1 and 2, methods -lh5- to -lh7-.
     <Theory>
     <InlineData("lh5_l1.lzh")>
     <InlineData("lh5_l2.lzh")>
-    Public Sub Lh5ArchiveFromJlhaIsRead(ByVal fixture As String)
+    <InlineData("lh6_lh7.lzh")>
+    Public Sub LhaArchiveFromJlhaIsRead(ByVal fixture As String)
         Dim arcFile As String = TestFiles.DataPath(fixture)
         Assert.Equal({"|p1.txt|1620", "sub|p2.txt|2040"}, Entries(Arc.eArcMode.Lha, arcFile))
         Assert.Equal(Lines(""), Arc.GetArchiveMem(Arc.eArcMode.Lha, 0, arcFile, "", "p1.txt", 1620, False))
         Assert.Equal(Lines("second "), Arc.GetArchiveMem(Arc.eArcMode.Lha, 0, arcFile, "sub", "p2.txt", 2040, False))
     End Sub
 
+    ' A RAR 4 archive with stored entries, built byte by byte: no Debian tool writes rar.
     <Fact>
     Public Sub StoredRarWithShiftJisNameIsRead()
         Dim arcFile As String = TestFiles.DataPath("stored.rar")
