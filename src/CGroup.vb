@@ -122,6 +122,10 @@ Public Class CPreTate
     ''' </summary>
     Public IsVisible As Boolean = True
 
+    Sub New()
+
+    End Sub
+
     Sub New(ByVal rRect As Rectangle)
         Rect = rRect
     End Sub
@@ -145,6 +149,9 @@ Public Class CPreYoko
     Public IsRubi As Boolean = False
     Public IsTitle As Boolean = False
     Public IsVisible As Boolean = True
+    Sub New()
+
+    End Sub
     Sub New(ByVal rRect As Rectangle)
         Rect = rRect
     End Sub
@@ -176,5 +183,64 @@ Partial Public Class CCompTate
         Me.New(rRect.X, rRect.Y, rRect.Width, rRect.Height, PreTateIndex)
     End Sub
 
+    ''' <summary>
+    ''' 行の矩形と元の成立前行の番号を指定し、空の文字リストで表示状態の行を作ります。
+    ''' </summary>
+    Sub New(ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal PreTateIndex As Integer)
+        Rect = New Rectangle(x, y, w, h)
+        iPreTateIndex = PreTateIndex
+        MojiList = New ArrayList
+        IsVisible = True
+    End Sub
+
+    ''' <summary>
+    ''' 読み込み用の空のコンストラクタ
+    ''' </summary>
+    Sub New()
+        Me.New(0, 0, 0, 0, 0)
+    End Sub
+
+End Class
+
+''' <summary>
+''' 暫定文字：成立前行から切り出した１文字分の矩形。IsNullは空白のセルを示します。
+''' </summary>
+<Serializable()> _
+Public Class COnceMoji
+    Public Rect As Rectangle
+    Public IsNull As Boolean
+
+    Sub New()
+
+    End Sub
+
+    Sub New(ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal rIsNull As Boolean)
+        Me.New(New Rectangle(x, y, w, h), rIsNull)
+    End Sub
+
+    Sub New(ByVal rRect As Rectangle, ByVal rIsNull As Boolean)
+        Rect = rRect
+        IsNull = rIsNull
+    End Sub
+End Class
+
+''' <summary>
+''' 本縦書き文字：ルビ(COnceMoji)を伴う確定した１文字。禁則と表示の状態を持ちます。
+''' </summary>
+<Serializable()> _
+Public Class CCompMoji
+    Public Rect As Rectangle
+    Public IsNull As Boolean
+    Public IsUpKinsoku As Boolean
+    Public IsDownKinsoku As Boolean
+    Public IsLast As Boolean
+    Public IsVisble As Boolean = True
+    <System.Xml.Serialization.XmlArrayItemAttribute(GetType(COnceMoji))> _
+    Public RubiList As New ArrayList
+    Public Correl As Double
+
+    Sub New()
+
+    End Sub
 End Class
 #End Region

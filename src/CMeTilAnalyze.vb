@@ -260,7 +260,7 @@ Partial Public Class CMeTilAnalyze
             mele = Me.GetCenterAngle(Me.PreGroupList)
             If bAngle Then
                 isYokogaki = True
-                EstSize = GetEstimatedSize(GroupList, 10)
+                EstSize = GetEstimatedSize(PreGroupList, 10)
                 If EstSize.Width > 0 Then
                     ' The estimated width is scaled by Setting.暫定_上下グループ融合割合 to become the merge
                     ' width; for example, width 30 with a ratio of 1.5 gives 45.
@@ -268,7 +268,7 @@ Partial Public Class CMeTilAnalyze
                 End If
             End If
         Else
-            EstSize = GetEstimatedSize(GroupList, 10)
+            EstSize = GetEstimatedSize(PreGroupList, 10)
             If EstSize.Width > 0 Then
                 estMoji = CInt(EstSize.Width * Me.Setting.暫定_上下グループ融合割合)
             End If
@@ -1631,10 +1631,11 @@ Partial Public Class CMeTilAnalyze
                 End If
             Next i
         Next k
+        Dim rFit(M) As Double
         For i = 0 To M
-            CurveFitting(i) = E(i, M + 1)
+            rFit(i) = E(i, M + 1)
         Next i
-        Return CurveFitting
+        Return rFit
     End Function
     ''' <summary>
     ''' Whitens the current Image and refreshes BitImage from it; BW and the group lists are left as

@@ -1,0 +1,108 @@
+''' <summary>
+''' CMeTilAnalyze.Analyze on page images drawn here, with the settings of the default.xml that ships
+''' beside the program: groups, vertical lines, characters, ruby, page number, tilt, horizontal text.
+''' </summary>
+Public Class EngineTests
+    ''' <summary>The settings as the program loads them at start (CodeBase: xunit runs a shadow copy).</summary>
+    Friend Shared Function LoadSetting() As CMeTilSetting
+        Dim s As CMeTilSetting = CMeTilSetting.LoadXml(Path.Combine(Path.GetDirectoryName(New Uri(GetType(EngineTests).Assembly.CodeBase).LocalPath), "default.xml"))
+        Assert.NotNull(s)
+        Return s
+    End Function
+
+    ''' <summary>
+    ''' A 600x800 page of vertical text: nCols columns right to left (x = 520 - 36 * column), each of
+    ''' 25 characters drawn as 20x20 blocks at a pitch of 24 from y = 40; the first column starts
+    ''' with one blank (a paragraph head). Characters 3 and 4 of the second column carry two 10x10
+    ''' ruby glyphs each, rubiGap pixels right of the column. A two-digit page number sits at the
+    ''' bottom right. The text is rotated by angle degrees about the page centre; bPicture adds a
+    ''' 200x260 picture on the left.
+    ''' </summary>
+    Friend Shared Function DrawTatePage(ByVal nCols As Integer, ByVal rubiGap As Integer, ByVal angle As Single, ByVal bPicture As Boolean) As Bitmap
+        Dim bmp As New Bitmap(600, 800, Imaging.PixelFormat.Format24bppRgb)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            g.TranslateTransform(300, 400) : g.RotateTransform(angle) : g.TranslateTransform(-300, -400)
+            For c As Integer = 0 To nCols - 1
+                Dim x As Integer = 520 - 36 * c
+                For i As Integer = If(c = 0, 1, 0) To 24
+                    g.FillRectangle(Brushes.Black, x, 40 + 24 * i, 20, 20)
+                Next
+                If c = 1 Then
+                    For i As Integer = 3 To 4
+                        g.FillRectangle(Brushes.Black, x + 20 + rubiGap, 40 + 24 * i + 1, 10, 10)
+                        g.FillRectangle(Brushes.Black, x + 20 + rubiGap, 40 + 24 * i + 13, 10, 10)
+                    Next
+                End If
+            Next
+            g.ResetTransform()
+            g.FillRectangle(Brushes.Black, 540, 745, 8, 12)
+            g.FillRectangle(Brushes.Black, 552, 745, 8, 12)
+            If bPicture Then g.FillRectangle(Brushes.Black, 40, 100, 200, 260)
+        End Using
+        Return bmp
+    End Function
+
+    ''' <summary>
+    ''' Ten rows of 22 characters (20x20 blocks at a pitch of 24), each row shifted a little, so the
+    ''' columns of the page never show a gap.
+    ''' </summary>
+    Private Shared Function DrawYokoPage() As Bitmap
+        Dim bmp As New Bitmap(600, 800, Imaging.PixelFormat.Format24bppRgb)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            For r As Integer = 0 To 9
+                For i As Integer = 0 To 21
+                    g.FillRectangle(Brushes.Black, 30 + (r * 7) Mod 24 + 24 * i, 60 + 36 * r, 20, 20)
+                Next
+            Next
+        End Using
+        Return bmp
+    End Function
+
+    Friend Shared Function Analyze(ByVal bmp As Bitmap) As CMeTilAnalyze
+        Dim a As New CMeTilAnalyze(LoadSetting(), New CMeTilOption)
+        Assert.True(a.Analyze(bmp))
+        bmp.Dispose()
+        Return a
+    End Function
+
+    Private Shared Function GetGroups(ByVal a As CMeTilAnalyze, ByVal rStatus As CGroup.eGroupStatus) As List(Of CGroup)
+        Return a.GroupList.Cast(Of CGroup).Where(Function(g) g.GroupStatus = rStatus).ToList
+    End Function
+
+    <Fact>
+    Public Sub AnalyzeFindsLinesCharactersRubyAndPageNumber()
+        Dim a As CMeTilAnalyze = Analyze(DrawTatePage(5, 3, 0, False))
+        Assert.False(a.isYokogaki)
+        Assert.Equal(New Size(20, 24), a.EstSize)
+        Dim text As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Text))
+        Assert.False(text.bYokogaki)
+        ' The ruby column is a line of its own, not a line of text.
+        Assert.Equal(1, text.PreTategaki.Cast(Of CPreTate).Count(Function(p) p.IsRubi))
+        Assert.Equal(5, text.CompTategaki.Count)
+        For c As Integer = 0 To 4
+            Dim line As CCompTate = CType(text.CompTategaki(c), CCompTate)
+            Assert.Equal(520 - 36 * c, line.Rect.X)
+            Assert.True(line.IsVisible)
+            Dim mojis As List(Of CCompMoji) = line.MojiList.Cast(Of CCompMoji).ToList
+            Assert.Equal(25, mojis.Count)
+            ' Characters go top to bottom, one cell round each drawn block.
+            For i As Integer = If(c = 0, 1, 0) To 24
+                Assert.True(mojis(i).Rect.Contains(New Rectangle(520 - 36 * c, 40 + 24 * i, 20, 20)), "line " & c & " character " & i)
+                Assert.False(mojis(i).IsNull)
+                Assert.True(mojis(i).IsVisble)
+            Next
+            Assert.True(mojis(24).IsLast)
+            ' Only the first line starts with a blank: a paragraph head.
+            Assert.Equal(c = 0, mojis(0).IsNull)
+            Assert.Equal(c = 0, line.IsHead)
+            ' Ruby sits on characters 3 and 4 of the second line, two glyphs each.
+            For i As Integer = 0 To 24
+                Assert.Equal(If(c = 1 And (i = 3 Or i = 4), 2, 0), mojis(i).RubiList.Count)
+            Next
+        Next
+        Dim nombre As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Nombre))
+        Assert.True(nombre.Rect.Contains(New Rectangle(540, 745, 20, 12)))
+    End Sub
+End Class
