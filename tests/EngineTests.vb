@@ -105,4 +105,53 @@ Public Class EngineTests
         Dim nombre As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Nombre))
         Assert.True(nombre.Rect.Contains(New Rectangle(540, 745, 20, 12)))
     End Sub
+
+    ''' <summary>
+    ''' The rules the analysis rests on: a page tilted 1.5 degrees is measured and straightened, so
+    ''' its lines come out as narrow as the characters; a page whose columns show no gap is grouped
+    ''' as horizontal text; ruby touching its column is split off the widened line and still lands
+    ''' on its characters; a wide block without line gaps stays a picture.
+    ''' </summary>
+    <Theory>
+    <InlineData("tilt")>
+    <InlineData("yoko")>
+    <InlineData("rubysplit")>
+    <InlineData("picture")>
+    Public Sub AnalyzeRules(ByVal rCase As String)
+        Select Case rCase
+            Case "tilt"
+                Dim a As CMeTilAnalyze = Analyze(DrawTatePage(3, 3, 1.5F, False))
+                Assert.Equal(CMeTilAnalyze.eRoleReturn.Role, a.RoleReturn)
+                Assert.InRange(Math.Abs(a.Angle), 1.3, 1.7)
+                Dim text As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Text))
+                Assert.Equal(3, text.CompTategaki.Count)
+                For Each line As CCompTate In text.CompTategaki
+                    Assert.InRange(line.Rect.Width, 19, 22)
+                    Assert.InRange(line.MojiList.Count, 24, 25)
+                Next
+            Case "yoko"
+                Dim a As CMeTilAnalyze = Analyze(DrawYokoPage())
+                Assert.True(a.isYokogaki)
+                Dim text As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Text))
+                Assert.True(text.bYokogaki)
+                Assert.Equal(10, text.PreYokogaki.Count)
+                Assert.All(text.PreYokogaki.Cast(Of CPreYoko), Sub(p) Assert.Equal(22, p.PreMojiList.Count))
+                Assert.Empty(GetGroups(a, CGroup.eGroupStatus.Picture))
+            Case "rubysplit"
+                Dim a As CMeTilAnalyze = Analyze(DrawTatePage(5, 0, 0, False))
+                Dim text As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Text))
+                Dim rubi As CPreTate = Assert.Single(text.PreTategaki.Cast(Of CPreTate).Where(Function(p) p.IsRubi))
+                Assert.Equal(New Rectangle(504, 40, 10, rubi.Rect.Height), rubi.Rect)
+                Dim line As CCompTate = CType(text.CompTategaki(1), CCompTate)
+                Assert.Equal(20, line.Rect.Width)
+                Assert.Equal(2, CType(line.MojiList(3), CCompMoji).RubiList.Count)
+                Assert.Equal(2, CType(line.MojiList(4), CCompMoji).RubiList.Count)
+            Case "picture"
+                Dim a As CMeTilAnalyze = Analyze(DrawTatePage(4, 3, 0, True))
+                Dim pic As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Picture))
+                Assert.Equal(New Rectangle(40, 100, 200, 260), pic.Rect)
+                Assert.True(CType(Assert.Single(pic.CompTategaki), CCompTate).IsPicture)
+                Assert.Equal(4, Assert.Single(GetGroups(a, CGroup.eGroupStatus.Text)).CompTategaki.Count)
+        End Select
+    End Sub
 End Class
