@@ -13,7 +13,8 @@ Public Class EngineTests
     ''' <summary>
     ''' A 600x800 page of vertical text: nCols columns right to left (x = 520 - 36 * column), each of
     ''' 25 characters drawn as 20x20 blocks at a pitch of 24 from y = 40; the first column starts
-    ''' with one blank (a paragraph head). Characters 3 and 4 of the second column carry two 10x10
+    ''' with one blank (a paragraph head). Each block has a 4x4 hole that tells its place in reading
+    ''' order (HoleOf). Characters 3 and 4 of the second column carry two 10x10
     ''' ruby glyphs each, rubiGap pixels right of the column. A two-digit page number sits at the
     ''' bottom right. The text is rotated by angle degrees about the page centre; bPicture adds a
     ''' 200x260 picture on the left.
@@ -23,10 +24,13 @@ Public Class EngineTests
         Using g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White)
             g.TranslateTransform(300, 400) : g.RotateTransform(angle) : g.TranslateTransform(-300, -400)
+            Dim k As Integer = 0
             For c As Integer = 0 To nCols - 1
                 Dim x As Integer = 520 - 36 * c
                 For i As Integer = If(c = 0, 1, 0) To 24
                     g.FillRectangle(Brushes.Black, x, 40 + 24 * i, 20, 20)
+                    g.FillRectangle(Brushes.White, x + HoleOf(k).X, 40 + 24 * i + HoleOf(k).Y, 4, 4)
+                    k += 1
                 Next
                 If c = 1 Then
                     For i As Integer = 3 To 4
@@ -41,6 +45,11 @@ Public Class EngineTests
             If bPicture Then g.FillRectangle(Brushes.Black, 40, 100, 200, 260)
         End Using
         Return bmp
+    End Function
+
+    ''' <summary>The hole of the k-th character: one of 16 places inside its block.</summary>
+    Friend Shared Function HoleOf(ByVal k As Integer) As Point
+        Return New Point((k Mod 4) * 4 + 2, ((k \ 4) Mod 4) * 4 + 2)
     End Function
 
     ''' <summary>
