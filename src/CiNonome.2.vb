@@ -2,11 +2,13 @@ Partial Public Class CiNonome
     Partial Public Class CPageInfo
         ''' <summary>
         ''' 空のページを作ります。最初の文字の位置は、縦書きなら右端の列の上端、横書きなら左上です。
+        ''' 新しいページは改行したばかりの状態なので、続く段落頭の改行（CrLf(False)）は列を空けません。
         ''' </summary>
         Sub New(ByVal rParent As CiNonome)
             Parent = rParent
             Elaments = New ArrayList
             bNull = True
+            bCrLf = True
             If Parent.bTategaki Then
                 cur = New Point(Parent.Width - Parent.yohakuR - Parent.MojiWidth, Parent.yohakuU)
             Else

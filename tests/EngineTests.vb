@@ -116,6 +116,39 @@ Public Class EngineTests
     End Sub
 
     ''' <summary>
+    ''' iNonome layout (CiNonome.Analyze2Page): the analysed page's characters go cell by cell into
+    ''' columns of 200x300 pages, right to left, and a page is rendered from the source file.
+    ''' </summary>
+    <Fact>
+    Public Sub NonomeLaysTheCharactersOntoPages()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "metil_nonome_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Try
+            Dim bmp As Bitmap = DrawTatePage(5, 3, 0, False)
+            bmp.Save(Path.Combine(dir, "page.png"), Imaging.ImageFormat.Png)
+            Dim a As CMeTilAnalyze = Analyze(bmp)
+            Dim png As New CiNonome(a.Setting, New CMeTilOption, New CDocInfo.sDocInfo, 200, 300)
+            Dim fi As New CiNonome.sFileInfo
+            fi.ArcMode = Arc.eArcMode.File : fi.Path = dir : fi.Filename = "page.png"
+            png.Analyze2Page(a, a.GroupList, a.EstSize, fi)
+            ' 6 columns of 11 cells fill the first page; the other 59 cells go on the second, and the
+            ' page foot of the source opens an empty third page for the next source.
+            Assert.Equal("66,59,0", String.Join(",", png.Pages.Cast(Of CiNonome.CPageInfo).Select(Function(p) p.Elaments.Count)))
+            Dim first As CiNonome.CPageInfo = CType(png.Pages(0), CiNonome.CPageInfo)
+            Dim cell As CiNonome.CPageInfo.sElament = CType(first.Elaments(1), CiNonome.CPageInfo.sElament)
+            Assert.Equal(New Rectangle(170, 34, 20, 24), cell.descRect)
+            Using img As Bitmap = first.GetPageImage()
+                ' The first character (below the blank head cell) is drawn in its cell, hole and all.
+                Assert.True(img.GetPixel(171, 40).GetBrightness < 0.5)
+                Assert.True(img.GetPixel(170 + HoleOf(0).X + 1, 38 + HoleOf(0).Y + 1).GetBrightness > 0.5)
+                Assert.True(img.GetPixel(175, 20).GetBrightness > 0.5)
+            End Using
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The rules the analysis rests on: a page tilted 1.5 degrees is measured and straightened, so
     ''' its lines come out as narrow as the characters; a page whose columns show no gap is grouped
     ''' as horizontal text; ruby touching its column is split off the widened line and still lands
