@@ -3,23 +3,37 @@
 ''' conversion of the main window does it (StartRelocation, Relocation, EndRelocation).
 ''' </summary>
 Public Class RearrangeTests
-    <Fact>
-    Public Sub RelocationFlowsThePageIntoSmallerImagesInReadingOrder()
-        Dim s As CMeTilSetting = EngineTests.LoadSetting()
+    ''' <summary>
+    ''' Relocates the drawn page nPages times into 300x400 PNG pages and returns their file names in
+    ''' order; rRulerMax is the page count the caller announces to StartRelocation.
+    ''' </summary>
+    Private Shared Function Relocate(ByVal s As CMeTilSetting, ByVal nPages As Integer, ByVal rRulerMax As Integer, ByVal outDir As String) As String()
         s.出力画像形式 = CMeTilSetting.e画像形式.PNG
         s.出力画像サイズ = New Size(300, 400)
         Dim a As CMeTilAnalyze = EngineTests.Analyze(EngineTests.DrawTatePage(5, 3, 0, False))
+        Dim fi As New CImage2Doc.sFileInfo
+        fi.OutputMode = CImage2Doc.eOutputMode.File
+        fi.width = 300 : fi.height = 400
+        Dim r As New CMeTilRearrange(s, New CMeTilOption, fi, New CDocInfo.sDocInfo)
+        Assert.True(r.StartRelocation(outDir, False, Nothing, True, rRulerMax))
+        For n As Integer = 1 To nPages
+            r.Relocation(a, a.GroupList, a.EstSize, "")
+        Next
+        r.EndRelocation()
+        Return Directory.GetFiles(outDir, "*.png").OrderBy(Function(f) f).ToArray
+    End Function
+
+    Private Shared Function NewDir() As String
         Dim outDir As String = Path.Combine(Path.GetTempPath(), "metil_rearrange_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(outDir)
+        Return outDir
+    End Function
+
+    <Fact>
+    Public Sub RelocationFlowsThePageIntoSmallerImagesInReadingOrder()
+        Dim outDir As String = NewDir()
         Try
-            Dim fi As New CImage2Doc.sFileInfo
-            fi.OutputMode = CImage2Doc.eOutputMode.File
-            fi.width = 300 : fi.height = 400
-            Dim r As New CMeTilRearrange(s, New CMeTilOption, fi, New CDocInfo.sDocInfo)
-            Assert.True(r.StartRelocation(outDir, False, Nothing, True, 1))
-            r.Relocation(a, a.GroupList, a.EstSize, "")
-            r.EndRelocation()
-            Dim files As String() = Directory.GetFiles(outDir, "*.png").OrderBy(Function(f) f).ToArray
+            Dim files As String() = Relocate(EngineTests.LoadSetting(), 1, 1, outDir)
             Assert.True(files.Length >= 2, "pages: " & files.Length)
             ' Every character block comes out whole, in reading order: columns right to left, top
             ' to bottom, page after page.
@@ -34,6 +48,30 @@ Public Class RearrangeTests
                 End Using
             Next
             Assert.Equal(124, k)
+        Finally
+            Directory.Delete(outDir, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The page-position ruler (SetRuler): the second of two source pages is half way, so its
+    ''' output page carries a bar over the right half of the bottom edge (right-bound book), or a
+    ''' wedge at the middle of the top edge; an announced page count of 0 draws nothing.
+    ''' </summary>
+    <Theory>
+    <InlineData(CMeTilSetting.eルーラー種類.下棒, 2, 225, 398, 75, 398)>
+    <InlineData(CMeTilSetting.eルーラー種類.上角, 2, 150, 1, 225, 1)>
+    <InlineData(CMeTilSetting.eルーラー種類.下棒, 0, -1, -1, 225, 398)>
+    Public Sub RulerShowsThePagePosition(ByVal rRuler As CMeTilSetting.eルーラー種類, ByVal rRulerMax As Integer, ByVal inkX As Integer, ByVal inkY As Integer, ByVal blankX As Integer, ByVal blankY As Integer)
+        Dim s As CMeTilSetting = EngineTests.LoadSetting()
+        s.ルーラー配置 = rRuler
+        Dim outDir As String = NewDir()
+        Try
+            Dim files As String() = Relocate(s, 2, rRulerMax, outDir)
+            Using bmp As New Bitmap(files(files.Length - 1))
+                If inkX >= 0 Then Assert.True(bmp.GetPixel(inkX, inkY).GetBrightness < 0.5)
+                Assert.True(bmp.GetPixel(blankX, blankY).GetBrightness > 0.5)
+            End Using
         Finally
             Directory.Delete(outDir, True)
         End Try
