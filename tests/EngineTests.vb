@@ -69,8 +69,8 @@ Public Class EngineTests
         Return bmp
     End Function
 
-    Friend Shared Function Analyze(ByVal bmp As Bitmap) As CMeTilAnalyze
-        Dim a As New CMeTilAnalyze(LoadSetting(), New CMeTilOption)
+    Friend Shared Function Analyze(ByVal bmp As Bitmap, Optional ByVal s As CMeTilSetting = Nothing) As CMeTilAnalyze
+        Dim a As New CMeTilAnalyze(If(s, LoadSetting()), New CMeTilOption)
         Assert.True(a.Analyze(bmp))
         bmp.Dispose()
         Return a
@@ -152,12 +152,14 @@ Public Class EngineTests
     ''' The rules the analysis rests on: a page tilted 1.5 degrees is measured and straightened, so
     ''' its lines come out as narrow as the characters; a page whose columns show no gap is grouped
     ''' as horizontal text; ruby touching its column is split off the widened line and still lands
-    ''' on its characters; a wide block without line gaps stays a picture.
+    ''' on its characters; with 暫定_成立前文字分類 the character-sized ink runs are fixed in advance
+    ''' and the cells are cut from them; a wide block without line gaps stays a picture.
     ''' </summary>
     <Theory>
     <InlineData("tilt")>
     <InlineData("yoko")>
     <InlineData("rubysplit")>
+    <InlineData("classified")>
     <InlineData("picture")>
     Public Sub AnalyzeRules(ByVal rCase As String)
         Select Case rCase
@@ -188,6 +190,16 @@ Public Class EngineTests
                 Assert.Equal(20, line.Rect.Width)
                 Assert.Equal(2, CType(line.MojiList(3), CCompMoji).RubiList.Count)
                 Assert.Equal(2, CType(line.MojiList(4), CCompMoji).RubiList.Count)
+            Case "classified"
+                Dim s As CMeTilSetting = LoadSetting()
+                s.暫定_成立前文字分類 = CMeTilSetting.eBool.あり
+                Dim a As CMeTilAnalyze = Analyze(DrawTatePage(3, 3, 0, False), s)
+                Dim text As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Text))
+                Dim pre As CPreTate = CType(text.PreTategaki(text.PreTategaki.Count - 1), CPreTate)
+                Assert.Equal(25, pre.TestMojiList.Count)
+                Assert.All(pre.TestMojiList.Cast(Of CMeTilAnalyze.CTestMoji), Sub(t) Assert.Equal(CMeTilAnalyze.CTestMoji.eTestStatus.Fixed, t.TestStatus))
+                Assert.Equal(3, text.CompTategaki.Count)
+                Assert.All(text.CompTategaki.Cast(Of CCompTate), Sub(c) Assert.Equal(25, c.MojiList.Count))
             Case "picture"
                 Dim a As CMeTilAnalyze = Analyze(DrawTatePage(4, 3, 0, True))
                 Dim pic As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Picture))
