@@ -5,7 +5,11 @@
 Public Class EngineTests
     ''' <summary>The settings as the program loads them at start (CodeBase: xunit runs a shadow copy).</summary>
     Friend Shared Function LoadSetting() As CMeTilSetting
-        Dim s As CMeTilSetting = CMeTilSetting.LoadXml(Path.Combine(Path.GetDirectoryName(New Uri(GetType(EngineTests).Assembly.CodeBase).LocalPath), "default.xml"))
+        Dim s As CMeTilSetting
+        ' LoadXml opens the file for writing as well, so test classes running side by side take turns.
+        SyncLock GetType(EngineTests)
+            s = CMeTilSetting.LoadXml(Path.Combine(Path.GetDirectoryName(New Uri(GetType(EngineTests).Assembly.CodeBase).LocalPath), "default.xml"))
+        End SyncLock
         Assert.NotNull(s)
         Return s
     End Function
@@ -99,6 +103,8 @@ Public Class EngineTests
             ' Characters go top to bottom, one cell round each drawn block.
             For i As Integer = If(c = 0, 1, 0) To 24
                 Assert.True(mojis(i).Rect.Contains(New Rectangle(520 - 36 * c, 40 + 24 * i, 20, 20)), "line " & c & " character " & i)
+                ' 分布_字間微調整: two characters part in the middle of the 4-pixel gap between them.
+                If i > If(c = 0, 1, 0) Then Assert.Equal(40 + 24 * i - 2, mojis(i).Rect.Top)
                 Assert.False(mojis(i).IsNull)
                 Assert.True(mojis(i).IsVisble)
             Next
