@@ -34,7 +34,6 @@ Partial Public Class CMeTilAnalyze
         Dim rRows As ArrayList = GetLinearHiLo(LinearV(rRect, Setting.分布_グループ領域縦しきい値), Setting.分布_グループ領域縦しきい値, MeltWidth)
         If rRows.Count = 0 Then Exit Sub
         Dim rFirst As CLoHi = CType(rRows(0), CLoHi)
-        Dim rLast As CLoHi = CType(rRows(rRows.Count - 1), CLoHi)
         If rRows.Count > 1 Then
             For Each rRow As CLoHi In rRows
                 CutGroupRect(New Rectangle(rRect.Left, rRect.Top + rRow.Lo, rRect.Width, rRow.Length), MeltWidth, rRectList)
