@@ -320,7 +320,7 @@ Public Class CImage2Doc
     End Sub
 
     '文字列を入力し、パス名の末尾に"\"が無ければ追加する
-    Private Function YenMark(ByVal txt As String) As String
+    Friend Shared Function YenMark(ByVal txt As String) As String
         ' Checks only the last character, so "C:\out" gains a backslash and "C:\out\" is returned
         ' unchanged.
         If Mid(txt, txt.Length, 1) = "\" Then Return txt

@@ -827,6 +827,245 @@ Partial Public Class frmMetilMain
 
         CreateGridTable = dMain
     End Function
+
+    ''' <summary>
+    ''' Shows a CreateGridTable table in gridDir, one whole row selected at a time (the code reads
+    ''' SelectedRows(0)), with the columns in table order 0..CELL_MAX.
+    ''' </summary>
+    Public Sub BindGridTable(ByVal table As DataTable)
+        With gridDir
+            .SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            .MultiSelect = False
+            .DataSource = table
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Colours every row (bSelected False) or only the selected one (True) by SetCellColor(row).
+    ''' </summary>
+    Public Sub SetCellColor(ByVal bSelected As Boolean)
+        If bSelected Then
+            If gridDir.SelectedRows.Count > 0 Then SetCellColor(gridDir.SelectedRows(0))
+        Else
+            For Each row As DataGridViewRow In gridDir.Rows
+                SetCellColor(row)
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' With the option 奇数偶数ページ明示 the file name is blue for an even page and red for an odd
+    ''' one, by the number in the name ("p012.jpg" is 12); black when the name holds no number or
+    ''' the option is off.
+    ''' </summary>
+    Public Sub SetCellColor(ByVal row As DataGridViewRow)
+        Dim nPage As Long = -1
+        If m_Option.奇数偶数ページ明示 Then nPage = CMeTilAnalyze.GetFileNumber(row.Cells(CELL_FILE).Value)
+        If nPage = -1 Then
+            row.Cells(CELL_FILE).Style.ForeColor = Color.Black
+        ElseIf nPage Mod 2 = 0 Then
+            row.Cells(CELL_FILE).Style.ForeColor = Color.Blue
+        Else
+            row.Cells(CELL_FILE).Style.ForeColor = Color.Red
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' ファイル一覧及び設定をスキャン: lists the image files (PicExtList) of the folder, or of the
+    ''' archive already opened as hArc, in name order; analyses each page; and fills the grid with
+    ''' one row per page (type, columns, size, angle, character size, nombre, level), keeping each
+    ''' page's groups in m_AnalyzeList under the row's No. A file that does not decode is skipped.
+    ''' The first row is then selected and shown. The stop button ends the scan early.
+    ''' </summary>
+    Private Sub PreScan(ByVal SelectedPath As String, ByVal ArcMode As Arc.eArcMode, ByVal hArc As Integer)
+        Dim Files As New List(Of String())      '{パス, ファイル, サイズ}
+        If ArcMode = Arc.eArcMode.File Then
+            For Each Name As String In Directory.GetFiles(SelectedPath)
+                Files.Add(New String() {SelectedPath, Path.GetFileName(Name), New FileInfo(Name).Length.ToString})
+            Next
+        Else
+            For Each ArcFile As Arc.sArcFile In Arc.GetFileList(hArc)
+                Files.Add(New String() {ArcFile.Path, ArcFile.Filename, ArcFile.Size.ToString})
+            Next
+        End If
+        Files.RemoveAll(Function(f As String()) Array.IndexOf(PicExtList, LCase(Mid(Path.GetExtension(f(1)), 2))) < 0)
+        Files.Sort(Function(a As String(), b As String()) String.Compare(a(0) & "\" & a(1), b(0) & "\" & b(1), StringComparison.OrdinalIgnoreCase))
+
+        Dim data As DataTable = CreateGridTable()
+        bLoading = True
+        bStop = False
+        btnStop.Enabled = True
+        m_Filename = ""
+        m_SelectObject = Nothing
+        m_AnalyzeList = New ArrayList
+        labMessage.Text = "プレスキャン中"
+        labMessage.Visible = True
+        labMessage.BackColor = Color.FromArgb(0, 0, 0, 0)
+        labMessage.Dock = DockStyle.Fill
+        ProgressBar1.Maximum = Files.Count
+        ProgressBar1.Value = 0
+        For Each item As String() In Files
+            Dim nAna As New CMeTilAnalyze(m_Setting, m_Option)
+            nAna.Level = New CLevel(0, &H7F, &HFF)
+            Dim strm As Stream = OpenImageStream(SelectedPath, item(0), item(1), CLng(item(2)), ArcMode)
+            If strm IsNot Nothing AndAlso nAna.Analyze(strm) <> 0 Then
+                Dim sType As String = IIf(nAna.IsText() Or Not nAna.IsPicture(), IIf(nAna.isYokogaki, "横書", "縦書"), "挿絵")
+                ' The nombre rectangle is kept at the page's original size, as btnRescan_Page_Click keeps it.
+                Dim fitWidth As Double = nAna.OrignalWidth / nAna.Width
+                Dim rorg As Rectangle = nAna.GetNombreRect(nAna.GroupList)
+                Dim rect As New Rectangle(CInt(rorg.X * fitWidth), CInt(rorg.Y * fitWidth), CInt(rorg.Width * fitWidth), CInt(rorg.Height * fitWidth))
+                Dim nColumn As Integer = CMeTilAnalyze.GetColumnCount(nAna.GroupList)
+                ' The angle is the one ImageRole(Angle) turns the loaded page by to give the page
+                ' the analysis straightened.
+                Dim dAngle As Double = IIf(nAna.RoleReturn = CMeTilAnalyze.eRoleReturn.Role, -nAna.Angle, 0)
+                data.Rows.Add(New Object() {m_AnalyzeList.Count.ToString, item(1), sType, _
+                    IIf(nColumn = 0, "", nColumn.ToString), IIf(rect.Width = 0, "", "あり"), "", _
+                    nAna.OrignalWidth.ToString, nAna.OrignalHeight.ToString, dAngle.ToString("0.00"), _
+                    IIf(nAna.EstSize.Width = 0, "-", Size2Text(nAna.EstSize)), IIf(rect.Width = 0, "-", Rectangle2Text(rect)), _
+                    item(0), item(2), Level2Text(nAna.Level)})
+                m_AnalyzeList.Add(nAna.GroupList)
+                If m_Option.処理プレビュー Then
+                    m_Size = New Size(nAna.Width, nAna.Height)
+                    SetPreview(nAna.Image, Nothing, Nothing, Nothing, m_Option.プレビュー補間法)
+                    picView.Refresh()
+                End If
+            End If
+            ProgressBar1.Value += 1
+            Application.DoEvents()
+            If bStop Then Exit For
+        Next
+
+        gridDir.DataSource = Nothing
+        BindGridTable(data)
+        SetCellColor(False)
+        If gridDir.Rows.Count > 0 Then gridDir.CurrentCell = gridDir.Rows(0).Cells(CELL_FILE)
+        ProgressBar1.Value = 0
+        btnStop.Enabled = False
+        labMessage.Visible = False
+        bLoading = False
+        SetSelectedRowChange(True, False, 0, 127, 255, True)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the selected row's page: loads its image (bReload) at the row's angle and level, or at
+    ''' Black/Gray/White when bUseLevel, into m_SrcImage, m_RoleImage, m_BWImage, m_NovelAnalyze and
+    ''' m_Size; takes the row's groups into m_GroupList (bGroup); sets the page controls from the row
+    ''' and draws the preview. bReload False keeps the image and the selected object; bGroup False
+    ''' leaves the groups to the caller, which analyses the page again. With no row selected (after
+    ''' a conversion) the current row, or the first, is selected again.
+    ''' </summary>
+    Public Sub SetSelectedRowChange(ByVal bReload As Boolean, ByVal bUseLevel As Boolean, ByVal Black As Integer, ByVal Gray As Integer, ByVal White As Integer, ByVal bGroup As Boolean)
+        If gridDir.Rows.Count = 0 Then Exit Sub
+        Dim bOldBusy As Boolean = bBusy
+        bBusy = True
+        If gridDir.SelectedRows.Count = 0 Then
+            gridDir.Rows(IIf(gridDir.CurrentCell Is Nothing, 0, gridDir.CurrentCell.RowIndex)).Selected = True
+        End If
+        Dim row As DataGridViewRow = gridDir.SelectedRows(0)
+        If bUseLevel Then
+            m_Level = New CLevel(Black, Gray, White)
+        Else
+            m_Level = Text2Level(row.Cells(CELL_LEVEL).Value)
+        End If
+        If bReload Then
+            m_SelectObject = Nothing
+            m_SelectMode = eSelectMode.None
+            ViewSelectObject(Nothing)
+            If LoadImage(labInput.Text, row.Cells(CELL_PATH).Value, row.Cells(CELL_FILE).Value, row.Cells(CELL_SIZE).Value, m_ArcMode, m_Option.プレビュー補間法) Then
+                ImageRole(Val(row.Cells(CELL_ANGLE).Value), 0, 0, 100, m_Option.プレビュー補間法)
+            End If
+        End If
+        If bGroup And m_NovelAnalyze IsNot Nothing Then
+            m_GroupList = m_AnalyzeList(CInt(row.Cells(CELL_GROUP_CODE).Value))
+            m_NovelAnalyze.EstSize = Text2Size(row.Cells(CELL_MOJI).Value)
+            m_NovelAnalyze.isYokogaki = (row.Cells(CELL_TYPE).Value = "横書")
+        End If
+        radPageType_Tate.Checked = (row.Cells(CELL_TYPE).Value = "縦書")
+        radPageType_Yoko.Checked = (row.Cells(CELL_TYPE).Value = "横書")
+        radPageType_Pic.Checked = (row.Cells(CELL_TYPE).Value = "挿絵")
+        SetNumericValue(numPageAngle, Val(row.Cells(CELL_ANGLE).Value))
+        SetNumericValue(numLevelMin, m_Level.Black)
+        SetNumericValue(numLevelHalf, m_Level.Gray)
+        SetNumericValue(numLevelMax, m_Level.White)
+        txtPageMemo.Text = row.Cells(CELL_MEMO).Value
+        bBusy = bOldBusy
+        If bGroup Then SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)
+    End Sub
+
+    ''' <summary>
+    ''' Opens a page's image data: Path\Filename for a folder, or the entry Path\Filename of the
+    ''' archive BaseFilename (FileLen bytes) through Arc. Nothing when it cannot be read.
+    ''' </summary>
+    Private Function OpenImageStream(ByVal BaseFilename As String, ByVal FilePath As String, ByVal Filename As String, ByVal FileLen As Long, ByVal ArcMode As Arc.eArcMode) As Stream
+        If ArcMode = Arc.eArcMode.File Then
+            Try
+                Return New FileStream(FilePath & "\" & Filename, FileMode.Open, FileAccess.Read)
+            Catch ex As Exception
+                Return Nothing
+            End Try
+        End If
+        Dim buff() As Byte = Arc.GetArchiveMem(ArcMode, 0, BaseFilename, FilePath, Filename, FileLen, m_Setting._圧縮_unzip32ダメ文字対策)
+        If buff Is Nothing Then Return Nothing
+        Return New MemoryStream(buff)
+    End Function
+
+    ''' <summary>
+    ''' Loads a page into m_SrcImage as a 24-bit image at the analyser's working size (made smaller
+    ''' as the 内部リサイズ settings say, drawn with r補間法), without level or angle; the page's
+    ''' original size goes to m_NovelAnalyze. False, with m_SrcImage Nothing, when it cannot be read.
+    ''' </summary>
+    Private Function LoadImage(ByVal BaseFilename As String, ByVal FilePath As String, ByVal Filename As String, ByVal FileLen As Long, ByVal ArcMode As Arc.eArcMode, ByVal r補間法 As CMeTilSetting.e補間法) As Boolean
+        If m_SrcImage IsNot Nothing Then m_SrcImage.Dispose()
+        m_SrcImage = Nothing
+        Dim strm As Stream = OpenImageStream(BaseFilename, FilePath, Filename, FileLen, ArcMode)
+        If strm Is Nothing Then Return False
+        Dim img As Bitmap
+        Try
+            img = Bitmap.FromStream(strm)
+        Catch ex As Exception
+            strm.Close()
+            Return False
+        End Try
+        If m_NovelAnalyze Is Nothing Then m_NovelAnalyze = New CMeTilAnalyze(m_Setting, m_Option)
+        m_NovelAnalyze.OrignalWidth = img.Width
+        m_NovelAnalyze.OrignalHeight = img.Height
+        Dim sz As New Size(img.Width, img.Height)
+        If m_Setting.内部リサイズ処理 And img.Height >= m_Setting.内部リサイズ有効高さ Then
+            sz = New Size(CInt(img.Width * (m_Setting.内部リサイズ高さ / img.Height)), m_Setting.内部リサイズ高さ)
+        End If
+        m_SrcImage = New Bitmap(sz.Width, sz.Height, Imaging.PixelFormat.Format24bppRgb)
+        Dim g As Graphics = Graphics.FromImage(m_SrcImage)
+        g.InterpolationMode = CMeTilSetting.GetInterpolationMode(r補間法)
+        g.DrawImage(img, New Rectangle(0, 0, sz.Width, sz.Height), New Rectangle(0, 0, img.Width, img.Height), GraphicsUnit.Pixel)
+        g.Dispose()
+        img.Dispose()
+        strm.Close()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Builds the working page from m_SrcImage: m_Level applied, turned by Angle (as
+    ''' CMeTilAnalyze.ImageRole turns it) into m_RoleImage, binarised into m_BWImage, and loaded into
+    ''' m_NovelAnalyze, whose size becomes m_Size. Each call starts again from m_SrcImage, so angles
+    ''' do not add up. OffsetX, OffsetY and Zoom are the page's shift and scale; the callers keep the
+    ''' page as it is (0, 0, 100).
+    ''' </summary>
+    Private Sub ImageRole(ByVal Angle As Double, ByVal OffsetX As Integer, ByVal OffsetY As Integer, ByVal Zoom As Integer, ByVal r補間法 As CMeTilSetting.e補間法)
+        If m_SrcImage Is Nothing Then Exit Sub
+        With m_NovelAnalyze
+            Dim szOrg As New Size(.OrignalWidth, .OrignalHeight)
+            .Load(m_SrcImage)
+            If .SetLevel(CInt(m_Setting.モノクロ評価CH), m_Level.Black, m_Level.Gray, m_Level.White) Then .FromBitImage()
+            If m_RoleImage IsNot Nothing Then m_RoleImage.Dispose()
+            m_RoleImage = .ImageRole(Angle, r補間法)
+            .Load(m_RoleImage)
+            .OrignalWidth = szOrg.Width
+            .OrignalHeight = szOrg.Height
+            If m_BWImage IsNot Nothing Then m_BWImage.Dispose()
+            m_BWImage = .GetBWImage()
+            m_Size = New Size(.Width, .Height)
+        End With
+    End Sub
 #End Region
 
 End Class

@@ -117,7 +117,7 @@ Partial Public Class frmMetilMain
         m_NovelAnalyze.ScanV(preBody.Rect, preBody.PreMojiList, False)
         m_NovelAnalyze.ScanV(preRubi.Rect, preRubi.PreMojiList, False)
 
-        If Me.m_Setting.暫定_成立前文字分類 <> CMeTilSetting.e成立前文字分類.なし Then
+        If Me.m_Setting.暫定_成立前文字分類 <> CMeTilSetting.eBool.なし Then
             m_NovelAnalyze.Classified(preBody)
             m_NovelAnalyze.Classified(preRubi)
 

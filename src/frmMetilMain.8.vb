@@ -5,20 +5,6 @@ Partial Public Class frmMetilMain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Win32 high-resolution counter; LoadRelocation divides the tick difference by the frequency
-    ''' to get seconds, e.g. 3,000,000 ticks at 10,000,000 ticks per second gives 0.3.
-    ''' </summary>
-    Declare Function QueryPerformanceCounter Lib "Kernel32" (ByRef X As Long) As Short
-    Declare Function QueryPerformanceFrequency Lib "Kernel32" (ByRef X As Long) As Short
-
-    ''' <summary>
-    ''' 一応、記録用
-    ''' </summary>
-    ''' <remarks></remarks>
-    <Xml.Serialization.XmlArrayItem(GetType(CMeTilAnalyze))> _
-    Private m_AnalyzeList As System.Collections.ArrayList
-
-    ''' <summary>
     ''' Reads a Shift-JIS project file in three parts: a header of key,value lines ending at
     ''' FileCount, then exactly that many grid rows, then nested analysis records up to an EOF line.
     ''' It returns False without touching the grid or labels if the file cannot be opened, the first
@@ -459,6 +445,14 @@ Partial Public Class frmMetilMain
     End Sub
 
     ''' <summary>
+    ''' 「停止」ボタン: asks the running conversion or scan to stop; the loops test bStop after each
+    ''' row's DoEvents, as frmOutput's stop button does.
+    ''' </summary>
+    Private Sub btnStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStop.Click
+        bStop = True
+    End Sub
+
+    ''' <summary>
     ''' ファイル変換を実行し、結果を表示する
     ''' </summary>
     ''' <param name="StartIndex"></param>
@@ -498,5 +492,131 @@ Partial Public Class frmMetilMain
         Dim GridPage As frmArrenView = New frmArrenView
         GridPage.ShowDlg(Me, png)
     End Sub
+
+    ''' <summary>
+    ''' Lays one grid row's page out onto the shared CiNonome pages, from the row's file, angle,
+    ''' level, groups and character size.
+    ''' </summary>
+    Private Sub SetConvCiNonome(ByVal row As DataGridViewRow, ByRef png As CiNonome)
+        Dim FileInfo As CiNonome.sFileInfo
+        Dim EstSize As Size
+        Dim GroupList As ArrayList = LoadConvRow(row, EstSize)
+        If GroupList Is Nothing Then Exit Sub
+        FileInfo.BaseFilename = labInput.Text
+        FileInfo.ArcMode = m_ArcMode
+        FileInfo.Path = row.Cells(CELL_PATH).Value
+        FileInfo.Filename = row.Cells(CELL_FILE).Value
+        FileInfo.Len = CLng(row.Cells(CELL_SIZE).Value)
+        FileInfo.Memo = row.Cells(CELL_MEMO).Value
+        png.Analyze2Page(m_NovelAnalyze, GroupList, EstSize, FileInfo)
+    End Sub
+
+#Region "文字列変換"
+    ''' <summary>
+    ''' Splits a project-file grid row at commas, except inside double quotes, which are dropped:
+    ''' a,"b,c",d gives a / b,c / d.
+    ''' </summary>
+    Public Shared Function SplitEX(ByVal Line As String) As String()
+        Dim Fields As New List(Of String)
+        Dim sField As New StringBuilder
+        Dim bQuote As Boolean = False
+        For Each c As Char In Line
+            If c = """"c Then
+                bQuote = Not bQuote
+            ElseIf c = ","c And Not bQuote Then
+                Fields.Add(sField.ToString)
+                sField.Length = 0
+            Else
+                sField.Append(c)
+            End If
+        Next
+        Fields.Add(sField.ToString)
+        Return Fields.ToArray
+    End Function
+
+    ''' <summary>
+    ''' Reads a number field of the project file as Val does ("1.50" gives 1.5, "" or text gives 0);
+    ''' "True" and "False" give -1 and 0, so CBool reads either way of writing a flag.
+    ''' </summary>
+    Public Shared Function Str2Val(ByVal Value As String) As Double
+        Select Case LCase(Trim(Value))
+            Case "true"
+                Return -1
+            Case "false"
+                Return 0
+        End Select
+        Return Val(Value)
+    End Function
+
+    ''' <summary>
+    ''' Reads a group status written by name (Text) or by number (1); anything else is None.
+    ''' </summary>
+    Public Shared Function Str2GroupStatus(ByVal Value As String) As CGroup.eGroupStatus
+        Try
+            Return CType([Enum].Parse(GetType(CGroup.eGroupStatus), Trim(Value), True), CGroup.eGroupStatus)
+        Catch ex As Exception
+            Return CGroup.eGroupStatus.None
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Rectangle as "X:Y:W:H" (no comma, so it fits one project-file field), e.g. "10:20:30:40".
+    ''' </summary>
+    Public Shared Function Rectangle2Text(ByVal Rect As Rectangle) As String
+        Return Rect.X & ":" & Rect.Y & ":" & Rect.Width & ":" & Rect.Height
+    End Function
+
+    ''' <summary>
+    ''' Inverse of Rectangle2Text; "-" or "" gives an empty rectangle.
+    ''' </summary>
+    Public Shared Function Text2Rectangle(ByVal Text As String) As Rectangle
+        Dim v() As Integer = Text2Values(Text, 4)
+        Return New Rectangle(v(0), v(1), v(2), v(3))
+    End Function
+
+    ''' <summary>
+    ''' Character size as "W:H", e.g. "36:38".
+    ''' </summary>
+    Public Shared Function Size2Text(ByVal Sz As Size) As String
+        Return Sz.Width & ":" & Sz.Height
+    End Function
+
+    ''' <summary>
+    ''' Inverse of Size2Text; "-" (size not known) gives Size.Empty, whose Width 0 the callers test.
+    ''' </summary>
+    Public Shared Function Text2Size(ByVal Text As String) As Size
+        Dim v() As Integer = Text2Values(Text, 2)
+        Return New Size(v(0), v(1))
+    End Function
+
+    ''' <summary>
+    ''' Level as "Black:Gray:White", e.g. "0:127:255"; frmLevelCopy calls it through the class.
+    ''' </summary>
+    Public Shared Function Level2Text(ByVal Level As CLevel) As String
+        Return Level.Black & ":" & Level.Gray & ":" & Level.White
+    End Function
+
+    ''' <summary>
+    ''' Inverse of Level2Text, always a new CLevel; "-" or "" (no level stored) gives 0:127:255,
+    ''' the level that changes nothing.
+    ''' </summary>
+    Public Shared Function Text2Level(ByVal Text As String) As CLevel
+        Dim v() As Integer = Text2Values(Text, 3)
+        If v(2) = 0 Then Return New CLevel(0, &H7F, &HFF)
+        Return New CLevel(v(0), v(1), v(2))
+    End Function
+
+    ''' <summary>
+    ''' Reads Count numbers separated by ":"; missing or unreadable ones are 0.
+    ''' </summary>
+    Private Shared Function Text2Values(ByVal Text As String, ByVal Count As Integer) As Integer()
+        Dim v(Count - 1) As Integer
+        Dim work() As String = Split(Text & "", ":")
+        For i As Integer = 0 To Math.Min(Count, work.Length) - 1
+            v(i) = CInt(Val(work(i)))
+        Next
+        Return v
+    End Function
+#End Region
 
 End Class

@@ -77,7 +77,7 @@ Partial Public Class frmMetilMain
 
                 ' Keeps only the file-name part of the suggestion and places it in the output
                 ' folder, with YenMark applied to the folder.
-                dlgSaveFileDialog.FileName = YenMark(strOutput) & System.IO.Path.GetFileName(dlgSaveFileDialog.FileName)
+                dlgSaveFileDialog.FileName = CImage2Doc.YenMark(strOutput) & System.IO.Path.GetFileName(dlgSaveFileDialog.FileName)
                 ' Me is passed as owner so the dialog is modal to this form.
                 If dlgSaveFileDialog.ShowDialog(Me) = DialogResult.OK Then
                     strOutput = dlgSaveFileDialog.FileName
@@ -229,6 +229,32 @@ Partial Public Class frmMetilMain
         Else
             Return False
         End If
+    End Function
+
+    ''' <summary>
+    ''' Rearranges one grid row's page through rel: the page at the row's angle and level, its
+    ''' groups, character size and memo (しおり).
+    ''' </summary>
+    Private Sub SetConvExec(ByVal row As DataGridViewRow, ByRef rel As CMeTilRearrange)
+        Dim EstSize As Size
+        Dim GroupList As ArrayList = LoadConvRow(row, EstSize)
+        If GroupList Is Nothing Then Exit Sub
+        rel.Relocation(m_NovelAnalyze, GroupList, EstSize, row.Cells(CELL_MEMO).Value)
+    End Sub
+
+    ''' <summary>
+    ''' Loads a row's page into m_NovelAnalyze as SetSelectedRowChange does and returns the row's
+    ''' groups (Nothing when the image cannot be read). EstSize gets the row's character size, or
+    ''' one estimated from the groups when the row has none, as frmTestView does.
+    ''' </summary>
+    Private Function LoadConvRow(ByVal row As DataGridViewRow, ByRef EstSize As Size) As ArrayList
+        If Not LoadImage(labInput.Text, row.Cells(CELL_PATH).Value, row.Cells(CELL_FILE).Value, row.Cells(CELL_SIZE).Value, m_ArcMode, m_Option.プレビュー補間法) Then Return Nothing
+        m_Level = Text2Level(row.Cells(CELL_LEVEL).Value)
+        ImageRole(Val(row.Cells(CELL_ANGLE).Value), 0, 0, 100, m_Option.プレビュー補間法)
+        Dim GroupList As ArrayList = m_AnalyzeList(CInt(row.Cells(CELL_GROUP_CODE).Value))
+        EstSize = Text2Size(row.Cells(CELL_MOJI).Value)
+        If EstSize.Width = 0 Then EstSize = m_NovelAnalyze.GetEstimatedSize(GroupList, 10)
+        Return GroupList
     End Function
 
     ''' <summary>

@@ -221,13 +221,6 @@ Partial Public Class frmMetilMain
     ''' </summary>
     Private fTestView As frmTestView
 
-    ''' <summary>
-    ''' Because an ArrayList holds Object, XmlSerializer cannot infer the type of its items; this
-    ''' attribute declares CMeTilAnalyze as the item type so items of that class can be written and
-    ''' read as array elements.
-    ''' </summary>
-    <XmlArrayItem(GetType(CMeTilAnalyze))> _
-    Private m_AnalyzeList As ArrayList
 
 
 
@@ -290,19 +283,6 @@ Partial Public Class frmMetilMain
     Private oldY As Integer
 
 
-    ''' <summary>
-    ''' Kernel32 fills X with the current high-resolution tick count and returns nonzero on success;
-    ''' two readings subtracted and divided by the frequency below give elapsed seconds, for example
-    ''' 3,000,000 ticks at 10,000,000 ticks per second is 0.3 seconds.
-    ''' </summary>
-    Public Declare Function QueryPerformanceCounter Lib "Kernel32" ( _
-                    ByRef X As Long) As Short
-    ''' <summary>
-    ''' Fills X with ticks per second of the counter above; Windows fixes this value at system boot,
-    ''' so one reading serves every later division.
-    ''' </summary>
-    Public Declare Function QueryPerformanceFrequency Lib "Kernel32" ( _
-                    ByRef X As Long) As Short
 
 End Class
 'END_CLASS

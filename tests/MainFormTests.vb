@@ -1,0 +1,186 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' frmMetilMain as the program joins it: a folder of drawn pages through PreScan into the grid, a
+''' selected row shown, the rows rearranged into an output folder, and the text forms the grid and
+''' the project file keep.
+''' </summary>
+Public Class MainFormTests
+    Implements IDisposable
+
+    Private Const PAGE_W As Integer = 300
+    Private Const PAGE_H As Integer = 420
+    Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "metil_main_" & Guid.NewGuid.ToString("N"))
+
+    ''' <summary>
+    ''' Two pages of vertical text (columns of black squares from the right) and a file that is
+    ''' not a page.
+    ''' </summary>
+    Public Sub New()
+        Directory.CreateDirectory(m_Dir)
+        DrawPage(Path.Combine(m_Dir, "p02.png"), 5)
+        DrawPage(Path.Combine(m_Dir, "p01.png"), 7)
+        File.WriteAllText(Path.Combine(m_Dir, "memo.txt"), "not a page")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(m_Dir, True)
+    End Sub
+
+    Private Shared Sub DrawPage(ByVal fn As String, ByVal nColumn As Integer)
+        Using b As New Bitmap(PAGE_W, PAGE_H), g As Graphics = Graphics.FromImage(b)
+            g.Clear(Color.White)
+            For c As Integer = 0 To nColumn - 1
+                For m As Integer = 0 To 12
+                    g.FillRectangle(Brushes.Black, PAGE_W - 50 - c * 26, 40 + m * 24, 16, 18)
+                Next
+            Next
+            b.Save(fn, Imaging.ImageFormat.Png)
+        End Using
+    End Sub
+
+    Private Shared Function Member(ByVal frm As frmMetilMain, ByVal name As String) As Object
+        Return GetType(frmMetilMain).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
+    End Function
+
+    Private Shared Function CallForm(ByVal frm As frmMetilMain, ByVal name As String, ByVal types() As Type, ByVal ParamArray args() As Object) As Object
+        Return GetType(frmMetilMain).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, types, Nothing).Invoke(frm, args)
+    End Function
+
+    ''' <summary>
+    ''' The main window with the settings the program starts with (default.xml beside the sources)
+    ''' and the drawn folder scanned in, as 入力フォルダ leaves it.
+    ''' </summary>
+    Private Function Scanned() As frmMetilMain
+        Dim frm As New frmMetilMain
+        frm.CreateControl()
+        frm.m_Setting = CMeTilSetting.LoadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", "default.xml"))
+        Assert.NotNull(frm.m_Setting)
+        frm.labInput.Text = m_Dir
+        CallForm(frm, "PreScan", {GetType(String), GetType(Arc.eArcMode), GetType(Integer)}, m_Dir, Arc.eArcMode.File, 0)
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub PreScanFillsGridFromFolderAndSelectedRowShowsItsPage()
+        Using frm As frmMetilMain = Scanned()
+            Dim list As ArrayList = Member(frm, "m_AnalyzeList")
+            With frm.gridDir
+                Assert.Equal(2, .Rows.Count)
+                Dim row As DataGridViewRow = .Rows(0)
+                Assert.Equal("p01.png", row.Cells(frmMetilMain.CELL_FILE).Value)
+                Assert.Equal("縦書", row.Cells(frmMetilMain.CELL_TYPE).Value)
+                Assert.Equal(PAGE_W.ToString, row.Cells(frmMetilMain.CELL_WIDTH).Value)
+                Assert.Equal(PAGE_H.ToString, row.Cells(frmMetilMain.CELL_HEIGHT).Value)
+                Assert.Equal(m_Dir, row.Cells(frmMetilMain.CELL_PATH).Value)
+                Assert.Equal(New FileInfo(Path.Combine(m_Dir, "p01.png")).Length.ToString, row.Cells(frmMetilMain.CELL_SIZE).Value)
+                Assert.NotEqual("", row.Cells(frmMetilMain.CELL_COL).Value)
+                Assert.NotNull(frmMetilMain.Text2Level(row.Cells(frmMetilMain.CELL_LEVEL).Value))
+                ' odd page red, even page blue (奇数偶数ページ明示)
+                Assert.Equal(Color.Red, row.Cells(frmMetilMain.CELL_FILE).Style.ForeColor)
+                Assert.Equal(Color.Blue, .Rows(1).Cells(frmMetilMain.CELL_FILE).Style.ForeColor)
+                ' the first row is selected and shown
+                Assert.Equal(0, .SelectedRows(0).Index)
+                Assert.Equal(2, list.Count)
+                Assert.Same(list(0), Member(frm, "m_GroupList"))
+                Assert.NotEmpty(CType(list(0), ArrayList))
+                Assert.Equal(New Size(PAGE_W, PAGE_H), CType(Member(frm, "m_SrcImage"), Bitmap).Size)
+                Assert.NotNull(Member(frm, "m_BWImage"))
+
+                .CurrentCell = .Rows(1).Cells(frmMetilMain.CELL_FILE)
+                frm.SetSelectedRowChange(True, False, 0, 127, 255, True)
+                Assert.Same(list(CInt(.Rows(1).Cells(frmMetilMain.CELL_GROUP_CODE).Value)), Member(frm, "m_GroupList"))
+            End With
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EachRowRearrangedBetweenStartAndEndWritesOutputPages()
+        Dim outDir As String = Path.Combine(m_Dir, "out")
+        Directory.CreateDirectory(outDir)
+        Using frm As frmMetilMain = Scanned()
+            frm.m_Setting.出力画像形式 = CMeTilSetting.e画像形式.PNG
+            Dim info As New CImage2Doc.sFileInfo
+            info.OutputMode = CImage2Doc.eOutputMode.File
+            info.BaseFilename = outDir
+            info.width = frm.m_Setting.出力画像サイズ.Width
+            info.height = frm.m_Setting.出力画像サイズ.Height
+            Dim rel As New CMeTilRearrange(frm.m_Setting, frm.m_Option, info, frm.DOC_DocInfo)
+            Assert.True(rel.StartRelocation(outDir, False, Nothing, True, frm.gridDir.Rows.Count - 1))
+            For Each row As DataGridViewRow In frm.gridDir.Rows
+                CallForm(frm, "SetConvExec", {GetType(DataGridViewRow), GetType(CMeTilRearrange).MakeByRefType}, row, rel)
+            Next
+            rel.EndRelocation()
+            Dim outs() As String = Directory.GetFiles(outDir)
+            Assert.NotEmpty(outs)
+            For Each fn As String In outs
+                Using b As New Bitmap(fn)
+                    Assert.Equal(frm.m_Setting.出力画像サイズ, b.Size)
+                End Using
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PageAngleTurnsFromTheLoadedPageEachTime()
+        Using frm As frmMetilMain = Scanned()
+            Dim types() As Type = {GetType(Double), GetType(Integer), GetType(Integer), GetType(Integer), GetType(CMeTilSetting.e補間法)}
+            CallForm(frm, "ImageRole", types, 0.0, 0, 0, 100, CMeTilSetting.e補間法.NearestNeighbor)
+            Dim straight As Bitmap = CType(Member(frm, "m_RoleImage"), Bitmap).Clone
+            CallForm(frm, "ImageRole", types, 6.0, 0, 0, 100, CMeTilSetting.e補間法.NearestNeighbor)
+            Dim turned As Bitmap = Member(frm, "m_RoleImage")
+            Assert.NotEqual(straight.GetPixel(PAGE_W - 50, 40), turned.GetPixel(PAGE_W - 50, 40))
+            CallForm(frm, "ImageRole", types, 0.0, 0, 0, 100, CMeTilSetting.e補間法.NearestNeighbor)
+            Dim back As Bitmap = Member(frm, "m_RoleImage")
+            For y As Integer = 0 To PAGE_H - 1 Step 7
+                For x As Integer = 0 To PAGE_W - 1 Step 7
+                    Assert.Equal(straight.GetPixel(x, y), back.GetPixel(x, y))
+                Next
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextFormsReadBackWhatTheyWrite()
+        Dim r As New Rectangle(12, 34, 56, 78)
+        Assert.Equal(r, frmMetilMain.Text2Rectangle(frmMetilMain.Rectangle2Text(r)))
+        Assert.DoesNotContain(",", frmMetilMain.Rectangle2Text(r))
+        Dim sz As New Size(36, 38)
+        Assert.Equal(sz, frmMetilMain.Text2Size(frmMetilMain.Size2Text(sz)))
+        Dim lv As CLevel = frmMetilMain.Text2Level(frmMetilMain.Level2Text(New CLevel(10, 100, 240)))
+        Assert.Equal({10, 100, 240}, {lv.Black, lv.Gray, lv.White})
+        ' "-" is what the grid holds when nothing is known
+        Assert.Equal(Rectangle.Empty, frmMetilMain.Text2Rectangle("-"))
+        Assert.Equal(0, frmMetilMain.Text2Size("-").Width)
+        lv = frmMetilMain.Text2Level("-")
+        Assert.Equal({0, 127, 255}, {lv.Black, lv.Gray, lv.White})
+    End Sub
+
+    <Theory>
+    <InlineData("0,a.png,縦書", 3, "a.png")>
+    <InlineData("0,""a,b.png"",縦書", 3, "a,b.png")>
+    <InlineData("0,,", 3, "")>
+    Public Sub SplitEXKeepsQuotedCommas(ByVal line As String, ByVal count As Integer, ByVal second As String)
+        Dim work() As String = frmMetilMain.SplitEX(line)
+        Assert.Equal(count, work.Length)
+        Assert.Equal(second, work(1))
+    End Sub
+
+    <Theory>
+    <InlineData("-1", True)>
+    <InlineData("0", False)>
+    <InlineData("True", True)>
+    <InlineData("False", False)>
+    Public Sub Str2ValReadsFlags(ByVal text As String, ByVal value As Boolean)
+        Assert.Equal(value, CBool(frmMetilMain.Str2Val(text)))
+    End Sub
+
+    <Theory>
+    <InlineData("Text", CGroup.eGroupStatus.Text)>
+    <InlineData("3", CGroup.eGroupStatus.Nombre)>
+    <InlineData("?", CGroup.eGroupStatus.None)>
+    Public Sub Str2GroupStatusReadsNameOrNumber(ByVal text As String, ByVal status As CGroup.eGroupStatus)
+        Assert.Equal(status, frmMetilMain.Str2GroupStatus(text))
+    End Sub
+End Class
