@@ -30,13 +30,14 @@ Partial Public Class frmMetilMain
         ' With bFit the bitmap takes the panel's client size and scrolling is turned off, so the
         ' whole page is shrunk or stretched to fit. Otherwise the bitmap is (img size + CELL_SIZE)
         ' times ViewZoom and the panel scrolls. In both cases the drawing scale is worked out
-        ' below from m_Size, not from img.
+        ' below from m_Size, not from img. The view bitmap is 32-bit: Mono's libgdiplus shows no
+        ' 24-bit bitmap on screen.
         If bFit = True Then
-            bmpView = New Bitmap(pnlView.ClientRectangle.Width, pnlView.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
+            bmpView = New Bitmap(pnlView.ClientRectangle.Width, pnlView.ClientRectangle.Height, Imaging.PixelFormat.Format32bppRgb)
             picView.Size = New Size(pnlView.ClientRectangle.Width, pnlView.ClientRectangle.Height)
             pnlView.AutoScroll = False
         Else
-            bmpView = New Bitmap(CInt((img.Width + CELL_SIZE) * ViewZoom), CInt((img.Height + CELL_SIZE) * ViewZoom), Imaging.PixelFormat.Format24bppRgb)
+            bmpView = New Bitmap(CInt((img.Width + CELL_SIZE) * ViewZoom), CInt((img.Height + CELL_SIZE) * ViewZoom), Imaging.PixelFormat.Format32bppRgb)
             picView.Size = New Size(CInt((img.Width + CELL_SIZE) * ViewZoom), CInt((img.Height + CELL_SIZE) * ViewZoom))
             pnlView.AutoScroll = True
         End If

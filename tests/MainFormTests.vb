@@ -44,6 +44,10 @@ Public Class MainFormTests
         Return GetType(frmMetilMain).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
     End Function
 
+    Private Shared Function Ctl(Of T As Control)(ByVal frm As frmMetilMain, ByVal name As String) As T
+        Return CType(frm.Controls.Find(name, True)(0), T)
+    End Function
+
     Private Shared Function CallForm(ByVal frm As frmMetilMain, ByVal name As String, ByVal types() As Type, ByVal ParamArray args() As Object) As Object
         Return GetType(frmMetilMain).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, types, Nothing).Invoke(frm, args)
     End Function
@@ -57,7 +61,7 @@ Public Class MainFormTests
         frm.CreateControl()
         frm.m_Setting = CMeTilSetting.LoadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", "default.xml"))
         Assert.NotNull(frm.m_Setting)
-        frm.labInput.Text = m_Dir
+        Ctl(Of Label)(frm, "labInput").Text = m_Dir
         CallForm(frm, "PreScan", {GetType(String), GetType(Arc.eArcMode), GetType(Integer)}, m_Dir, Arc.eArcMode.File, 0)
         Return frm
     End Function
@@ -66,7 +70,7 @@ Public Class MainFormTests
     Public Sub PreScanFillsGridFromFolderAndSelectedRowShowsItsPage()
         Using frm As frmMetilMain = Scanned()
             Dim list As ArrayList = Member(frm, "m_AnalyzeList")
-            With frm.gridDir
+            With Ctl(Of DataGridView)(frm, "gridDir")
                 Assert.Equal(2, .Rows.Count)
                 Dim row As DataGridViewRow = .Rows(0)
                 Assert.Equal("p01.png", row.Cells(frmMetilMain.CELL_FILE).Value)
@@ -107,8 +111,8 @@ Public Class MainFormTests
             info.width = frm.m_Setting.出力画像サイズ.Width
             info.height = frm.m_Setting.出力画像サイズ.Height
             Dim rel As New CMeTilRearrange(frm.m_Setting, frm.m_Option, info, frm.DOC_DocInfo)
-            Assert.True(rel.StartRelocation(outDir, False, Nothing, True, frm.gridDir.Rows.Count - 1))
-            For Each row As DataGridViewRow In frm.gridDir.Rows
+            Assert.True(rel.StartRelocation(outDir, False, Nothing, True, Ctl(Of DataGridView)(frm, "gridDir").Rows.Count - 1))
+            For Each row As DataGridViewRow In Ctl(Of DataGridView)(frm, "gridDir").Rows
                 CallForm(frm, "SetConvExec", {GetType(DataGridViewRow), GetType(CMeTilRearrange).MakeByRefType}, row, rel)
             Next
             rel.EndRelocation()
