@@ -13,7 +13,8 @@ Public Class EngineTests
     ''' <summary>
     ''' A 600x800 page of vertical text: nCols columns right to left (x = 520 - 36 * column), each of
     ''' 25 characters drawn as 20x20 blocks at a pitch of 24 from y = 40; the first column starts
-    ''' with one blank (a paragraph head). Characters 3 and 4 of the second column carry two 10x10
+    ''' with one blank (a paragraph head). Each block has a 4x4 hole that tells its place in reading
+    ''' order (HoleOf). Characters 3 and 4 of the second column carry two 10x10
     ''' ruby glyphs each, rubiGap pixels right of the column. A two-digit page number sits at the
     ''' bottom right. The text is rotated by angle degrees about the page centre; bPicture adds a
     ''' 200x260 picture on the left.
@@ -23,10 +24,13 @@ Public Class EngineTests
         Using g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White)
             g.TranslateTransform(300, 400) : g.RotateTransform(angle) : g.TranslateTransform(-300, -400)
+            Dim k As Integer = 0
             For c As Integer = 0 To nCols - 1
                 Dim x As Integer = 520 - 36 * c
                 For i As Integer = If(c = 0, 1, 0) To 24
                     g.FillRectangle(Brushes.Black, x, 40 + 24 * i, 20, 20)
+                    g.FillRectangle(Brushes.White, x + HoleOf(k).X, 40 + 24 * i + HoleOf(k).Y, 4, 4)
+                    k += 1
                 Next
                 If c = 1 Then
                     For i As Integer = 3 To 4
@@ -41,6 +45,11 @@ Public Class EngineTests
             If bPicture Then g.FillRectangle(Brushes.Black, 40, 100, 200, 260)
         End Using
         Return bmp
+    End Function
+
+    ''' <summary>The hole of the k-th character: one of 16 places inside its block.</summary>
+    Friend Shared Function HoleOf(ByVal k As Integer) As Point
+        Return New Point((k Mod 4) * 4 + 2, ((k \ 4) Mod 4) * 4 + 2)
     End Function
 
     ''' <summary>
@@ -104,6 +113,39 @@ Public Class EngineTests
         Next
         Dim nombre As CGroup = Assert.Single(GetGroups(a, CGroup.eGroupStatus.Nombre))
         Assert.True(nombre.Rect.Contains(New Rectangle(540, 745, 20, 12)))
+    End Sub
+
+    ''' <summary>
+    ''' iNonome layout (CiNonome.Analyze2Page): the analysed page's characters go cell by cell into
+    ''' columns of 200x300 pages, right to left, and a page is rendered from the source file.
+    ''' </summary>
+    <Fact>
+    Public Sub NonomeLaysTheCharactersOntoPages()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "metil_nonome_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Try
+            Dim bmp As Bitmap = DrawTatePage(5, 3, 0, False)
+            bmp.Save(Path.Combine(dir, "page.png"), Imaging.ImageFormat.Png)
+            Dim a As CMeTilAnalyze = Analyze(bmp)
+            Dim png As New CiNonome(a.Setting, New CMeTilOption, New CDocInfo.sDocInfo, 200, 300)
+            Dim fi As New CiNonome.sFileInfo
+            fi.ArcMode = Arc.eArcMode.File : fi.Path = dir : fi.Filename = "page.png"
+            png.Analyze2Page(a, a.GroupList, a.EstSize, fi)
+            ' 6 columns of 11 cells fill the first page; the other 59 cells go on the second, and the
+            ' page foot of the source opens an empty third page for the next source.
+            Assert.Equal("66,59,0", String.Join(",", png.Pages.Cast(Of CiNonome.CPageInfo).Select(Function(p) p.Elaments.Count)))
+            Dim first As CiNonome.CPageInfo = CType(png.Pages(0), CiNonome.CPageInfo)
+            Dim cell As CiNonome.CPageInfo.sElament = CType(first.Elaments(1), CiNonome.CPageInfo.sElament)
+            Assert.Equal(New Rectangle(170, 34, 20, 24), cell.descRect)
+            Using img As Bitmap = first.GetPageImage()
+                ' The first character (below the blank head cell) is drawn in its cell, hole and all.
+                Assert.True(img.GetPixel(171, 40).GetBrightness < 0.5)
+                Assert.True(img.GetPixel(170 + HoleOf(0).X + 1, 38 + HoleOf(0).Y + 1).GetBrightness > 0.5)
+                Assert.True(img.GetPixel(175, 20).GetBrightness > 0.5)
+            End Using
+        Finally
+            Directory.Delete(dir, True)
+        End Try
     End Sub
 
     ''' <summary>
