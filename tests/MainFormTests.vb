@@ -53,22 +53,25 @@ Public Class MainFormTests
     End Function
 
     ''' <summary>
-    ''' The main window with the settings the program starts with (default.xml beside the sources)
-    ''' and the drawn folder scanned in, as 入力フォルダ leaves it.
+    ''' The main window with the settings the program starts with (default.xml) and source scanned
+    ''' in: a folder as 入力フォルダ leaves it, or an archive of kind ArcMode as 圧縮ファイル leaves it
+    ''' (opened through Arc, the handle handed to PreScan).
     ''' </summary>
-    Private Function Scanned() As frmMetilMain
+    Private Function Scanned(ByVal source As String, Optional ByVal ArcMode As Arc.eArcMode = Arc.eArcMode.File) As frmMetilMain
         Dim frm As New frmMetilMain
         frm.CreateControl()
-        frm.m_Setting = CMeTilSetting.LoadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", "default.xml"))
-        Assert.NotNull(frm.m_Setting)
-        Ctl(Of Label)(frm, "labInput").Text = m_Dir
-        CallForm(frm, "PreScan", {GetType(String), GetType(Arc.eArcMode), GetType(Integer)}, m_Dir, Arc.eArcMode.File, 0)
+        frm.m_Setting = EngineTests.LoadSetting()
+        Dim hArc As Integer = 0
+        If ArcMode <> Arc.eArcMode.File Then hArc = Arc.OpenArchive(ArcMode, frm.Handle, source, 0)
+        frm.m_ArcMode = ArcMode
+        Ctl(Of Label)(frm, "labInput").Text = source
+        CallForm(frm, "PreScan", {GetType(String), GetType(Arc.eArcMode), GetType(Integer)}, source, ArcMode, hArc)
         Return frm
     End Function
 
     <Fact>
     Public Sub PreScanFillsGridFromFolderAndSelectedRowShowsItsPage()
-        Using frm As frmMetilMain = Scanned()
+        Using frm As frmMetilMain = Scanned(m_Dir)
             Dim list As ArrayList = Member(frm, "m_AnalyzeList")
             With Ctl(Of DataGridView)(frm, "gridDir")
                 Assert.Equal(2, .Rows.Count)
@@ -100,10 +103,53 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub PreScanListsTheOpenArchivesPagesThroughArc()
+        Dim arcFile As String = Path.Combine(m_Dir, "book.zip")
+        For Each name As String In {"p02.png", "memo.txt", "p01.png"}
+            Assert.Equal(0, Arc.Compress(Arc.eArcMode.Zip, IntPtr.Zero, "-u -D -j -q -6 """ & arcFile & """ """ & Path.Combine(m_Dir, name) & """", Nothing, 0))
+        Next
+        Using frm As frmMetilMain = Scanned(arcFile, Arc.eArcMode.Zip)
+            With Ctl(Of DataGridView)(frm, "gridDir")
+                Assert.Equal(2, .Rows.Count)
+                Assert.Equal({"p01.png", "p02.png"}, {.Rows(0).Cells(frmMetilMain.CELL_FILE).Value, .Rows(1).Cells(frmMetilMain.CELL_FILE).Value})
+                Assert.Equal("", .Rows(0).Cells(frmMetilMain.CELL_PATH).Value)
+                Assert.Equal(New FileInfo(Path.Combine(m_Dir, "p01.png")).Length.ToString, .Rows(0).Cells(frmMetilMain.CELL_SIZE).Value)
+            End With
+            Assert.Equal(New Size(PAGE_W, PAGE_H), CType(Member(frm, "m_SrcImage"), Bitmap).Size)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The row keeps the angle the analysis turned a tilted page by, and showing the row turns the
+    ''' page the same way, so the groups lie on the page shown.
+    ''' </summary>
+    <Fact>
+    Public Sub TiltedPageIsShownTurnedAsTheAnalysisTurnedIt()
+        Dim dir As String = Path.Combine(m_Dir, "tilt")
+        Directory.CreateDirectory(dir)
+        Using b As Bitmap = EngineTests.DrawTatePage(6, 4, 1.5F, False)
+            b.Save(Path.Combine(dir, "t01.png"), Imaging.ImageFormat.Png)
+        End Using
+        Dim ana As New CMeTilAnalyze(EngineTests.LoadSetting(), New CMeTilOption)
+        Assert.NotEqual(0.0F, ana.Analyze(Path.Combine(dir, "t01.png")))
+        Assert.Equal(CMeTilAnalyze.eRoleReturn.Role, ana.RoleReturn)
+        Using frm As frmMetilMain = Scanned(dir)
+            Assert.NotEqual(0.0, Val(Ctl(Of DataGridView)(frm, "gridDir").Rows(0).Cells(frmMetilMain.CELL_ANGLE).Value))
+            Dim shown() As Boolean = CType(Member(frm, "m_NovelAnalyze"), CMeTilAnalyze).BW
+            Dim nBlack, nDiffer As Integer
+            For i As Integer = 0 To ana.BW.Length - 1
+                If ana.BW(i) Then nBlack += 1
+                If ana.BW(i) <> shown(i) Then nDiffer += 1
+            Next
+            Assert.True(nDiffer < nBlack \ 10, nDiffer & " of " & nBlack)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EachRowRearrangedBetweenStartAndEndWritesOutputPages()
         Dim outDir As String = Path.Combine(m_Dir, "out")
         Directory.CreateDirectory(outDir)
-        Using frm As frmMetilMain = Scanned()
+        Using frm As frmMetilMain = Scanned(m_Dir)
             frm.m_Setting.出力画像形式 = CMeTilSetting.e画像形式.PNG
             Dim info As New CImage2Doc.sFileInfo
             info.OutputMode = CImage2Doc.eOutputMode.File
@@ -128,7 +174,7 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub PageAngleTurnsFromTheLoadedPageEachTime()
-        Using frm As frmMetilMain = Scanned()
+        Using frm As frmMetilMain = Scanned(m_Dir)
             Dim types() As Type = {GetType(Double), GetType(Integer), GetType(Integer), GetType(Integer), GetType(CMeTilSetting.e補間法)}
             CallForm(frm, "ImageRole", types, 0.0, 0, 0, 100, CMeTilSetting.e補間法.NearestNeighbor)
             Dim straight As Bitmap = CType(Member(frm, "m_RoleImage"), Bitmap).Clone
