@@ -1,6 +1,11 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 
+' Test classes run one after another: Mono's Windows Forms is not to be driven from several
+' threads at once, and CMeTilSetting.LoadXml opens default.xml for writing, so two classes
+' loading it together make one of them read Nothing.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' frmMetilMain as the program joins it: a folder of drawn pages through PreScan into the grid, a
 ''' selected row shown, the rows rearranged into an output folder, and the text forms the grid and
