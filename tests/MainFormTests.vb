@@ -1,9 +1,8 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 
-' Test classes run one after another: Mono's Windows Forms is not to be driven from several
-' threads at once, and CMeTilSetting.LoadXml opens default.xml for writing, so two classes
-' loading it together make one of them read Nothing.
+' Test classes run one after another: Mono's libgdiplus draws text through pango, which crashed
+' the test host when forms of several classes drew at once.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
