@@ -26,7 +26,10 @@ Public Class frmArrenView
     ''' </summary>
     Private Sub cmbPage_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPage.SelectedIndexChanged
         Dim oldImage As Image = picPage.Image
-        picPage.Image = CType(m_Png.Pages(cmbPage.SelectedIndex), CiNonome.CPageInfo).GetPageImage()
+        ' A 32-bit copy is shown: Mono's PictureBox shows no 24-bit bitmap.
+        Dim page As Bitmap = CType(m_Png.Pages(cmbPage.SelectedIndex), CiNonome.CPageInfo).GetPageImage()
+        picPage.Image = New Bitmap(page)
+        page.Dispose()
         If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
