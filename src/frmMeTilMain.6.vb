@@ -773,6 +773,29 @@ Partial Public Class frmMetilMain
         picView.Invalidate()
     End Sub
 
+    ''' <summary>
+    ''' Shows the page of the row that becomes selected, whether by a click, btnPrev/btnNext or a
+    ''' dialog moving CurrentCell. Code that fills or rebinds the grid raises bLoading or bBusy and
+    ''' shows the page itself.
+    ''' </summary>
+    Private Sub gridDir_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gridDir.SelectionChanged
+        If bLoading Or bBusy Then Exit Sub
+        If gridDir.SelectedRows.Count = 0 Then Exit Sub
+        SetSelectedRowChange(True, False, 0, 127, 255, True)
+        picView.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' A sort by a column header rebuilds the bound rows and loses their colours: colour them
+    ''' again and show the selected page.
+    ''' </summary>
+    Private Sub gridDir_Sorted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gridDir.Sorted
+        If bLoading Or bBusy Then Exit Sub
+        SetCellColor(False)
+        SetSelectedRowChange(True, False, 0, 127, 255, True)
+        picView.Invalidate()
+    End Sub
+
 #End Region
 
 #Region " マウスオーバーエフェクト "

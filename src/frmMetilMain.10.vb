@@ -311,6 +311,56 @@ Partial Public Class frmMetilMain
 
         Me.Cursor = Cursors.Default
     End Sub
+
+    ''' <summary>
+    ''' プロジェクトの読み込み (menu and toolbar): the same confirmation and load as a project picked
+    ''' from the history, with the file chosen in a dialog instead.
+    ''' </summary>
+    Private Sub mnuFileLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileLoad.Click, btnFileLoad.Click
+        If bEditing Then
+            If MsgBox("プロジェクトを読み込むと、現在の再配置データが消えますがよろしいですか？", MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "読み込み確認") = MsgBoxResult.No Then
+                Exit Sub
+            End If
+        End If
+        Dim frmDialog As New OpenFileDialog
+        frmDialog.Filter = "プロジェクトファイル(*.prj)|*.prj|すべてのファイル(*.*)|*.*"
+        If frmDialog.ShowDialog(Me) = DialogResult.OK Then
+            Me.Cursor = Cursors.WaitCursor
+            If LoadRelocation(frmDialog.FileName) Then
+                AddRelocations(frmDialog.FileName, True)
+            Else
+                MsgBox("""" & System.IO.Path.GetFileName(frmDialog.FileName) & """ はプロジェクトファイルではありません。", MsgBoxStyle.Exclamation, "読み込み")
+            End If
+            Me.Cursor = Cursors.Default
+        End If
+        frmDialog.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' プロジェクトの保存 writes to the current project file; 名前をつけてプロジェクト保存, or a save
+    ''' while no file name is set yet, asks for one first. A saved file goes to the top of the
+    ''' project history.
+    ''' </summary>
+    Private Sub mnuFileSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileSave.Click, btnFileSave.Click, mnuFileSaveAs.Click
+        Dim Filename As String = m_Filename
+        If Filename = "" Or sender Is mnuFileSaveAs Then
+            Dim frmDialog As New SaveFileDialog
+            frmDialog.Filter = "プロジェクトファイル(*.prj)|*.prj|すべてのファイル(*.*)|*.*"
+            frmDialog.FileName = m_Filename
+            Dim ret As DialogResult = frmDialog.ShowDialog(Me)
+            Filename = frmDialog.FileName
+            frmDialog.Dispose()
+            If ret <> DialogResult.OK Then Exit Sub
+        End If
+
+        Me.Cursor = Cursors.WaitCursor
+        If SaveRelocation(Filename) Then
+            AddRelocations(Filename, True)
+        Else
+            MsgBox("""" & System.IO.Path.GetFileName(Filename) & """ に保存できませんでした。", MsgBoxStyle.Exclamation, "保存")
+        End If
+        Me.Cursor = Cursors.Default
+    End Sub
 #End Region
 
 #Region "履歴関連の連鎖処理"

@@ -135,6 +135,33 @@ Partial Public Class frmMetilMain
     End Sub
 
     ''' <summary>
+    ''' The X/Y/幅/高さ boxes move or resize the selected group, with the mouse path's bounds: at
+    ''' least CELL_NOMBRE wide and high, left and top from 0, right and bottom inside m_Size. A
+    ''' value outside them puts the group's values back in the boxes. The group is then rescanned
+    ''' as after a drag. ViewSelectObject fills the boxes under bBusy, and its empty form clears
+    ''' them only after the selection has gone, so neither counts as an edit.
+    ''' </summary>
+    Private Sub numGroup_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numGroupX.ValueChanged, numGroupY.ValueChanged, numGroupW.ValueChanged, numGroupH.ValueChanged
+        If bLoading Or bBusy Then Exit Sub
+        If gridDir.SelectedRows.Count = 0 Then Exit Sub
+        If Not TypeOf m_SelectObject Is CGroup OrElse Not m_GroupList.Contains(m_SelectObject) Then Exit Sub
+
+        Dim rct As New Rectangle(CInt(numGroupX.Value), CInt(numGroupY.Value), CInt(numGroupW.Value), CInt(numGroupH.Value))
+        If rct.Width < CELL_NOMBRE Then rct.Width = CELL_NOMBRE
+        If rct.Height < CELL_NOMBRE Then rct.Height = CELL_NOMBRE
+        If rct.Left < 0 Or rct.Top < 0 Or rct.Right >= m_Size.Width Or rct.Bottom >= m_Size.Height Then
+            ViewSelectObject(m_SelectObject)
+            Exit Sub
+        End If
+        m_SelectObject.rect = rct
+        SetEditing(True)
+        SetButton(True)
+        SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)
+        picView.Invalidate()
+        btnRescan_Group_Click(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
     ''' The page angle is written to cell 8 with two decimals (1.5 becomes "1.50"). The image is
     ''' re-rotated and the preview redrawn at once, without rescanning any groups.
     ''' </summary>

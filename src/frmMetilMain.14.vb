@@ -140,6 +140,16 @@ Partial Public Class frmMetilMain
         SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)
         picView.Invalidate()
     End Sub
+
+    ''' <summary>
+    ''' In fit mode the preview is as large as the panel, so a new panel size draws it again. A
+    ''' minimised window leaves the panel no area to draw in.
+    ''' </summary>
+    Private Sub pnlView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlView.Resize
+        If Not bFit Or pnlView.ClientSize.Width = 0 Or pnlView.ClientSize.Height = 0 Then Exit Sub
+        SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)
+        picView.Invalidate()
+    End Sub
 #End Region
 
 #Region "そのた"

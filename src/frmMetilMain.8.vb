@@ -201,6 +201,74 @@ Partial Public Class frmMetilMain
     End Function
 
     ''' <summary>
+    ''' Writes what LoadRelocation reads back: the mode 3 header with FileCount last, the grid rows
+    ''' in the order shown, then one Analyze record per page (m_AnalyzeList index = cell 0) with its
+    ''' groups, each followed by its pre-lines and composed lines, every composed line by its
+    ''' characters and every character by its ruby, and EOF. Flags go out as numbers (-1/0) and the
+    ''' angle in invariant notation, because the loader reads them through Str2Val. On success the
+    ''' file becomes the current project and the edit mark is cleared, as after LoadRelocation.
+    ''' </summary>
+    Private Function SaveRelocation(ByVal Filename As String) As Boolean
+        Dim s As StreamWriter
+        Dim EncodingSets As Encoding = Encoding.GetEncoding("Shift-JIS")
+        Try
+            s = My.Computer.FileSystem.OpenTextFileWriter(Filename, False, EncodingSets)
+        Catch ex As Exception
+            Return False
+        End Try
+
+        s.WriteLine("MeTilTran,3")
+        s.WriteLine("Input," & labInput.Text)
+        s.WriteLine("Output," & labOutput.Text)
+        s.WriteLine("FileCount," & gridDir.Rows.Count)
+        Dim work(CELL_MAX) As String
+        For Each row As DataGridViewRow In gridDir.Rows
+            For i As Integer = 0 To CELL_MAX
+                ' Convert.ToString gives "" for a DBNull cell, where CStr would throw.
+                work(i) = Convert.ToString(row.Cells(i).Value)
+            Next
+            s.WriteLine(Join(work, ","))
+        Next
+
+        s.WriteLine("AnalyzeCount," & m_AnalyzeList.Count)
+        For i As Integer = 0 To m_AnalyzeList.Count - 1
+            Dim GroupList As ArrayList = m_AnalyzeList(i)
+            s.WriteLine("Analyze," & i & "," & GroupList.Count)
+            For j As Integer = 0 To GroupList.Count - 1
+                Dim grp As CGroup = GroupList(j)
+                s.WriteLine("Group," & j & "," & Rectangle2Text(grp.Rect) & "," & grp.GroupStatus.ToString & "," & CInt(grp.bYokogaki) & "," & CInt(grp.IsDangumi) & "," & grp.PreTategaki.Count & "," & grp.PreYokogaki.Count & "," & grp.CompTategaki.Count)
+                ' CPreTate and CPreYoko carry the same fields, so one late-bound loop writes both
+                ' lists, in the order LoadGroup reads them.
+                For Each key As String In New String() {"PreTategaki", "PreYokogaki"}
+                    Dim PreList As ArrayList = IIf(key = "PreTategaki", grp.PreTategaki, grp.PreYokogaki)
+                    For k As Integer = 0 To PreList.Count - 1
+                        Dim pre As Object = PreList(k)
+                        s.WriteLine(key & "," & k & "," & Rectangle2Text(pre.Rect) & "," & CInt(pre.bAngle) & "," & CDbl(pre.Angle).ToString("R", Globalization.CultureInfo.InvariantCulture) & "," & CInt(pre.IsRubi) & "," & CInt(pre.IsTitle) & "," & CInt(pre.IsVisible))
+                    Next
+                Next
+                For k As Integer = 0 To grp.CompTategaki.Count - 1
+                    Dim comp As CCompTate = grp.CompTategaki(k)
+                    s.WriteLine("CompTategaki," & k & "," & Rectangle2Text(comp.Rect) & "," & CInt(comp.IsHead) & "," & CInt(comp.IsFoot) & "," & CInt(comp.IsAddCr) & "," & CInt(comp.IsPageHead) & "," & CInt(comp.IsPageFoot) & "," & CInt(comp.IsDown) & "," & CInt(comp.IsVisible) & "," & CInt(comp.IsPicture) & "," & comp.MojiList.Count)
+                    For m As Integer = 0 To comp.MojiList.Count - 1
+                        Dim moji As CCompMoji = comp.MojiList(m)
+                        s.WriteLine("CompMoji," & m & "," & Rectangle2Text(moji.Rect) & "," & CInt(moji.IsNull) & "," & CInt(moji.IsUpKinsoku) & "," & CInt(moji.IsDownKinsoku) & "," & CInt(moji.IsLast) & "," & CInt(moji.IsVisble) & "," & moji.RubiList.Count)
+                        For Each rubi As COnceMoji In moji.RubiList
+                            s.WriteLine("Rubi," & Rectangle2Text(rubi.Rect))
+                        Next
+                    Next
+                Next
+            Next
+        Next
+        s.WriteLine("EOF")
+        s.Close()
+
+        Me.m_Filename = Filename
+        SetEditing(False)
+        SetButton(True)
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Reads Count Analyze lines, each giving in field 2 the number of Group records that follow
     ''' it, and appends one ArrayList of CGroup per Analyze line to AnalyzeList; nothing is read
     ''' when Count is zero, leaving the next line for the caller.
