@@ -227,7 +227,9 @@ Partial Public Class frmMetilMain
                 ' Convert.ToString gives "" for a DBNull cell, where CStr would throw.
                 work(i) = Convert.ToString(row.Cells(i).Value)
             Next
-            s.WriteLine(Join(work, ","))
+            ' Each field goes in double quotes, which SplitEX drops, so a comma in a file name
+            ' stays inside its field.
+            s.WriteLine("""" & Join(work, """,""") & """")
         Next
 
         s.WriteLine("AnalyzeCount," & m_AnalyzeList.Count)
