@@ -1,0 +1,177 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' The main form's project file (SaveRelocation / LoadRelocation) and the events that show a page
+''' or move a group: the grid's selection and sort, the group position boxes. Each test works on
+''' a folder of drawn pages scanned by the form's PreScan, as after 入力フォルダ.
+''' </summary>
+Public Class ProjectFileTests
+    Implements IDisposable
+
+    Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "metil_prj_" & Guid.NewGuid.ToString)
+    Private ReadOnly m_Forms As New List(Of frmMetilMain)
+
+    Public Sub New()
+        Directory.CreateDirectory(m_Dir)
+        ' Two pages of vertical text with ruby, of different widths; one name holds a comma.
+        DrawPage(Path.Combine(m_Dir, "p001.png"), 600)
+        DrawPage(Path.Combine(m_Dir, "p,002.png"), 640)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As frmMetilMain In m_Forms
+            f.Dispose()
+        Next
+        Directory.Delete(m_Dir, True)
+    End Sub
+
+    Private Shared Sub DrawPage(ByVal fn As String, ByVal w As Integer)
+        Const Text As String = "吾輩は猫である名前はまだ無いどこで生れたかとんと見当がつかぬ何でも薄暗いじめじめした所で泣いていた事だけは記憶している"
+        Using bmp As New Bitmap(w, 800), g As Graphics = Graphics.FromImage(bmp), fnt As New Font("IPAGothic", 20, GraphicsUnit.Pixel), rfnt As New Font("IPAGothic", 9, GraphicsUnit.Pixel)
+            g.Clear(Color.White)
+            For col As Integer = 0 To 7
+                Dim x As Integer = w - 90 - col * 52
+                For r As Integer = 0 To 19
+                    g.DrawString(Mid(Text, (col * 20 + r) Mod Len(Text) + 1, 1), fnt, Brushes.Black, x, 60 + r * 32)
+                Next
+                If col Mod 2 = 0 Then
+                    g.DrawString("る", rfnt, Brushes.Black, x + 24, 64)
+                    g.DrawString("び", rfnt, Brushes.Black, x + 24, 76)
+                End If
+            Next
+            bmp.Save(fn, Imaging.ImageFormat.Png)
+        End Using
+    End Sub
+
+    Private Shared Function Field(ByVal f As frmMetilMain, ByVal name As String) As Object
+        Return GetType(frmMetilMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    Private Shared Sub SetField(ByVal f As frmMetilMain, ByVal name As String, ByVal value As Object)
+        GetType(frmMetilMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).SetValue(f, value)
+    End Sub
+
+    Private Shared Function Invoke(ByVal f As frmMetilMain, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return GetType(frmMetilMain).InvokeMember(name, BindingFlags.InvokeMethod Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, f, args)
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(ByVal f As frmMetilMain, ByVal name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Function Grid(ByVal f As frmMetilMain) As DataGridView
+        Return Ctl(Of DataGridView)(f, "gridDir")
+    End Function
+
+    ''' <summary>A main form with the drawn folder scanned in, as 入力フォルダ leaves it.</summary>
+    Private Function Scanned() As frmMetilMain
+        Dim f As frmMetilMain = NewForm()
+        Ctl(Of Label)(f, "labInput").Text = m_Dir
+        Invoke(f, "PreScan", m_Dir, Arc.eArcMode.File, 0)
+        Assert.Equal(2, Grid(f).Rows.Count)
+        Return f
+    End Function
+
+    Private Function NewForm() As frmMetilMain
+        Dim f As New frmMetilMain
+        m_Forms.Add(f)
+        f.CreateControl()
+        Return f
+    End Function
+
+    ''' <summary>Grid cells and every page's analysis as text, record by record.</summary>
+    Private Shared Function Dump(ByVal f As frmMetilMain) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each row As DataGridViewRow In Grid(f).Rows
+            For Each c As DataGridViewCell In row.Cells
+                sb.Append(Convert.ToString(c.Value)).Append("|")
+            Next
+            sb.AppendLine()
+        Next
+        For Each page As ArrayList In CType(Field(f, "m_AnalyzeList"), ArrayList)
+            sb.AppendLine("page")
+            For Each g As CGroup In page
+                sb.AppendLine(String.Join(",", g.Rect, g.GroupStatus, g.bYokogaki, g.IsDangumi))
+                For Each p As CPreTate In g.PreTategaki
+                    sb.AppendLine(String.Join(",", "T", p.Rect, p.bAngle, p.Angle, p.IsRubi, p.IsTitle, p.IsVisible))
+                Next
+                For Each p As CPreYoko In g.PreYokogaki
+                    sb.AppendLine(String.Join(",", "Y", p.Rect, p.bAngle, p.Angle, p.IsRubi, p.IsTitle, p.IsVisible))
+                Next
+                For Each c As CCompTate In g.CompTategaki
+                    sb.AppendLine(String.Join(",", "C", c.Rect, c.IsHead, c.IsFoot, c.IsAddCr, c.IsPageHead, c.IsPageFoot, c.IsDown, c.IsVisible, c.IsPicture))
+                    For Each m As CCompMoji In c.MojiList
+                        sb.AppendLine(String.Join(",", "M", m.Rect, m.IsNull, m.IsUpKinsoku, m.IsDownKinsoku, m.IsLast, m.IsVisble))
+                        For Each r As COnceMoji In m.RubiList
+                            sb.AppendLine("R," & r.Rect.ToString)
+                        Next
+                    Next
+                Next
+            Next
+        Next
+        Return sb.ToString
+    End Function
+
+    <Fact>
+    Public Sub SavedProjectLoadsBackGridAndAnalysis()
+        Dim f As frmMetilMain = Scanned()
+        ' Values the scan leaves at their defaults, so that each field is seen to come back.
+        Dim page As ArrayList = CType(Field(f, "m_AnalyzeList"), ArrayList)(0)
+        Dim grp As CGroup = page(0)
+        grp.IsDangumi = True
+        grp.PreYokogaki.Add(New CPreYoko(New Rectangle(1, 2, 3, 4)) With {.bAngle = True, .Angle = 0.1, .IsRubi = True, .IsTitle = True, .IsVisible = False})
+        Dim comp As CCompTate = grp.CompTategaki(0)
+        comp.IsHead = True : comp.IsPageFoot = True : comp.IsPicture = True
+        Dim moji As CCompMoji = comp.MojiList(0)
+        moji.IsUpKinsoku = True : moji.IsLast = True
+        moji.RubiList.Add(New COnceMoji(New Rectangle(5, 6, 7, 8), False))
+        Grid(f).Rows(1).Cells(5).Value = "しおり"
+        Dim before As String = Dump(f)
+
+        Dim fn As String = Path.Combine(m_Dir, "book.prj")
+        Assert.True(CBool(Invoke(f, "SaveRelocation", fn)))
+        Assert.False(f.bEditing)
+
+        Dim g As frmMetilMain = NewForm()
+        Assert.True(CBool(Invoke(g, "LoadRelocation", fn)))
+        Assert.Equal(m_Dir, Ctl(Of Label)(g, "labInput").Text)
+        Assert.Equal(before, Dump(g))
+        ' The loaded first page is shown.
+        Assert.Same(CType(Field(g, "m_AnalyzeList"), ArrayList)(0), Field(g, "m_GroupList"))
+    End Sub
+
+    <Fact>
+    Public Sub SelectingOrSortingRowsShowsTheSelectedRowsPage()
+        Dim f As frmMetilMain = Scanned()
+        Dim pages As ArrayList = CType(Field(f, "m_AnalyzeList"), ArrayList)
+        Assert.Same(pages(0), Field(f, "m_GroupList"))
+
+        Grid(f).CurrentCell = Grid(f).Rows(1).Cells(1)
+        Assert.Same(pages(1), Field(f, "m_GroupList"))
+        Assert.Equal(640, CType(Field(f, "m_NovelAnalyze"), CMeTilAnalyze).OrignalWidth)
+
+        ' Sorted by file name descending, p,002 comes first; the page shown is the selected row's.
+        Grid(f).Sort(Grid(f).Columns(1), System.ComponentModel.ListSortDirection.Descending)
+        Dim row As DataGridViewRow = Grid(f).SelectedRows(0)
+        Assert.Same(pages(CInt(row.Cells(0).Value)), Field(f, "m_GroupList"))
+    End Sub
+
+    <Theory>
+    <InlineData(5, True)>
+    <InlineData(9000, False)>
+    Public Sub GroupXBoxMovesTheSelectedGroupInsideThePage(ByVal dx As Integer, ByVal moved As Boolean)
+        Dim f As frmMetilMain = Scanned()
+        Dim grp As CGroup = CType(Field(f, "m_GroupList"), ArrayList)(0)
+        Dim x0 As Integer = grp.Rect.X
+        ' As a click on the group in グループ編集 selects it.
+        SetField(f, "m_SelectObject", grp)
+        f.ViewSelectObject(grp)
+        Dim num As NumericUpDown = Ctl(Of NumericUpDown)(f, "numGroupX")
+        num.Value = x0 + dx
+
+        Assert.Equal(If(moved, x0 + dx, x0), grp.Rect.X)
+        Assert.Equal(grp.Rect.X, CInt(num.Value))
+        Assert.Equal(moved, f.bEditing)
+    End Sub
+End Class
