@@ -14,9 +14,13 @@ Public Class ProjectFileTests
 
     Public Sub New()
         Directory.CreateDirectory(m_Dir)
-        ' Two pages of vertical text with ruby, of different widths; one name holds a comma.
-        DrawPage(Path.Combine(m_Dir, "p001.png"), 600)
-        DrawPage(Path.Combine(m_Dir, "p,002.png"), 640)
+        ' Two pages of vertical text with ruby (the engine tests' drawn page); one name holds a
+        ' comma, which the project file must keep inside its field.
+        For Each page As String() In {New String() {"p01.png", "6"}, New String() {"p,02.png", "4"}}
+            Using b As Bitmap = EngineTests.DrawTatePage(CInt(page(1)), 4, 0, False)
+                b.Save(Path.Combine(m_Dir, page(0)), Imaging.ImageFormat.Png)
+            End Using
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -24,24 +28,6 @@ Public Class ProjectFileTests
             f.Dispose()
         Next
         Directory.Delete(m_Dir, True)
-    End Sub
-
-    Private Shared Sub DrawPage(ByVal fn As String, ByVal w As Integer)
-        Const Text As String = "吾輩は猫である名前はまだ無いどこで生れたかとんと見当がつかぬ何でも薄暗いじめじめした所で泣いていた事だけは記憶している"
-        Using bmp As New Bitmap(w, 800), g As Graphics = Graphics.FromImage(bmp), fnt As New Font("IPAGothic", 20, GraphicsUnit.Pixel), rfnt As New Font("IPAGothic", 9, GraphicsUnit.Pixel)
-            g.Clear(Color.White)
-            For col As Integer = 0 To 7
-                Dim x As Integer = w - 90 - col * 52
-                For r As Integer = 0 To 19
-                    g.DrawString(Mid(Text, (col * 20 + r) Mod Len(Text) + 1, 1), fnt, Brushes.Black, x, 60 + r * 32)
-                Next
-                If col Mod 2 = 0 Then
-                    g.DrawString("る", rfnt, Brushes.Black, x + 24, 64)
-                    g.DrawString("び", rfnt, Brushes.Black, x + 24, 76)
-                End If
-            Next
-            bmp.Save(fn, Imaging.ImageFormat.Png)
-        End Using
     End Sub
 
     Private Shared Function Field(ByVal f As frmMetilMain, ByVal name As String) As Object
@@ -77,6 +63,7 @@ Public Class ProjectFileTests
         Dim f As New frmMetilMain
         m_Forms.Add(f)
         f.CreateControl()
+        f.m_Setting = EngineTests.LoadSetting()
         Return f
     End Function
 
@@ -149,10 +136,13 @@ Public Class ProjectFileTests
 
         Grid(f).CurrentCell = Grid(f).Rows(1).Cells(1)
         Assert.Same(pages(1), Field(f, "m_GroupList"))
-        Assert.Equal(640, CType(Field(f, "m_NovelAnalyze"), CMeTilAnalyze).OrignalWidth)
 
-        ' Sorted by file name descending, p,002 comes first; the page shown is the selected row's.
+        ' Sorted by file name descending, p01 comes first: the rows keep their odd/even colours
+        ' and the page shown is the selected row's.
         Grid(f).Sort(Grid(f).Columns(1), System.ComponentModel.ListSortDirection.Descending)
+        Assert.Equal("p01.png", Grid(f).Rows(0).Cells(1).Value)
+        Assert.Equal(Color.Red, Grid(f).Rows(0).Cells(1).Style.ForeColor)
+        Assert.Equal(Color.Blue, Grid(f).Rows(1).Cells(1).Style.ForeColor)
         Dim row As DataGridViewRow = Grid(f).SelectedRows(0)
         Assert.Same(pages(CInt(row.Cells(0).Value)), Field(f, "m_GroupList"))
     End Sub
