@@ -60,11 +60,11 @@ Partial Public Class frmMetilMain
 						objMenuOutputs(j - 1).Enabled = objMenuOutputs(j).Enabled
 						' A slot that receives an empty Tag is hidden, and shifting stops there
 						' because the slots after it are empty too; if this happens to the first
-						' slot, no outputs remain and mnuFileOutput is disabled.
+						' slot, no outputs remain and mnuFileOutputs is disabled.
 						If objMenuOutputs(j - 1).Tag = "" Then
 							objMenuOutputs(j - 1).Visible = False
 							If j = 1 Then
-								mnuFileOutput.Enabled = False
+								mnuFileOutputs.Enabled = False
 							End If
 							Exit For
 						End If

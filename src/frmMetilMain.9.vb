@@ -290,8 +290,8 @@ Partial Public Class frmMetilMain
             mnuFileSaveAs.Enabled = (gridDir.Rows.Count > 0)
             mnuFileLoad.Enabled = True
             btnFileLoad.Enabled = True
-            mnuFileRescan.Enabled = (btnInput.Text <> "")
-            btnFileRescan.Enabled = (btnInput.Text <> "")
+            mnuFileRescan.Enabled = (labInput.Text <> "")
+            btnFileRescan.Enabled = (labInput.Text <> "")
 
             ' Navigation, view, preview and history controls all depend only on the grid having
             ' rows.
@@ -325,7 +325,7 @@ Partial Public Class frmMetilMain
             btnPage_Line.Enabled = (gridDir.Rows.Count > 0)
             mnuHelpAbout.Enabled = True
 
-            mnuFileArcFiles.Enabled = (m_Inputs.Count > 0)
+            mnuFileArcFiles.Enabled = (m_ArcFiles.Count > 0)
             mnuFileInputs.Enabled = (m_Inputs.Count > 0)
             mnuFileOutputs.Enabled = (m_Outputs.Count > 0)
             mnuFileProjects.Enabled = (m_Relocations.Count > 0)

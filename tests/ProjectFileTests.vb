@@ -46,6 +46,10 @@ Public Class ProjectFileTests
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
+    Private Shared Function MenuItem(ByVal f As frmMetilMain, ByVal name As String) As ToolStripItem
+        Return GetType(frmMetilMain).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+    End Function
+
     Private Shared Function Grid(ByVal f As frmMetilMain) As DataGridView
         Return Ctl(Of DataGridView)(f, "gridDir")
     End Function
@@ -163,5 +167,24 @@ Public Class ProjectFileTests
         Assert.Equal(If(moved, x0 + dx, x0), grp.Rect.X)
         Assert.Equal(grp.Rect.X, CInt(num.Value))
         Assert.Equal(moved, f.bEditing)
+    End Sub
+
+    ''' <summary>
+    ''' After an input folder was opened but no archive, and nothing is loaded, the recent-archive
+    ''' menu and 再スキャン stay off; when the last output folder is erased from the history, its
+    ''' menu goes off and the 出力フォルダ command stays on.
+    ''' </summary>
+    <Fact>
+    Public Sub FileMenusFollowTheirOwnState()
+        Dim f As frmMetilMain = NewForm()
+        Invoke(f, "frmMetilMain_Load", f, EventArgs.Empty)
+        Invoke(f, "AddInputs", m_Dir, True)
+        Invoke(f, "AddOutputs", m_Dir, True)
+        f.SetButton(True)
+        Assert.False(MenuItem(f, "mnuFileArcFiles").Enabled)
+        Assert.False(MenuItem(f, "mnuFileRescan").Enabled)
+        f.EraseMenuOutput(m_Dir)
+        Assert.True(MenuItem(f, "mnuFileOutput").Enabled)
+        Assert.False(MenuItem(f, "mnuFileOutputs").Enabled)
     End Sub
 End Class
