@@ -776,11 +776,13 @@ Partial Public Class frmMetilMain
     ''' <summary>
     ''' Shows the page of the row that becomes selected, whether by a click, btnPrev/btnNext or a
     ''' dialog moving CurrentCell. Code that fills or rebinds the grid raises bLoading or bBusy and
-    ''' shows the page itself.
+    ''' shows the page itself. Mono raises the event again for the row already shown (a click on
+    ''' it, Tab in the grid); showing it again would drop the selected group.
     ''' </summary>
     Private Sub gridDir_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gridDir.SelectionChanged
         If bLoading Or bBusy Then Exit Sub
         If gridDir.SelectedRows.Count = 0 Then Exit Sub
+        If m_GroupList Is m_AnalyzeList(CInt(gridDir.SelectedRows(0).Cells(CELL_GROUP_CODE).Value)) Then Exit Sub
         SetSelectedRowChange(True, False, 0, 127, 255, True)
         picView.Invalidate()
     End Sub

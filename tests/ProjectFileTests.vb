@@ -140,6 +140,11 @@ Public Class ProjectFileTests
 
         Grid(f).CurrentCell = Grid(f).Rows(1).Cells(1)
         Assert.Same(pages(1), Field(f, "m_GroupList"))
+        ' The row shown selected again (Mono does so on a click on it) keeps the selected group.
+        SetField(f, "m_SelectObject", pages(1)(0))
+        Grid(f).ClearSelection()
+        Grid(f).Rows(1).Selected = True
+        Assert.Same(pages(1)(0), Field(f, "m_SelectObject"))
 
         ' Sorted by file name descending, p01 comes first: the rows keep their odd/even colours
         ' and the page shown is the selected row's.
