@@ -1,6 +1,10 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 
+' Test classes run one after another: Mono's libgdiplus draws text through pango, which crashed
+' the test host when forms of several classes drew at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' frmMetilMain as the program joins it: a folder of drawn pages through PreScan into the grid, a
 ''' selected row shown, the rows rearranged into an output folder, and the text forms the grid and
