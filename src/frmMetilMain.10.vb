@@ -313,6 +313,11 @@ Partial Public Class frmMetilMain
     End Sub
 
     ''' <summary>
+    ''' The file types offered when a project is loaded or saved.
+    ''' </summary>
+    Private Const PROJECT_FILTER As String = "プロジェクトファイル(*.prj)|*.prj|すべてのファイル(*.*)|*.*"
+
+    ''' <summary>
     ''' プロジェクトの読み込み (menu and toolbar): the same confirmation and load as a project picked
     ''' from the history, with the file chosen in a dialog instead.
     ''' </summary>
@@ -323,7 +328,7 @@ Partial Public Class frmMetilMain
             End If
         End If
         Dim frmDialog As New OpenFileDialog
-        frmDialog.Filter = "プロジェクトファイル(*.prj)|*.prj|すべてのファイル(*.*)|*.*"
+        frmDialog.Filter = PROJECT_FILTER
         If frmDialog.ShowDialog(Me) = DialogResult.OK Then
             Me.Cursor = Cursors.WaitCursor
             If LoadRelocation(frmDialog.FileName) Then
@@ -345,7 +350,7 @@ Partial Public Class frmMetilMain
         Dim Filename As String = m_Filename
         If Filename = "" Or sender Is mnuFileSaveAs Then
             Dim frmDialog As New SaveFileDialog
-            frmDialog.Filter = "プロジェクトファイル(*.prj)|*.prj|すべてのファイル(*.*)|*.*"
+            frmDialog.Filter = PROJECT_FILTER
             frmDialog.FileName = m_Filename
             Dim ret As DialogResult = frmDialog.ShowDialog(Me)
             Filename = frmDialog.FileName
