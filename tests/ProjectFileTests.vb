@@ -3,8 +3,9 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' The main form's project file (SaveRelocation / LoadRelocation) and the events that show a page
-''' or move a group: the grid's selection and sort, the group position boxes. Each test works on
-''' a folder of drawn pages scanned by the form's PreScan, as after 入力フォルダ.
+''' or move a group: the grid's selection and sort, the group position boxes; and the File menu
+''' items that follow the recent lists. The form works on a folder of drawn pages scanned by its
+''' PreScan, as after 入力フォルダ.
 ''' </summary>
 Public Class ProjectFileTests
     Implements IDisposable
