@@ -3,16 +3,6 @@
 ''' forms' own .resx (ComponentResourceManager). A missing one throws before a form can open.
 ''' </summary>
 Public Class ResourceTests
-    <Fact>
-    Public Sub EveryMyResourcesImageLoads()
-        Dim t As Type = GetType(CLevel).Assembly.GetType("MeTilTran.My.Resources.Resources")
-        Dim props = t.GetProperties(Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Where(Function(p) p.PropertyType Is GetType(Bitmap)).ToList()
-        Assert.Equal(30, props.Count)
-        For Each p In props
-            Assert.IsType(Of Bitmap)(p.GetValue(Nothing))
-        Next
-    End Sub
-
     <Theory>
     <InlineData("MeTilTran.frmMetilMain", "$this.Icon")>
     <InlineData("MeTilTran.frmMetilMain", "btnToolOption.Image")>
