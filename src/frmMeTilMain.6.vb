@@ -963,7 +963,13 @@ Partial Public Class frmMetilMain
         gridDir.DataSource = Nothing
         BindGridTable(data)
         SetCellColor(False)
-        If gridDir.Rows.Count > 0 Then gridDir.CurrentCell = gridDir.Rows(0).Cells(CELL_FILE)
+        If gridDir.Rows.Count > 0 Then
+            gridDir.CurrentCell = gridDir.Rows(0).Cells(CELL_FILE)
+        Else
+            ' No page: the previous source's page leaves the view.
+            m_SrcImage = Nothing
+            picView.BackgroundImage = Nothing
+        End If
         ProgressBar1.Value = 0
         btnStop.Enabled = False
         labMessage.Visible = False
@@ -1052,6 +1058,9 @@ Partial Public Class frmMetilMain
             Return False
         End Try
         If m_NovelAnalyze Is Nothing Then m_NovelAnalyze = New CMeTilAnalyze(m_Setting, m_Option)
+        ' The settings may have been replaced since (設定 ▸ 読込): the page is worked with the current ones.
+        m_NovelAnalyze.Setting = m_Setting
+        m_NovelAnalyze.MeTilOption = m_Option
         m_NovelAnalyze.OrignalWidth = img.Width
         m_NovelAnalyze.OrignalHeight = img.Height
         Dim sz As New Size(img.Width, img.Height)

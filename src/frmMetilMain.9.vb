@@ -319,6 +319,7 @@ Partial Public Class frmMetilMain
             gridDir.Enabled = True
             mnuToolTestView.Enabled = True
             mnuFileExit.Enabled = True
+            mnuHelpIndex.Enabled = True
             tabEditMode.Enabled = (gridDir.Rows.Count > 0)
             btnPage_Page.Enabled = (gridDir.Rows.Count > 0)
             btnPage_Group.Enabled = (gridDir.Rows.Count > 0)

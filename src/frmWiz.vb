@@ -94,8 +94,8 @@ Public Class frmWiz
     ''' the two side margins, each margin weighing cmbWaitLR percent of a gap (at 50 both margins
     ''' make one gap, so ShowDlg's estimate gives the same counts back). With chk90 the left and
     ''' bottom margins keep 75%, room for the rearranger's break tests. Writes the nine settings
-    ''' ShowDlg backs up, shows them and redraws the preview; when the counts cannot fit it returns
-    ''' False and writes nothing.
+    ''' ShowDlg backs up, shows them, redraws the preview and enables 設定 (which closes with
+    ''' them); when the counts cannot fit it returns False and writes nothing.
     ''' </summary>
     Private Function SetCalc() As Boolean
         Dim iZoom As Integer = Val(cmbZoom.Text)
@@ -136,6 +136,7 @@ Public Class frmWiz
         Me.Cursor = Cursors.WaitCursor
         objTestView.Rearrenge()
         Me.Cursor = Cursors.Default
+        btnApply.Enabled = True
         Return True
     End Function
 

@@ -83,6 +83,8 @@ Public Class DialogTests
 
             Using wiz As frmWiz = NewWiz(owner, view, 18, 36, False)
                 Assert.True(SetCalc(wiz))
+                ' 設定 now closes the wizard with this layout.
+                Assert.True(Ctl(Of Windows.Forms.Button)(wiz, "btnApply").Enabled)
             End Using
             With owner.m_Setting
                 Assert.Equal(New Size(600, 800), ._出力画像サイズ)
@@ -110,6 +112,7 @@ Public Class DialogTests
             owner.m_Setting._行間割合 = 65
             Using wiz As frmWiz = NewWiz(owner, Nothing, lines, moji, True)
                 Assert.False(SetCalc(wiz))
+                Assert.False(Ctl(Of Windows.Forms.Button)(wiz, "btnApply").Enabled)
             End Using
             Assert.Equal(7, owner.m_Setting._出力余白左)
             Assert.Equal(65, owner.m_Setting._行間割合)

@@ -176,6 +176,35 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A source with no page (a folder or archive without images) empties the view: the previous
+    ''' source's page is not left on screen.
+    ''' </summary>
+    <Fact>
+    Public Sub SourceWithoutPagesLeavesNoPageInView()
+        Dim dir As String = Path.Combine(m_Dir, "nopage")
+        Directory.CreateDirectory(dir)
+        Using frm As frmMetilMain = Scanned(m_Dir)
+            Assert.NotNull(Ctl(Of PictureBox)(frm, "picView").BackgroundImage)
+            CallForm(frm, "PreScan", {GetType(String), GetType(Arc.eArcMode), GetType(Integer)}, dir, Arc.eArcMode.File, 0)
+            Assert.Equal(0, Ctl(Of DataGridView)(frm, "gridDir").Rows.Count)
+            Assert.Null(Ctl(Of PictureBox)(frm, "picView").BackgroundImage)
+            Assert.Null(Member(frm, "m_SrcImage"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Settings loaded in 設定 (a new object) are the ones the shown page is worked with.
+    ''' </summary>
+    <Fact>
+    Public Sub PageShownWorksWithTheSettingsLoadedSince()
+        Using frm As frmMetilMain = Scanned(m_Dir)
+            frm.m_Setting = EngineTests.LoadSetting()
+            frm.SetSelectedRowChange(True, False, 0, 127, 255, True)
+            Assert.Same(frm.m_Setting, CType(Member(frm, "m_NovelAnalyze"), CMeTilAnalyze).Setting)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub PageAngleTurnsFromTheLoadedPageEachTime()
         Using frm As frmMetilMain = Scanned(m_Dir)

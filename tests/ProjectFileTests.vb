@@ -178,7 +178,7 @@ Public Class ProjectFileTests
     ''' <summary>
     ''' After an input folder was opened but no archive, and nothing is loaded, the recent-archive
     ''' menu and 再スキャン stay off; when the last output folder is erased from the history, its
-    ''' menu goes off and the 出力フォルダ command stays on.
+    ''' menu goes off and the 出力フォルダ command stays on. 使い方説明, off while busy, comes back.
     ''' </summary>
     <Fact>
     Public Sub FileMenusFollowTheirOwnState()
@@ -186,7 +186,9 @@ Public Class ProjectFileTests
         Invoke(f, "frmMetilMain_Load", f, EventArgs.Empty)
         Invoke(f, "AddInputs", m_Dir, True)
         Invoke(f, "AddOutputs", m_Dir, True)
+        f.SetButton(False)
         f.SetButton(True)
+        Assert.True(MenuItem(f, "mnuHelpIndex").Enabled)
         Assert.False(MenuItem(f, "mnuFileArcFiles").Enabled)
         Assert.False(MenuItem(f, "mnuFileRescan").Enabled)
         f.EraseMenuOutput(m_Dir)
