@@ -661,11 +661,12 @@ ByVal e As System.EventArgs) Handles btnPage_Line.Click, btnPage_Group.Click, bt
 			End If
 			m_GroupList.Remove(m_SelectObject)
 
-			' The page-number cell is recomputed because the deleted block may have been the page
-			' number.
+			' The page-number cells (mark and area) are recomputed because the deleted block may
+			' have been the page number.
 			Dim nombre As Rectangle = m_NovelAnalyze.GetNombreRect(m_GroupList)
 			With gridDir.SelectedRows.Item(0)
 				.Cells(CELL_NOMBRE).Value = IIf(nombre.Width = 0, "-", Rectangle2Text(nombre))
+				.Cells(CELL_NOMBRE_OK).Value = IIf(nombre.Width = 0, "", "あり")
 				SetCellColor(gridDir.SelectedRows.Item(0))
 			End With
 
