@@ -260,7 +260,7 @@ Partial Public Class CMeTilAnalyze
     ''' <summary>
     ''' 成立前行の暫定文字から本縦書き行を１本作ります（行の印は呼び出し側が付けます）。
     ''' 墨が縦横ともMojiWidthの半分以下の小さな字（句読点・小書き）は行頭禁則（IsDownKinsoku）、
-    ''' 最後の表示文字はIsLastです。分布_字間微調整では続く２文字の境を墨の隙間の中ほどに移し、
+    ''' 最後の表示文字はIsLastです。分布_字間微調整では続く２文字の境を近くの墨の隙間の中ほどに移し、
     ''' 分布_不要スペース刈り取りでは３個目以降の連続空白と末尾の空白を隠します。
     ''' </summary>
     Public Function TransCompMoji(ByRef curPreTate As CPreTate, ByVal MojiWidth As Integer) As CCompTate
@@ -281,19 +281,24 @@ Partial Public Class CMeTilAnalyze
             End If
             rComp.MojiList.Add(rMoji)
         Next
-        '字間微調整：続く２文字の境を、墨の隙間の中ほどへ寄せる
+        '字間微調整：続く２文字の境を、境から半文字以内で最も近い墨の隙間の中ほどへ寄せる（境が字を切っていても）
         If CBool(Setting.分布_字間微調整) Then
             For nMoji As Integer = 1 To rComp.MojiList.Count - 1
                 Dim rUp As CCompMoji = CType(rComp.MojiList(nMoji - 1), CCompMoji)
                 Dim rDown As CCompMoji = CType(rComp.MojiList(nMoji), CCompMoji)
                 If rUp.IsNull Or rDown.IsNull Or rUp.Rect.Bottom <> rDown.Rect.Top Then Continue For
-                Dim nUpInk As Integer = GetMinRect(rUp.Rect).Bottom + 1
-                Dim nDownInk As Integer = GetMinRect(rDown.Rect).Top
-                If nUpInk < nDownInk Then
-                    Dim nBorder As Integer = (nUpInk + nDownInk) \ 2
-                    rUp.Rect = Rectangle.FromLTRB(rUp.Rect.Left, rUp.Rect.Top, rUp.Rect.Right, nBorder)
-                    rDown.Rect = Rectangle.FromLTRB(rDown.Rect.Left, nBorder, rDown.Rect.Right, rDown.Rect.Bottom)
-                End If
+                Dim rSpan As Rectangle = Rectangle.FromLTRB(rUp.Rect.Left, rUp.Rect.Top, rUp.Rect.Right, rDown.Rect.Bottom)
+                Dim rInks As ArrayList = GetLinearHiLo(LinearV(rSpan, 1), 1, 0)
+                Dim nBorder As Integer = rUp.Rect.Bottom
+                Dim nNear As Integer = MojiWidth \ 2 + 1
+                For nInk As Integer = 1 To rInks.Count - 1
+                    Dim nGapTop As Integer = rSpan.Top + CType(rInks(nInk - 1), CLoHi).Hi
+                    Dim nGapBottom As Integer = rSpan.Top + CType(rInks(nInk), CLoHi).Lo
+                    Dim nDist As Integer = Math.Max(0, Math.Max(nGapTop - rUp.Rect.Bottom, rUp.Rect.Bottom - nGapBottom))
+                    If nDist < nNear Then nNear = nDist : nBorder = (nGapTop + nGapBottom) \ 2
+                Next
+                rUp.Rect = Rectangle.FromLTRB(rUp.Rect.Left, rUp.Rect.Top, rUp.Rect.Right, nBorder)
+                rDown.Rect = Rectangle.FromLTRB(rDown.Rect.Left, nBorder, rDown.Rect.Right, rDown.Rect.Bottom)
             Next
         End If
         For nMoji As Integer = rComp.MojiList.Count - 1 To 0 Step -1

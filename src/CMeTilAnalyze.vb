@@ -732,12 +732,12 @@ Partial Public Class CMeTilAnalyze
                     '融合している文字を見つける
                     If Not rOnceMoji.IsNull AndAlso Math.Abs(rOnceMoji.Rect.Height - nWidth * 3) < nWidth * 0.25 Then
                         ' A cell whose height is within a quarter width of three widths is cut
-                        ' into three equal cells; with nWidth 40, a height of 115 gives three
-                        ' 38-pixel cells.
+                        ' into three equal cells; with nWidth 40, a height of 115 gives cells of
+                        ' 38, 38 and 39 pixels (the last takes the remainder).
                         DivMoji = rOnceMoji.Rect.Height \ 3
                         rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top, rOnceMoji.Rect.Width, DivMoji, False))
                         rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji, rOnceMoji.Rect.Width, DivMoji, False))
-                        rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji * 2, rOnceMoji.Rect.Width, DivMoji, False))
+                        rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji * 2, rOnceMoji.Rect.Width, rOnceMoji.Rect.Height - DivMoji * 2, False))
                         bRetry = True
                     Else
                         rOnceNextMoji = Nothing
@@ -756,7 +756,7 @@ Partial Public Class CMeTilAnalyze
                                 DivMoji = rBetweenDot \ 3
                                 rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top, rOnceMoji.Rect.Width, DivMoji, False))
                                 rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji, rOnceMoji.Rect.Width, DivMoji, False))
-                                rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji * 2, rOnceMoji.Rect.Width, DivMoji, False))
+                                rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji * 2, rOnceMoji.Rect.Width, rBetweenDot - DivMoji * 2, False))
                                 bRetry = True
                                 ' The second cell of the pair is covered by the three new cells,
                                 ' so it is skipped.
@@ -914,7 +914,7 @@ Partial Public Class CMeTilAnalyze
                         DivMoji = rOnceMoji.Rect.Height \ 3
                         rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top, rOnceMoji.Rect.Width, DivMoji, False))
                         rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji, rOnceMoji.Rect.Width, DivMoji, False))
-                        rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji * 2, rOnceMoji.Rect.Width, DivMoji, False))
+                        rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji * 2, rOnceMoji.Rect.Width, rOnceMoji.Rect.Height - DivMoji * 2, False))
                         bRetry = True
                     Else
                         rOnceNextMoji = Nothing
@@ -931,7 +931,7 @@ Partial Public Class CMeTilAnalyze
                                 DivMoji = rBetweenDot \ 3
                                 rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top, rOnceMoji.Rect.Width, DivMoji, False))
                                 rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji, rOnceMoji.Rect.Width, DivMoji, False))
-                                rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji * 2, rOnceMoji.Rect.Width, DivMoji, False))
+                                rOnceMojiList.Add(New COnceMoji(rOnceMoji.Rect.Left, rOnceMoji.Rect.Top + DivMoji * 2, rOnceMoji.Rect.Width, rBetweenDot - DivMoji * 2, False))
                                 bRetry = True
                                 nOnce += 1
                             Else

@@ -167,6 +167,7 @@ Public Class EngineTests
     <InlineData("rubysplit")>
     <InlineData("classified")>
     <InlineData("picture")>
+    <InlineData("glyphgaps")>
     Public Sub AnalyzeRules(ByVal rCase As String)
         Select Case rCase
             Case "tilt"
@@ -212,6 +213,26 @@ Public Class EngineTests
                 Assert.Equal(New Rectangle(40, 100, 200, 260), pic.Rect)
                 Assert.True(CType(Assert.Single(pic.CompTategaki), CCompTate).IsPicture)
                 Assert.Equal(4, Assert.Single(GetGroups(a, CGroup.eGroupStatus.Text)).CompTategaki.Count)
+            Case "glyphgaps"
+                ' A sixth line of glyphs 8, 20 and 20 rows tall (gaps of 4 and 5) that take three
+                ' characters' height: 暫定_３融合分離 cuts such a span in three equal cells, and
+                ' 分布_字間微調整 moves each cut into the nearest gap, so every glyph stays whole in
+                ' one cell (a cut glyph loses its top when a column of the output starts there).
+                Dim bmp As Bitmap = DrawTatePage(5, 3, 0, False)
+                Dim rGlyphs As New List(Of Rectangle)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    For n As Integer = 0 To 3
+                        For Each r As Rectangle In {New Rectangle(340, 40 + 61 * n, 20, 8), New Rectangle(340, 52 + 61 * n, 20, 20), New Rectangle(340, 77 + 61 * n, 20, 20)}
+                            g.FillRectangle(Brushes.Black, r)
+                            rGlyphs.Add(r)
+                        Next
+                    Next
+                End Using
+                Dim line As CCompTate = CType(Assert.Single(GetGroups(Analyze(bmp), CGroup.eGroupStatus.Text)).CompTategaki(5), CCompTate)
+                Assert.Equal(340, line.Rect.X)
+                For Each r As Rectangle In rGlyphs
+                    Assert.True(line.MojiList.Cast(Of CCompMoji).Any(Function(m) m.IsVisble AndAlso m.Rect.Contains(r)), "glyph at y = " & r.Y)
+                Next
         End Select
     End Sub
 End Class
