@@ -28,7 +28,7 @@ Partial Public Class CMeTilAnalyze
     End Function
     ''' <summary>
     ''' 縦方向の分布（行ごとの墨の数）で上下に切り、切れなければ横方向の分布（列ごと）で左右に
-    ''' 切ります。切れた領域ごとに繰り返し、切れなくなった墨の外接矩形を加えます。
+    ''' 切ります（しきい値未満の列は切れ目として扱いますが、字の一部なら範囲に含めます）。切れた領域ごとに繰り返し、切れなくなった墨の外接矩形を加えます。
     ''' </summary>
     Private Sub CutGroupRect(ByVal rRect As Rectangle, ByVal MeltWidth As Integer, ByRef rRectList As ArrayList)
         Dim rRows As ArrayList = GetLinearHiLo(LinearV(rRect, Setting.分布_グループ領域縦しきい値), Setting.分布_グループ領域縦しきい値, MeltWidth)
@@ -43,6 +43,19 @@ Partial Public Class CMeTilAnalyze
         rRect = New Rectangle(rRect.Left, rRect.Top + rFirst.Lo, rRect.Width, rFirst.Length)
         Dim rCols As ArrayList = GetLinearHiLo(LinearH(rRect, Setting.分布_グループ領域横しきい値), Setting.分布_グループ領域横しきい値, MeltWidth)
         If rCols.Count = 0 Then Exit Sub
+        '切れた列の範囲は、隣の範囲の手前まで、融合幅以内に続く墨の列（しきい値未満の細い字画も）へ広げる
+        Dim rInks As ArrayList = GetLinearHiLo(LinearH(rRect, 1), 1, MeltWidth)
+        For nCol As Integer = 0 To rCols.Count - 1
+            Dim rCol As CLoHi = CType(rCols(nCol), CLoHi)
+            Dim nMin As Integer = If(nCol = 0, 0, CType(rCols(nCol - 1), CLoHi).Hi)
+            Dim nMax As Integer = If(nCol = rCols.Count - 1, rRect.Width, CType(rCols(nCol + 1), CLoHi).Lo)
+            For Each rInk As CLoHi In rInks
+                If rInk.Lo < rCol.Hi And rCol.Lo < rInk.Hi Then
+                    rCol.Lo = Math.Max(nMin, Math.Min(rCol.Lo, rInk.Lo))
+                    rCol.Hi = Math.Min(nMax, Math.Max(rCol.Hi, rInk.Hi))
+                End If
+            Next
+        Next
         If rCols.Count > 1 Then
             For Each rCol As CLoHi In rCols
                 CutGroupRect(New Rectangle(rRect.Left + rCol.Lo, rRect.Top, rCol.Length, rRect.Height), MeltWidth, rRectList)

@@ -20,7 +20,8 @@ Public Class EngineTests
     ''' with one blank (a paragraph head). Each block has a 4x4 hole that tells its place in reading
     ''' order (HoleOf). Characters 3 and 4 of the second column carry two 10x10
     ''' ruby glyphs each, rubiGap pixels right of the column. A two-digit page number sits at the
-    ''' bottom right. The text is rotated by angle degrees about the page centre; bPicture adds a
+    ''' bottom right, its second digit of three thin strokes (fewer dots a column than
+    ''' 分布_グループ領域横しきい値). The text is rotated by angle degrees about the page centre; bPicture adds a
     ''' 200x260 picture on the left.
     ''' </summary>
     Friend Shared Function DrawTatePage(ByVal nCols As Integer, ByVal rubiGap As Integer, ByVal angle As Single, ByVal bPicture As Boolean) As Bitmap
@@ -45,7 +46,9 @@ Public Class EngineTests
             Next
             g.ResetTransform()
             g.FillRectangle(Brushes.Black, 540, 745, 8, 12)
-            g.FillRectangle(Brushes.Black, 552, 745, 8, 12)
+            For y As Integer = 745 To 755 Step 5
+                g.FillRectangle(Brushes.Black, 552, y, 8, 1)
+            Next
             If bPicture Then g.FillRectangle(Brushes.Black, 40, 100, 200, 260)
         End Using
         Return bmp
