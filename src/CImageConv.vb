@@ -316,7 +316,7 @@ Public Class CImageConv
 	End Function
 	''' <summary>
 	''' Follows the same steps as the stream overload of SaveImage, but encodes into a MemoryStream
-	''' and returns its buffer.
+	''' and returns the encoded bytes (ToArray: GetBuffer would add the stream's spare capacity as zeros).
 	''' </summary>
 	Public Shared Function GetSaveImageBuff(ByRef img As Bitmap, ByVal mime As eMime, ByVal Quality As Integer, ByVal Depth As Integer, ByVal Dither As eディザ, ByVal GrayMode As Integer) As Byte()
 		Dim buff As New MemoryStream
@@ -341,7 +341,7 @@ Public Class CImageConv
 		myEncoderParameter2.Dispose()
 		myEncoderParameters.Dispose()
 		buff.Close()
-		Return buff.GetBuffer
+		Return buff.ToArray
 	End Function
 
 	Public Shared Function GetMimeExt(ByVal mime As eMime) As String

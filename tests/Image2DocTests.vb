@@ -39,6 +39,8 @@ Public Class Image2DocTests
                         Dim entries As List(Of Arc.sArcFile) = Arc.GetFileList(Arc.OpenArchive(arcMode, IntPtr.Zero, f, 0))
                         Dim first() As Byte = Arc.GetArchiveMem(arcMode, 0, f, "", entries(0).Filename, 0, False)
                         Assert.Equal(New Size(60, 80), Image.FromStream(New MemoryStream(first)).Size)
+                        ' The entry is the PNG file and no more: it ends with its IEND chunk.
+                        Assert.Equal("IEND", Text.Encoding.ASCII.GetString(first, first.Length - 8, 4))
                         found.Add(name & ":" & String.Join(",", entries.Select(Function(e) e.Filename)))
                     End If
                 Next
