@@ -97,6 +97,7 @@ Public Class CImage2Doc
     ''' <summary>
     ''' Opens the output. For PDF it starts every volume prepared by SetPdfPageInfo, and for
     ''' archives it sets the first archive path. LRF volumes are opened lazily in Image2Doc instead.
+    ''' False when a PDF volume cannot be created (StartPDF has told the user).
     ''' </summary>
     Public Function StartDoc() As Boolean
         Select Case FileInfo.OutputMode
@@ -125,10 +126,11 @@ Public Class CImage2Doc
                                         FileInfo.strSplitBind & (ii + 1).ToString(New String("0", FileInfo.intSplitCol)) & _
                                         IO.Path.GetExtension(FileInfo.BaseFilename)
                     End If
-                    CType(objDoc(ii), CPDF).StartPDF(DocInfo, FileInfo.DirectionR2L, tmpBaseFilename)
+                    Dim bStart As Boolean = CType(objDoc(ii), CPDF).StartPDF(DocInfo, FileInfo.DirectionR2L, tmpBaseFilename)
                     DocInfo.BookID = bakBookID
                     DocInfo.Title = baktitle
                     DocInfo.TitleReading = baktitleR
+                    If Not bStart Then Return False
                 Next
             Case CImage2Doc.eOutputMode.Lha, eOutputMode.Zip, eOutputMode.SevenZip
                 ArcFilename = FileInfo.BaseFilename

@@ -177,9 +177,11 @@ Partial Public Class frmMetilMain
             End Select
 
             ' The last argument is EndIndex minus StartIndex, one less than the row count (3 for
-            ' rows 2 to 5); if the start fails, the function returns False at once.
+            ' rows 2 to 5); if the start fails (the file cannot be made), the run ends as a stopped
+            ' one, so the window is unlocked again and False is returned.
             If clsRelocation.StartRelocation(strOutput, False, Nothing, bBlank, EndIndex - StartIndex) = False Then
-                Return False
+                bStop = True
+                Exit For
             End If
             ' Reset after the start call, so only a stop requested during the row loop below
             ' counts.
