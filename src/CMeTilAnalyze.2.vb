@@ -294,7 +294,7 @@ Partial Public Class CMeTilAnalyze
             End If
             rComp.MojiList.Add(rMoji)
         Next
-        '字間微調整：続く２文字の境を、境から半文字以内で最も近い墨の隙間の中ほどへ寄せる（境が字を切っていても）
+        '字間微調整：続く２文字の境を、境のある墨の隙間の中ほどへ寄せる。境が字を切っていれば、境から半文字以内で一番広い隙間の中ほどへ
         If CBool(Setting.分布_字間微調整) Then
             For nMoji As Integer = 1 To rComp.MojiList.Count - 1
                 Dim rUp As CCompMoji = CType(rComp.MojiList(nMoji - 1), CCompMoji)
@@ -303,12 +303,13 @@ Partial Public Class CMeTilAnalyze
                 Dim rSpan As Rectangle = Rectangle.FromLTRB(rUp.Rect.Left, rUp.Rect.Top, rUp.Rect.Right, rDown.Rect.Bottom)
                 Dim rInks As ArrayList = GetLinearHiLo(LinearV(rSpan, 1), 1, 0)
                 Dim nBorder As Integer = rUp.Rect.Bottom
-                Dim nNear As Integer = MojiWidth \ 2 + 1
+                Dim nWide As Integer = 0
                 For nInk As Integer = 1 To rInks.Count - 1
                     Dim nGapTop As Integer = rSpan.Top + CType(rInks(nInk - 1), CLoHi).Hi
                     Dim nGapBottom As Integer = rSpan.Top + CType(rInks(nInk), CLoHi).Lo
                     Dim nDist As Integer = Math.Max(0, Math.Max(nGapTop - rUp.Rect.Bottom, rUp.Rect.Bottom - nGapBottom))
-                    If nDist < nNear Then nNear = nDist : nBorder = (nGapTop + nGapBottom) \ 2
+                    If nDist = 0 Then nBorder = (nGapTop + nGapBottom) \ 2 : Exit For
+                    If nDist <= MojiWidth \ 2 AndAlso nGapBottom - nGapTop > nWide Then nWide = nGapBottom - nGapTop : nBorder = (nGapTop + nGapBottom) \ 2
                 Next
                 rUp.Rect = Rectangle.FromLTRB(rUp.Rect.Left, rUp.Rect.Top, rUp.Rect.Right, nBorder)
                 rDown.Rect = Rectangle.FromLTRB(rDown.Rect.Left, nBorder, rDown.Rect.Right, rDown.Rect.Bottom)
