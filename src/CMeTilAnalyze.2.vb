@@ -28,7 +28,7 @@ Partial Public Class CMeTilAnalyze
     End Function
     ''' <summary>
     ''' 縦方向の分布（行ごとの墨の数）で上下に切り、切れなければ横方向の分布（列ごと）で左右に
-    ''' 切ります。切れた領域ごとに繰り返し、切れなくなった墨の外接矩形を加えます。
+    ''' 切ります（しきい値未満の列は切れ目として扱いますが、字の一部なら範囲に含めます）。切れた領域ごとに繰り返し、切れなくなった墨の外接矩形を加えます。
     ''' </summary>
     Private Sub CutGroupRect(ByVal rRect As Rectangle, ByVal MeltWidth As Integer, ByRef rRectList As ArrayList)
         Dim rRows As ArrayList = GetLinearHiLo(LinearV(rRect, Setting.分布_グループ領域縦しきい値), Setting.分布_グループ領域縦しきい値, MeltWidth)
@@ -43,6 +43,19 @@ Partial Public Class CMeTilAnalyze
         rRect = New Rectangle(rRect.Left, rRect.Top + rFirst.Lo, rRect.Width, rFirst.Length)
         Dim rCols As ArrayList = GetLinearHiLo(LinearH(rRect, Setting.分布_グループ領域横しきい値), Setting.分布_グループ領域横しきい値, MeltWidth)
         If rCols.Count = 0 Then Exit Sub
+        '切れた列の範囲は、隣の範囲の手前まで、融合幅以内に続く墨の列（しきい値未満の細い字画も）へ広げる
+        Dim rInks As ArrayList = GetLinearHiLo(LinearH(rRect, 1), 1, MeltWidth)
+        For nCol As Integer = 0 To rCols.Count - 1
+            Dim rCol As CLoHi = CType(rCols(nCol), CLoHi)
+            Dim nMin As Integer = If(nCol = 0, 0, CType(rCols(nCol - 1), CLoHi).Hi)
+            Dim nMax As Integer = If(nCol = rCols.Count - 1, rRect.Width, CType(rCols(nCol + 1), CLoHi).Lo)
+            For Each rInk As CLoHi In rInks
+                If rInk.Lo < rCol.Hi And rCol.Lo < rInk.Hi Then
+                    rCol.Lo = Math.Max(nMin, Math.Min(rCol.Lo, rInk.Lo))
+                    rCol.Hi = Math.Min(nMax, Math.Max(rCol.Hi, rInk.Hi))
+                End If
+            Next
+        Next
         If rCols.Count > 1 Then
             For Each rCol As CLoHi In rCols
                 CutGroupRect(New Rectangle(rRect.Left + rCol.Lo, rRect.Top, rCol.Length, rRect.Height), MeltWidth, rRectList)
@@ -260,7 +273,7 @@ Partial Public Class CMeTilAnalyze
     ''' <summary>
     ''' 成立前行の暫定文字から本縦書き行を１本作ります（行の印は呼び出し側が付けます）。
     ''' 墨が縦横ともMojiWidthの半分以下の小さな字（句読点・小書き）は行頭禁則（IsDownKinsoku）、
-    ''' 最後の表示文字はIsLastです。分布_字間微調整では続く２文字の境を墨の隙間の中ほどに移し、
+    ''' 最後の表示文字はIsLastです。分布_字間微調整では続く２文字の境を近くの墨の隙間の中ほどに移し、
     ''' 分布_不要スペース刈り取りでは３個目以降の連続空白と末尾の空白を隠します。
     ''' </summary>
     Public Function TransCompMoji(ByRef curPreTate As CPreTate, ByVal MojiWidth As Integer) As CCompTate
@@ -281,19 +294,25 @@ Partial Public Class CMeTilAnalyze
             End If
             rComp.MojiList.Add(rMoji)
         Next
-        '字間微調整：続く２文字の境を、墨の隙間の中ほどへ寄せる
+        '字間微調整：続く２文字の境を、境のある墨の隙間の中ほどへ寄せる。境が字を切っていれば、境から半文字以内で一番広い隙間の中ほどへ
         If CBool(Setting.分布_字間微調整) Then
             For nMoji As Integer = 1 To rComp.MojiList.Count - 1
                 Dim rUp As CCompMoji = CType(rComp.MojiList(nMoji - 1), CCompMoji)
                 Dim rDown As CCompMoji = CType(rComp.MojiList(nMoji), CCompMoji)
                 If rUp.IsNull Or rDown.IsNull Or rUp.Rect.Bottom <> rDown.Rect.Top Then Continue For
-                Dim nUpInk As Integer = GetMinRect(rUp.Rect).Bottom + 1
-                Dim nDownInk As Integer = GetMinRect(rDown.Rect).Top
-                If nUpInk < nDownInk Then
-                    Dim nBorder As Integer = (nUpInk + nDownInk) \ 2
-                    rUp.Rect = Rectangle.FromLTRB(rUp.Rect.Left, rUp.Rect.Top, rUp.Rect.Right, nBorder)
-                    rDown.Rect = Rectangle.FromLTRB(rDown.Rect.Left, nBorder, rDown.Rect.Right, rDown.Rect.Bottom)
-                End If
+                Dim rSpan As Rectangle = Rectangle.FromLTRB(rUp.Rect.Left, rUp.Rect.Top, rUp.Rect.Right, rDown.Rect.Bottom)
+                Dim rInks As ArrayList = GetLinearHiLo(LinearV(rSpan, 1), 1, 0)
+                Dim nBorder As Integer = rUp.Rect.Bottom
+                Dim nWide As Integer = 0
+                For nInk As Integer = 1 To rInks.Count - 1
+                    Dim nGapTop As Integer = rSpan.Top + CType(rInks(nInk - 1), CLoHi).Hi
+                    Dim nGapBottom As Integer = rSpan.Top + CType(rInks(nInk), CLoHi).Lo
+                    Dim nDist As Integer = Math.Max(0, Math.Max(nGapTop - rUp.Rect.Bottom, rUp.Rect.Bottom - nGapBottom))
+                    If nDist = 0 Then nBorder = (nGapTop + nGapBottom) \ 2 : Exit For
+                    If nDist <= MojiWidth \ 2 AndAlso nGapBottom - nGapTop > nWide Then nWide = nGapBottom - nGapTop : nBorder = (nGapTop + nGapBottom) \ 2
+                Next
+                rUp.Rect = Rectangle.FromLTRB(rUp.Rect.Left, rUp.Rect.Top, rUp.Rect.Right, nBorder)
+                rDown.Rect = Rectangle.FromLTRB(rDown.Rect.Left, nBorder, rDown.Rect.Right, rDown.Rect.Bottom)
             Next
         End If
         For nMoji As Integer = rComp.MojiList.Count - 1 To 0 Step -1
