@@ -96,8 +96,9 @@ Public Class CImage2Doc
     End Sub
     ''' <summary>
     ''' Opens the output. For PDF it starts every volume prepared by SetPdfPageInfo, and for
-    ''' archives it sets the first archive path. LRF volumes are opened lazily in Image2Doc instead.
-    ''' False when a PDF volume cannot be created (StartPDF has told the user).
+    ''' archives it sets the first archive path. It opens the first LRF volume; Image2Doc opens the
+    ''' later ones as it reaches them. False when a PDF volume or the first LRF volume cannot be
+    ''' created (StartPDF or StartLRF has told the user).
     ''' </summary>
     Public Function StartDoc() As Boolean
         Select Case FileInfo.OutputMode
@@ -132,6 +133,8 @@ Public Class CImage2Doc
                     DocInfo.TitleReading = baktitleR
                     If Not bStart Then Return False
                 Next
+            Case CImage2Doc.eOutputMode.LRF
+                If Not StartLRF() Then Return False
             Case CImage2Doc.eOutputMode.Lha, eOutputMode.Zip, eOutputMode.SevenZip
                 ArcFilename = FileInfo.BaseFilename
             Case Else
@@ -141,6 +144,35 @@ Public Class CImage2Doc
         intPageCount = 0        '連番初期化
         intDocIndex = -1        '初期値はいない事を示すマイナス値
         Return True
+    End Function
+    ''' <summary>
+    ''' Creates the next LRF volume. The total count is not known in advance, so the title suffix
+    ''' carries only the volume number, e.g. "(00002)", with no total. False when the file cannot
+    ''' be created (StartLRF has told the user).
+    ''' </summary>
+    Private Function StartLRF() As Boolean
+        ReDim Preserve objDoc(intDocCount)
+        objDoc(intDocCount) = New CLRF
+        Dim tmpBaseFilename As String = FileInfo.BaseFilename
+        Dim bakBookID As String = DocInfo.BookID
+        Dim baktitle As String = DocInfo.Title
+        Dim baktitleR As String = DocInfo.TitleReading
+        If FileInfo.SplitLine > 0 Then
+            Dim tmpSuff As String = "(" & (intDocCount + 1).ToString(New String("0", FileInfo.intSplitCol)) & ")"
+            DocInfo.Title += tmpSuff
+            DocInfo.TitleReading += tmpSuff
+            DocInfo.BookID = "F" & Now.ToString("yyMMddHHmmss") & intDocCount.ToString("000")
+            tmpBaseFilename = YenMark(IO.Path.GetDirectoryName(FileInfo.BaseFilename)) & _
+                            IO.Path.GetFileNameWithoutExtension(FileInfo.BaseFilename) & _
+                            FileInfo.strSplitBind & (intDocCount + 1).ToString(New String("0", FileInfo.intSplitCol)) & _
+                            IO.Path.GetExtension(FileInfo.BaseFilename)
+        End If
+        Dim bStart As Boolean = CType(objDoc(intDocCount), CLRF).StartLRF(DocInfo, FileInfo.width, FileInfo.height, FileInfo.DirectionR2L, tmpBaseFilename)
+        DocInfo.BookID = bakBookID
+        DocInfo.Title = baktitle
+        DocInfo.TitleReading = baktitleR
+        intDocCount += 1
+        Return bStart
     End Function
     ''' <summary>
     ''' Writes one page and must follow StartDoc. Each successful call counts one page, and the
@@ -164,32 +196,7 @@ Public Class CImage2Doc
                 '画像の容量は合算なので無し
 
             Case CImage2Doc.eOutputMode.LRF
-                ' LRF volumes are created here on first use because the total count is not known
-                ' in advance, so the title suffix carries only the volume number, e.g. "(00002)",
-                ' with no total.
-                If intDocIndex >= intDocCount Then
-                    ReDim Preserve objDoc(intDocCount)
-                    objDoc(intDocCount) = New CLRF
-                    Dim tmpBaseFilename As String = FileInfo.BaseFilename
-                    Dim bakBookID As String = DocInfo.BookID
-                    Dim baktitle As String = DocInfo.Title
-                    Dim baktitleR As String = DocInfo.TitleReading
-                    If FileInfo.SplitLine > 0 Then
-                        Dim tmpSuff As String = "(" & (intDocCount + 1).ToString(New String("0", FileInfo.intSplitCol)) & ")"
-                        DocInfo.Title += tmpSuff
-                        DocInfo.TitleReading += tmpSuff
-                        DocInfo.BookID = "F" & Now.ToString("yyMMddHHmmss") & intDocCount.ToString("000")
-                        tmpBaseFilename = YenMark(IO.Path.GetDirectoryName(FileInfo.BaseFilename)) & _
-                                        IO.Path.GetFileNameWithoutExtension(FileInfo.BaseFilename) & _
-                                        FileInfo.strSplitBind & (intDocCount + 1).ToString(New String("0", FileInfo.intSplitCol)) & _
-                                        IO.Path.GetExtension(FileInfo.BaseFilename)
-                    End If
-                    CType(objDoc(intDocIndex), CLRF).StartLRF(DocInfo, FileInfo.width, FileInfo.height, FileInfo.DirectionR2L, tmpBaseFilename)
-                    DocInfo.BookID = bakBookID
-                    DocInfo.Title = baktitle
-                    DocInfo.TitleReading = baktitleR
-                    intDocCount += 1
-                End If
+                If intDocIndex >= intDocCount Then StartLRF()
                 CType(objDoc(intDocIndex), CLRF).Image2Doc(Img, Mime, Quality, Depth, dither, gray, memo)
 
                 '画像の容量は合算なので無し

@@ -2571,7 +2571,7 @@ Partial Public Class CMeTilAnalyze
             ' Below nHalf, with nMin 20 and nHalf 120, z1 is 1.27, so 20 maps to 0 and 70 to 64;
             ' inputs below nMin clamp to 0. At or above nHalf, the scaled value is offset by &H80
             ' and clamped to 255.
-            Dim n As Long : n = IIf(v < nHalf, (v - nMin) * z1, (v - nHalf - nMin + 1) * z0 + &H80)
+            Dim n As Long : n = IIf(v < nHalf, (v - nMin) * z1, (v - nHalf + 1) * z0 + &H80)
             If n < 0 Then n = 0
             If n > 255 Then n = 255
             LevelTable(v) = CByte(n)

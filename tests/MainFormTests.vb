@@ -224,6 +224,28 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Raising 黒レベル on the ページ編集 tab keeps white paper white and darkens grey ink.
+    ''' </summary>
+    <Fact>
+    Public Sub BlackLevelAboveZeroKeepsPaperWhiteAndDarkensInk()
+        TestFiles.InTempDir(
+            Sub(d)
+                Using b As New Bitmap(PAGE_W, PAGE_H), g As Graphics = Graphics.FromImage(b)
+                    g.Clear(Color.White)
+                    g.FillRectangle(New SolidBrush(Color.FromArgb(100, 100, 100)), 100, 100, 40, 40)
+                    b.Save(Path.Combine(d, "p01.png"), Imaging.ImageFormat.Png)
+                End Using
+                Using frm As frmMetilMain = Scanned(d)
+                    frm.SetSelectedRowChange(True, False, 0, 127, 255, True)
+                    Ctl(Of NumericUpDown)(frm, "numLevelMin").Value = 60
+                    Dim page As Bitmap = Member(frm, "m_RoleImage")
+                    Assert.Equal(CByte(255), page.GetPixel(10, 10).R)
+                    Assert.InRange(page.GetPixel(120, 120).R, 0, 99)
+                End Using
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub TextFormsReadBackWhatTheyWrite()
         Dim r As New Rectangle(12, 34, 56, 78)

@@ -1,12 +1,8 @@
 ''' <summary>
-''' Fixtures under data/, a fresh temporary folder per test, and the outside tools (poppler, lhasa)
+''' A fresh temporary folder per test, and the outside tools (poppler, lhasa)
 ''' that check what the writers made.
 ''' </summary>
 Public Class TestFiles
-    Public Shared Function DataPath(ByVal name As String) As String
-        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name)
-    End Function
-
     ''' <summary>
     ''' Runs work in a new temporary folder and deletes the folder afterwards.
     ''' </summary>
