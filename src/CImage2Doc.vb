@@ -148,7 +148,7 @@ Public Class CImage2Doc
     ''' <summary>
     ''' Creates the next LRF volume. The total count is not known in advance, so the title suffix
     ''' carries only the volume number, e.g. "(00002)", with no total. False when the file cannot
-    ''' be created (StartLRF has told the user).
+    ''' be created (CLRF.StartLRF has told the user).
     ''' </summary>
     Private Function StartLRF() As Boolean
         ReDim Preserve objDoc(intDocCount)
