@@ -66,9 +66,10 @@ Public Class CFileIO
 		m_bRead = True
 		m_bOpen = True
 		m_Loc = 0
+		m_bEof = False
 		If bAllRead = True Then
 			Dim fi As FileInfo = New FileInfo(m_Filename)
-			max_buff = fi.Length - 1
+			If fi.Length > 0 Then max_buff = fi.Length
 		End If
 
 		m_ReadPoint = 0
@@ -115,9 +116,8 @@ Public Class CFileIO
 	''' <summary>
 	''' Returns the next token. Leading spaces and tabs are skipped, and a later one ends the token.
 	''' A comma ends it and sets Keizoku. CR ends it and LF is dropped, so a blank line yields "".
-	''' Between double quotes everything but the quote is kept. A character whose Asc exceeds 127 is
-	''' taken together with the next one. With Kakko, "(" is kept and ends the token while ")" is
-	''' dropped and ends it, so "f(a)" gives "f(" then "a".
+	''' Between double quotes everything but the quote is kept. With Kakko, "(" is kept and ends the
+	''' token while ")" is dropped and ends it, so "f(a)" gives "f(" then "a".
 	''' </summary>
 	Public Function ReadSplitString(Optional ByVal Kakko As Boolean = True, Optional ByVal Comment As Boolean = True) As String
 		Dim c As Char
@@ -142,7 +142,6 @@ Public Class CFileIO
 					Select Case Asc(c)
 						Case Is > 127
 							ReadSplitString = ReadSplitString & c.ToString
-							ReadSplitString = ReadSplitString & ReadChar().ToString
 						Case 10, 13
 						Case 32, 9
 							If ReadSplitString = "" Then
@@ -181,13 +180,6 @@ Public Class CFileIO
 					Do
 						If m_bEof Then Exit Do
 						c = ReadChar()
-						If Asc(c) > 127 Then
-							If m_bEof Then Exit Do
-							c = ReadChar()
-							If m_bEof Then Exit Do
-							c = ReadChar()
-
-						End If
 					Loop Until Asc(c) = 13
 				End If
 			Else
@@ -215,7 +207,6 @@ tag100:
 					Continue Do
 				Case Is > 127
 					ReadLine = ReadLine & c.ToString
-					ReadLine = ReadLine & ReadChar().ToString
 				Case Else
 					ReadLine = ReadLine & c.ToString
 			End Select

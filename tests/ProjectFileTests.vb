@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' The main form's project file (SaveRelocation / LoadRelocation) and the events that show a page
 ''' or move a group: the grid's selection and sort, the group position boxes; and the File menu
 ''' items that follow the recent lists. The form works on a folder of drawn pages scanned by its
-''' PreScan, as after 入力フォルダ.
+''' PreScan, as after 入力フォルダ. Also CFileIO, the reader of such Shift-JIS text files.
 ''' </summary>
 Public Class ProjectFileTests
     Implements IDisposable
@@ -194,5 +194,25 @@ Public Class ProjectFileTests
         f.EraseMenuOutput(m_Dir)
         Assert.True(MenuItem(f, "mnuFileOutput").Enabled)
         Assert.False(MenuItem(f, "mnuFileOutputs").Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' CFileIO, the Shift-JIS text reader: an empty file read whole is at its end at once, the next
+    ''' file opened reads from its start, and a half-width kana ends its token at the comma or line
+    ''' end after it.
+    ''' </summary>
+    <Fact>
+    Public Sub FileIOReadsEachFileItOpensTokenByToken()
+        Dim empty As String = Path.Combine(m_Dir, "empty.txt"), kana As String = Path.Combine(m_Dir, "kana.txt")
+        File.WriteAllText(empty, "")
+        File.WriteAllText(kana, "ﾉﾝﾌﾞﾙ,あり" & vbCrLf & "ｱ" & vbCrLf & "次", Text.Encoding.GetEncoding("shift-jis"))
+        Dim io As New CFileIO
+        Assert.True(io.OpenRead(empty, True))
+        Assert.True(io.EOF)
+        Assert.True(io.OpenRead(kana))
+        Assert.Equal("ﾉﾝﾌﾞﾙ", io.ReadSplitString())
+        Assert.Equal("あり", io.ReadSplitString())
+        Assert.Equal("ｱ", io.ReadLine())
+        Assert.Equal("次", io.ReadLine())
     End Sub
 End Class
