@@ -283,9 +283,12 @@ Public Class CImageConv
 		Catch ex As Exception
 			Return False
 		End Try
-		SaveImage = SaveImage(fs, img, mime, Quality, Depth, Dither, GrayMode)
-		fs.Close()
-		fs.Dispose()
+		Try
+			SaveImage = SaveImage(fs, img, mime, Quality, Depth, Dither, GrayMode)
+		Finally
+			fs.Close()
+			fs.Dispose()
+		End Try
 	End Function
 	''' <summary>
 	''' Converts through ConvImage, then encodes with the encoder whose MIME type matches mime,
@@ -307,11 +310,14 @@ Public Class CImageConv
 		myImageCodecInfo = GetEncoderInfo(GetMimeType(mime))
 
 		'変換済画像を出力
-		imgOut.Save(fn, myImageCodecInfo, myEncoderParameters)
-		imgOut.Dispose()
-		myEncoderParameter.Dispose()
-		myEncoderParameter2.Dispose()
-		myEncoderParameters.Dispose()
+		Try
+			imgOut.Save(fn, myImageCodecInfo, myEncoderParameters)
+		Finally
+			imgOut.Dispose()
+			myEncoderParameter.Dispose()
+			myEncoderParameter2.Dispose()
+			myEncoderParameters.Dispose()
+		End Try
 		Return True
 	End Function
 	''' <summary>
@@ -335,11 +341,14 @@ Public Class CImageConv
 		myImageCodecInfo = GetEncoderInfo(GetMimeType(mime))
 
 		'変換済画像を出力
-		imgOut.Save(buff, myImageCodecInfo, myEncoderParameters)
-		imgOut.Dispose()
-		myEncoderParameter.Dispose()
-		myEncoderParameter2.Dispose()
-		myEncoderParameters.Dispose()
+		Try
+			imgOut.Save(buff, myImageCodecInfo, myEncoderParameters)
+		Finally
+			imgOut.Dispose()
+			myEncoderParameter.Dispose()
+			myEncoderParameter2.Dispose()
+			myEncoderParameters.Dispose()
+		End Try
 		buff.Close()
 		Return buff.ToArray
 	End Function
@@ -554,7 +563,7 @@ Public Class CImageConv
 		Dim TmpData(255) As Byte
 
 		For i As Integer = 0 To 255
-			d = CLng(IIf(i < nHalf, (i - nMin) * dRightYou, (i - nHalf - nMin + 1) * dLeftYou + 128))
+			d = CLng(IIf(i < nHalf, (i - nMin) * dRightYou, (i - nHalf + 1) * dLeftYou + 128))
 			If d < 0 Then d = 0
 			If d > 255 Then d = 255
 			TmpData(i) = CByte(d)

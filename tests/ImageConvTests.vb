@@ -1,7 +1,7 @@
 Imports System.Drawing.Imaging
 
 ''' <summary>
-''' CImageConv.ConvImage / SaveImage, which every output rests on.
+''' CImageConv.ConvImage / SaveImage, which every output rests on, and SetLevel.
 ''' </summary>
 Public Class ImageConvTests
     Private Shared Function Filled(ByVal c As Color, Optional ByVal w As Integer = 20, Optional ByVal h As Integer = 10) As Bitmap
@@ -73,6 +73,16 @@ Public Class ImageConvTests
         Using r As Bitmap = CImageConv.ConvImage(grey, 1, CImageConv.eディザ.ディザなし, 3)
             Assert.Equal(16, Whites(r))
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' SetLevel with a black point above 0 (20, 120, 220): the white point itself becomes white.
+    ''' </summary>
+    <Fact>
+    Public Sub SetLevelTakesTheWhitePointToWhite()
+        Dim b As Bitmap = Filled(Color.FromArgb(220, 220, 220))
+        Assert.True(CImageConv.SetLevel(b, 0, 20, 120, 220))
+        Assert.Equal(255, b.GetPixel(3, 3).R)
     End Sub
 
     <Theory>
