@@ -103,7 +103,7 @@ Partial Public Class CiNonome
             gr.Clear(Parent.MeTilOption.背景色)
             For Each elment As sElament In Elaments
                 Dim tmpSrcBmp As Bitmap = GetSrcImage(elment.Index)
-                gr.DrawImage(tmpSrcBmp, elment.descRect, elment.srcRect, GraphicsUnit.Pixel)
+                If tmpSrcBmp IsNot Nothing Then gr.DrawImage(tmpSrcBmp, elment.descRect, elment.srcRect, GraphicsUnit.Pixel)
             Next
             gr.Dispose()
             Return tmpBmp
@@ -136,11 +136,19 @@ Partial Public Class CiNonome
                 If tmpData Is Nothing Then Return Nothing
                 strmData = New IO.MemoryStream(tmpData)
             End If
+            Dim tmpImage As Bitmap
             Try
-                Parent.curImage = Bitmap.FromStream(strmData)
+                ' GDI+ reads a decoded image's stream again when it draws, so the cache keeps a copy
+                ' that outlives the stream closed below.
+                Using tmpSrc As Image = Bitmap.FromStream(strmData)
+                    tmpImage = New Bitmap(tmpSrc)
+                End Using
             Catch ex As Exception
+                strmData.Close()
                 Return Nothing
             End Try
+            If Parent.curImage IsNot Nothing Then Parent.curImage.Dispose()
+            Parent.curImage = tmpImage
             strmData.Close()
             strmData.Dispose()
             ' The cache is updated only after a successful decode.
@@ -203,7 +211,7 @@ Partial Public Class CiNonome
             If Parent.bTategaki Then
                 Return cur.X < Parent.yohakuR
             Else
-                Return cur.Y > Parent.Height - Parent.yohakuR - (Parent.MojiWidth + Parent.SkipWidth)
+                Return cur.Y > Parent.Height - Parent.yohakuD - (Parent.MojiHeight + Parent.SkipHeight)
             End If
 
         End Function
@@ -274,7 +282,7 @@ Partial Public Class CiNonome
                             If curPage.CrLf(False) Then 'ノーム飛(ページ)を作る
                                 curPage = NewPage()
                             End If
-                            If comp.IsAddCr AndAlso (curPage.CrLf(False)) Then  'ノーム飛(ページ)を作る
+                            If comp.IsAddCr AndAlso (curPage.CrLf(True)) Then  'ノーム飛(ページ)を作る
                                 curPage = NewPage()
                             End If
                         End If

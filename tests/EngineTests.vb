@@ -126,7 +126,8 @@ Public Class EngineTests
 
     ''' <summary>
     ''' iNonome layout (CiNonome.Analyze2Page): the analysed page's characters go cell by cell into
-    ''' columns of 200x300 pages, right to left, and a page is rendered from the source file.
+    ''' columns of 200x300 pages, right to left, and a page is rendered from the source file; a
+    ''' line's added break (IsAddCr) and a source that cannot be read.
     ''' </summary>
     <Fact>
     Public Sub NonomeLaysTheCharactersOntoPages()
@@ -151,6 +152,19 @@ Public Class EngineTests
                 Assert.True(img.GetPixel(171, 40).GetBrightness < 0.5)
                 Assert.True(img.GetPixel(170 + HoleOf(0).X + 1, 38 + HoleOf(0).Y + 1).GetBrightness > 0.5)
                 Assert.True(img.GetPixel(175, 20).GetBrightness > 0.5)
+            End Using
+
+            ' A line marked IsAddCr is followed by an empty column: the first page holds 11 cells
+            ' fewer than 58. A second source whose file is missing lays out the same cells, which
+            ' are left blank on its pages.
+            CType(a.GroupList.Cast(Of CGroup).First(Function(g) g.GroupStatus = CGroup.eGroupStatus.Text).CompTategaki(0), CCompTate).IsAddCr = True
+            png = New CiNonome(a.Setting, New CMeTilOption, New CDocInfo.sDocInfo, 200, 300)
+            png.Analyze2Page(a, a.GroupList, a.EstSize, fi)
+            fi.Filename = "missing.png"
+            png.Analyze2Page(a, a.GroupList, a.EstSize, fi)
+            Assert.Equal("47,66,12,47,66,12,0", String.Join(",", png.Pages.Cast(Of CiNonome.CPageInfo).Select(Function(p) p.Elaments.Count)))
+            Using img As Bitmap = CType(png.Pages(png.Pages.Count - 2), CiNonome.CPageInfo).GetPageImage()
+                Assert.True(img.GetPixel(171, 40).GetBrightness > 0.5)
             End Using
         Finally
             Directory.Delete(dir, True)
