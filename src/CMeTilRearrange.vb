@@ -299,8 +299,8 @@ Partial Public Class CMeTilRearrange
                     Enabled = False
                 End If
                 IsPicture = True
+                ImageFit(NovelAnalyze.Image, GetPictureRect(rGroupList))
                 If bRelocation Then
-                    ImageFit(NovelAnalyze.Image, GetPictureRect(rGroupList))
                     ' Color detection only matters for container formats, which have separate
                     ' settings for color pages; plain image formats always use the single setting.
                     If Setting.出力画像形式 = CMeTilSetting.e画像形式.複合 Or _
@@ -1192,8 +1192,8 @@ Partial Public Class CMeTilRearrange
                     If bDocFile = eDocMode.PDF Then ImageDoc.SetPdfPageInfo("")
                 Else
                     ' Each deferred page is forced to picture settings and, for container formats,
-                    ' re-checked for color before format, quality, depth and gray are chosen
-                    ' again.
+                    ' re-checked for color before format, quality, depth, dither and gray are
+                    ' chosen again.
                     IsPicture = True
                     Dim fileName As String = FilePath & "\" & Setting.連番先頭文字 & Format(SaveCount, New String("0"c, Setting.連番桁数))
                     If Setting.出力画像形式 = CMeTilSetting.e画像形式.複合 Or _
@@ -1203,6 +1203,7 @@ Partial Public Class CMeTilRearrange
                         MimeMode = GetMimeMode()
                         Quality = GetQuality()
                         ColorDepth = GetColorDepth()
+                        dither = GetDither()
                         Gray = GetGray()
                     Else
                         IsColor = False

@@ -1,5 +1,5 @@
 ''' <summary>
-''' CMeTilRearrange: the analysed page flowed into folder images of another size, as the
+''' CMeTilRearrange: the analysed page flowed into folder images (or a PDF) of another size, as the
 ''' conversion of the main window does it (StartRelocation, Relocation, EndRelocation).
 ''' </summary>
 Public Class RearrangeTests
@@ -75,6 +75,77 @@ Public Class RearrangeTests
         Finally
             Directory.Delete(outDir, True)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Relocates a text page, a page holding only a mid-grey picture and the text page again into
+    ''' 300x400 pages in d: a PDF (book.pdf) after a counting pass, as the main window makes it, or
+    ''' else folder images.
+    ''' </summary>
+    Private Shared Sub RelocateWithPicture(ByVal s As CMeTilSetting, ByVal d As String)
+        s.出力画像サイズ = New Size(300, 400)
+        Dim text As CMeTilAnalyze = EngineTests.Analyze(EngineTests.DrawTatePage(1, 3, 0, False))
+        Dim bmp As Bitmap = EngineTests.DrawTatePage(0, 3, 0, False)
+        Using g As Graphics = Graphics.FromImage(bmp), br As New SolidBrush(Color.FromArgb(100, 100, 100))
+            g.FillRectangle(br, 40, 100, 200, 260)
+        End Using
+        Dim pic As CMeTilAnalyze = EngineTests.Analyze(bmp)
+        Dim fi As New CImage2Doc.sFileInfo
+        Dim bPdf As Boolean = (s.出力画像形式 = CMeTilSetting.e画像形式.PDF)
+        fi.OutputMode = If(bPdf, CImage2Doc.eOutputMode.PDF, CImage2Doc.eOutputMode.File)
+        fi.BaseFilename = If(bPdf, d & "\book.pdf", d)
+        fi.width = 300 : fi.height = 400
+        Dim r As New CMeTilRearrange(s, New CMeTilOption, fi, TestFiles.BookInfo())
+        For Each bRelocation As Boolean In If(bPdf, {False, True}, {True})
+            Assert.True(r.StartRelocation(d, False, Nothing, bRelocation, 0))
+            For Each a As CMeTilAnalyze In {text, pic, text}
+                r.Relocation(a, a.GroupList, a.EstSize, "")
+            Next
+            r.EndRelocation()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A picture page placed at once (挿絵遅延配置 off) is counted for the PDF as it is drawn: the
+    ''' book has the text page, the picture and the next text page.
+    ''' </summary>
+    <Fact>
+    Public Sub PicturePagePlacedAtOnceIsAPageOfThePdf()
+        Dim s As CMeTilSetting = EngineTests.LoadSetting()
+        s.出力画像形式 = CMeTilSetting.e画像形式.PDF
+        s.挿絵遅延配置 = CMeTilSetting.eBool.なし
+        TestFiles.InTempDir(
+            Sub(d)
+                RelocateWithPicture(s, d)
+                Dim o As String = "", e As String = ""
+                Assert.Equal(0, TestFiles.Run("pdfinfo", """" & Path.Combine(d, "book.pdf") & """", o, e))
+                Assert.Matches("Pages:\s+3\n", o)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A deferred picture in mixed output (複合) is saved with the picture pages' dither: its mid
+    ''' grey at 1 bit with パターンディザ comes out in rows of black and white, where the text pages'
+    ''' plain threshold would make it black.
+    ''' </summary>
+    <Fact>
+    Public Sub DeferredPictureTakesThePicturePagesDither()
+        Dim s As CMeTilSetting = EngineTests.LoadSetting()
+        s.出力画像形式 = CMeTilSetting.e画像形式.複合
+        s.挿絵遅延配置 = CMeTilSetting.eBool.あり
+        s.挿絵ページ_画像形式 = CMeTilSetting.e画像形式2.PNG
+        s.挿絵ページ_色深度 = CMeTilSetting.e色深度.C1bit
+        s.挿絵ページ_ディザ = CMeTilSetting.eディザ.パターンディザ
+        s.本文ページ_ディザ = CMeTilSetting.eディザ.ディザなし
+        TestFiles.InTempDir(
+            Sub(d)
+                RelocateWithPicture(s, d)
+                Dim files As String() = Directory.GetFiles(d).OrderBy(Function(f) f).ToArray
+                Assert.Equal(3, files.Length)
+                Using bmp As New Bitmap(files(1))
+                    Assert.NotEqual(bmp.GetPixel(150, 200).R, bmp.GetPixel(150, 201).R)
+                End Using
+            End Sub)
     End Sub
 
     ''' <summary>
