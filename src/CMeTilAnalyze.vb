@@ -2510,8 +2510,8 @@ Partial Public Class CMeTilAnalyze
         For y = 0 To Image.Height - 1
             pos = MyStride * y + ch
             For x = 0 To Image.Width - 1
-                pos += MyBitWide
                 Hist(BitImage(pos)) += 1
+                pos += MyBitWide
             Next x
         Next y
         '↓黒の最小・最大、１／２を求める

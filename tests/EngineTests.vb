@@ -238,4 +238,29 @@ Public Class EngineTests
                 Next
         End Select
     End Sub
+
+    ''' <summary>
+    ''' The engine's helpers on plain input: automatic levels on channel G of a page whose rows have no
+    ''' padding.
+    ''' </summary>
+    <Theory>
+    <InlineData("autolevel")>
+    Public Sub EngineHelpers(ByVal rCase As String)
+        Dim s As CMeTilSetting = LoadSetting()
+        Dim a As New CMeTilAnalyze(s, New CMeTilOption)
+        Select Case rCase
+            Case "autolevel"
+                Dim file As String = Path.Combine(Path.GetTempPath(), "metil_level_" & Guid.NewGuid.ToString("N") & ".png")
+                Using bmp As Bitmap = DrawTatePage(1, 3, 0, False)
+                    bmp.Save(file, Imaging.ImageFormat.Png)
+                End Using
+                s.自動レベル調整 = CMeTilSetting.eBool.あり
+                s.モノクロ評価CH = CMeTilSetting.eCH.G
+                Try
+                    Assert.True(a.Load(file, False))
+                Finally
+                    IO.File.Delete(file)
+                End Try
+        End Select
+    End Sub
 End Class
