@@ -2342,7 +2342,7 @@ Partial Public Class CMeTilAnalyze
                     For n = 0 To 2
                         If sPos >= 0 And dPos >= 0 And sPos <= smya And dPos <= dmya Then
                             BitImage(dPos) = src.BitImage(sPos)
-                            dPos += 1
+                            dPos += 1 : sPos += 1
                         End If
                     Next
                 End If

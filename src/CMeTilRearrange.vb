@@ -898,7 +898,7 @@ Partial Public Class CMeTilRearrange
                             If sp >= 0 And dp >= 0 Then
                                 If sp <= SrcH And dp <= DescH Then
                                     BitImage(dp) = src.BitImage(sp)
-                                    dp += 1
+                                    dp += 1 : sp += 1
 
                                 End If
                             End If

@@ -241,10 +241,11 @@ Public Class EngineTests
 
     ''' <summary>
     ''' The engine's helpers on plain input: automatic levels on channel G of a page whose rows have no
-    ''' padding.
+    ''' padding; the byte copies of a coloured region.
     ''' </summary>
     <Theory>
     <InlineData("autolevel")>
+    <InlineData("blt")>
     Public Sub EngineHelpers(ByVal rCase As String)
         Dim s As CMeTilSetting = LoadSetting()
         Dim a As New CMeTilAnalyze(s, New CMeTilOption)
@@ -261,6 +262,24 @@ Public Class EngineTests
                 Finally
                     IO.File.Delete(file)
                 End Try
+            Case "blt"
+                Dim src As New CMeTilAnalyze(s, New CMeTilOption)
+                src.Init(8, 8)
+                Using g As Graphics = Graphics.FromImage(src.Image)
+                    g.Clear(Color.FromArgb(200, 100, 50))
+                End Using
+                src.ToBitImage()
+                a.Init(8, 8)
+                a.ImageBlt(src, New Rectangle(0, 0, 4, 4), 2, 2)
+                a.Refresh()
+                Assert.Equal(Color.FromArgb(200, 100, 50).ToArgb, a.Image.GetPixel(3, 3).ToArgb)
+                ' The output page's byte copy (CMeTilRearrange) of the same region.
+                Dim r As New CMeTilRearrange(s, New CMeTilOption, New CImage2Doc.sFileInfo, New CDocInfo.sDocInfo)
+                r.bRelocation = True : r.m_OutWork = New Bitmap(8, 8, Imaging.PixelFormat.Format24bppRgb)
+                r.OutWork2Bit()
+                r.ImageBlt(src, New Rectangle(0, 0, 4, 4), 2, 2)
+                r.Bit2OutWork()
+                Assert.Equal(Color.FromArgb(200, 100, 50).ToArgb, r.m_OutWork.GetPixel(3, 3).ToArgb)
         End Select
     End Sub
 End Class
