@@ -599,8 +599,8 @@ Partial Public Class CMeTilAnalyze
         Dim i As Integer
         Dim isRm As Boolean = False
         Do
+            isRm = False
             For i = 0 To rTate.Count - 1
-                isRm = False
                 PreTate = CType(rTate(i), CPreTate)
                 If Not PreTate.IsVisible Then
                     rTate.RemoveAt(i)

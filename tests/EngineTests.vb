@@ -241,11 +241,13 @@ Public Class EngineTests
 
     ''' <summary>
     ''' The engine's helpers on plain input: automatic levels on channel G of a page whose rows have no
-    ''' padding; the byte copies of a coloured region.
+    ''' padding; the byte copies of a coloured region; removing the only line candidate, which is
+    ''' invisible.
     ''' </summary>
     <Theory>
     <InlineData("autolevel")>
     <InlineData("blt")>
+    <InlineData("dust")>
     Public Sub EngineHelpers(ByVal rCase As String)
         Dim s As CMeTilSetting = LoadSetting()
         Dim a As New CMeTilAnalyze(s, New CMeTilOption)
@@ -280,6 +282,10 @@ Public Class EngineTests
                 r.ImageBlt(src, New Rectangle(0, 0, 4, 4), 2, 2)
                 r.Bit2OutWork()
                 Assert.Equal(Color.FromArgb(200, 100, 50).ToArgb, r.m_OutWork.GetPixel(3, 3).ToArgb)
+            Case "dust"
+                Dim list As New ArrayList From {New CPreTate(New Rectangle(0, 0, 5, 5)) With {.IsVisible = False}}
+                Assert.True(Threading.Tasks.Task.Run(Sub() a.ReaseDustTate(list)).Wait(5000))
+                Assert.Empty(list)
         End Select
     End Sub
 End Class
