@@ -145,6 +145,9 @@ Partial Public Class CMeTilAnalyze
     Public Class CTestMoji
         Public Rect As Rectangle
         Public TestStatus As eTestStatus = eTestStatus.Unknown
+        Sub New()
+
+        End Sub
         Sub New(rRect As Rectangle, rTestStatus As eTestStatus)
             Rect = rRect : TestStatus = rTestStatus
         End Sub

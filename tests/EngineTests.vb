@@ -240,14 +240,15 @@ Public Class EngineTests
     End Sub
 
     ''' <summary>
-    ''' The engine's helpers on plain input: automatic levels on channel G of a page whose rows have no
-    ''' padding; the byte copies of a coloured region; removing the only line candidate, which is
-    ''' invisible.
+    ''' The engine's helpers on plain input: automatic levels on channel G of a page whose rows have
+    ''' no padding; the byte copies of a coloured region; removing the only line candidate, which is
+    ''' invisible; XML serialization of a group holding a line candidate.
     ''' </summary>
     <Theory>
     <InlineData("autolevel")>
     <InlineData("blt")>
     <InlineData("dust")>
+    <InlineData("xml")>
     Public Sub EngineHelpers(ByVal rCase As String)
         Dim s As CMeTilSetting = LoadSetting()
         Dim a As New CMeTilAnalyze(s, New CMeTilOption)
@@ -286,6 +287,15 @@ Public Class EngineTests
                 Dim list As New ArrayList From {New CPreTate(New Rectangle(0, 0, 5, 5)) With {.IsVisible = False}}
                 Assert.True(Threading.Tasks.Task.Run(Sub() a.ReaseDustTate(list)).Wait(5000))
                 Assert.Empty(list)
+            Case "xml"
+                Dim grp As New CGroup(New Rectangle(1, 2, 3, 4), CGroup.eGroupStatus.Text)
+                grp.PreTategaki.Add(New CPreTate(New Rectangle(1, 2, 3, 4)))
+                Dim xs As New Xml.Serialization.XmlSerializer(GetType(CGroup))
+                Using ms As New MemoryStream
+                    xs.Serialize(ms, grp)
+                    ms.Position = 0
+                    Assert.Equal(New Rectangle(1, 2, 3, 4), CType(CType(xs.Deserialize(ms), CGroup).PreTategaki(0), CPreTate).Rect)
+                End Using
         End Select
     End Sub
 End Class
