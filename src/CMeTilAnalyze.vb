@@ -1699,9 +1699,8 @@ Partial Public Class CMeTilAnalyze
         Catch ex As Exception
             IsLoad = False
         End Try
-        ' Closing happens before the success check, so a failed decode still releases the stream.
-        fs.Close() : fs.Dispose()
-        If Not IsLoad Then Return False
+        ' A failed decode releases the stream here; a decoded picture needs it until it is drawn.
+        If Not IsLoad Then fs.Close() : fs.Dispose() : Return False
         ' The old Image is disposed only once the new one has decoded.
         If Not Me.Image Is Nothing Then Me.Image.Dispose()
 
@@ -1724,6 +1723,7 @@ Partial Public Class CMeTilAnalyze
         g.InterpolationMode = InterpolationMode.Default
         g.Dispose()
         img.Dispose()
+        fs.Close() : fs.Dispose()
         ToBitImage()
         ' The stretch works on BitImage, so FromBitImage copies it back to keep Image and the
         ' bytes in step.
