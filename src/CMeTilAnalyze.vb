@@ -2221,7 +2221,7 @@ Partial Public Class CMeTilAnalyze
         Dim x As Integer
         Dim y As Integer
         Dim b As Boolean
-        x0 = rSrcRect.Left : xa = rSrcRect.Right : y0 = rSrcRect.Top : ya = rSrcRect.Bottom - 1
+        x0 = rSrcRect.Left : xa = rSrcRect.Right - 1 : y0 = rSrcRect.Top : ya = rSrcRect.Bottom - 1
         ''横↓
         '外枠探し
         Dim rTate As Integer
