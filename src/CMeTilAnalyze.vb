@@ -145,6 +145,9 @@ Partial Public Class CMeTilAnalyze
     Public Class CTestMoji
         Public Rect As Rectangle
         Public TestStatus As eTestStatus = eTestStatus.Unknown
+        Sub New()
+
+        End Sub
         Sub New(rRect As Rectangle, rTestStatus As eTestStatus)
             Rect = rRect : TestStatus = rTestStatus
         End Sub
@@ -599,8 +602,8 @@ Partial Public Class CMeTilAnalyze
         Dim i As Integer
         Dim isRm As Boolean = False
         Do
+            isRm = False
             For i = 0 To rTate.Count - 1
-                isRm = False
                 PreTate = CType(rTate(i), CPreTate)
                 If Not PreTate.IsVisible Then
                     rTate.RemoveAt(i)
@@ -1696,9 +1699,8 @@ Partial Public Class CMeTilAnalyze
         Catch ex As Exception
             IsLoad = False
         End Try
-        ' Closing happens before the success check, so a failed decode still releases the stream.
-        fs.Close() : fs.Dispose()
-        If Not IsLoad Then Return False
+        ' A failed decode releases the stream here; a decoded picture needs it until it is drawn.
+        If Not IsLoad Then fs.Close() : fs.Dispose() : Return False
         ' The old Image is disposed only once the new one has decoded.
         If Not Me.Image Is Nothing Then Me.Image.Dispose()
 
@@ -1721,6 +1723,7 @@ Partial Public Class CMeTilAnalyze
         g.InterpolationMode = InterpolationMode.Default
         g.Dispose()
         img.Dispose()
+        fs.Close() : fs.Dispose()
         ToBitImage()
         ' The stretch works on BitImage, so FromBitImage copies it back to keep Image and the
         ' bytes in step.
@@ -2218,7 +2221,7 @@ Partial Public Class CMeTilAnalyze
         Dim x As Integer
         Dim y As Integer
         Dim b As Boolean
-        x0 = rSrcRect.Left : xa = rSrcRect.Right : y0 = rSrcRect.Top : ya = rSrcRect.Bottom - 1
+        x0 = rSrcRect.Left : xa = rSrcRect.Right - 1 : y0 = rSrcRect.Top : ya = rSrcRect.Bottom - 1
         ''横↓
         '外枠探し
         Dim rTate As Integer
@@ -2342,7 +2345,7 @@ Partial Public Class CMeTilAnalyze
                     For n = 0 To 2
                         If sPos >= 0 And dPos >= 0 And sPos <= smya And dPos <= dmya Then
                             BitImage(dPos) = src.BitImage(sPos)
-                            dPos += 1
+                            dPos += 1 : sPos += 1
                         End If
                     Next
                 End If
@@ -2510,8 +2513,8 @@ Partial Public Class CMeTilAnalyze
         For y = 0 To Image.Height - 1
             pos = MyStride * y + ch
             For x = 0 To Image.Width - 1
-                pos += MyBitWide
                 Hist(BitImage(pos)) += 1
+                pos += MyBitWide
             Next x
         Next y
         '↓黒の最小・最大、１／２を求める

@@ -252,4 +252,64 @@ Public Class EngineTests
                 Next
         End Select
     End Sub
+
+    ''' <summary>
+    ''' The engine's helpers on plain input: automatic levels on channel G of a page whose rows have
+    ''' no padding; the byte copies of a coloured region; removing the only line candidate, which is
+    ''' invisible; XML serialization of a group holding a line candidate.
+    ''' </summary>
+    <Theory>
+    <InlineData("autolevel")>
+    <InlineData("blt")>
+    <InlineData("dust")>
+    <InlineData("xml")>
+    Public Sub EngineHelpers(ByVal rCase As String)
+        Dim s As CMeTilSetting = LoadSetting()
+        Dim a As New CMeTilAnalyze(s, New CMeTilOption)
+        Select Case rCase
+            Case "autolevel"
+                Dim file As String = Path.Combine(Path.GetTempPath(), "metil_level_" & Guid.NewGuid.ToString("N") & ".png")
+                Using bmp As Bitmap = DrawTatePage(1, 3, 0, False)
+                    bmp.Save(file, Imaging.ImageFormat.Png)
+                End Using
+                s.自動レベル調整 = CMeTilSetting.eBool.あり
+                s.モノクロ評価CH = CMeTilSetting.eCH.G
+                Try
+                    Assert.True(a.Load(file, False))
+                Finally
+                    IO.File.Delete(file)
+                End Try
+            Case "blt"
+                Dim src As New CMeTilAnalyze(s, New CMeTilOption)
+                src.Init(8, 8)
+                Using g As Graphics = Graphics.FromImage(src.Image)
+                    g.Clear(Color.FromArgb(200, 100, 50))
+                End Using
+                src.ToBitImage()
+                a.Init(8, 8)
+                a.ImageBlt(src, New Rectangle(0, 0, 4, 4), 2, 2)
+                a.Refresh()
+                Assert.Equal(Color.FromArgb(200, 100, 50).ToArgb, a.Image.GetPixel(3, 3).ToArgb)
+                ' The output page's byte copy (CMeTilRearrange) of the same region.
+                Dim r As New CMeTilRearrange(s, New CMeTilOption, New CImage2Doc.sFileInfo, New CDocInfo.sDocInfo)
+                r.bRelocation = True : r.m_OutWork = New Bitmap(8, 8, Imaging.PixelFormat.Format24bppRgb)
+                r.OutWork2Bit()
+                r.ImageBlt(src, New Rectangle(0, 0, 4, 4), 2, 2)
+                r.Bit2OutWork()
+                Assert.Equal(Color.FromArgb(200, 100, 50).ToArgb, r.m_OutWork.GetPixel(3, 3).ToArgb)
+            Case "dust"
+                Dim list As New ArrayList From {New CPreTate(New Rectangle(0, 0, 5, 5)) With {.IsVisible = False}}
+                Assert.True(Threading.Tasks.Task.Run(Sub() a.ReaseDustTate(list)).Wait(5000))
+                Assert.Empty(list)
+            Case "xml"
+                Dim grp As New CGroup(New Rectangle(1, 2, 3, 4), CGroup.eGroupStatus.Text)
+                grp.PreTategaki.Add(New CPreTate(New Rectangle(1, 2, 3, 4)))
+                Dim xs As New Xml.Serialization.XmlSerializer(GetType(CGroup))
+                Using ms As New MemoryStream
+                    xs.Serialize(ms, grp)
+                    ms.Position = 0
+                    Assert.Equal(New Rectangle(1, 2, 3, 4), CType(CType(xs.Deserialize(ms), CGroup).PreTategaki(0), CPreTate).Rect)
+                End Using
+        End Select
+    End Sub
 End Class
