@@ -35,8 +35,9 @@ Public Class CPDF
 
     Public Sub SetPageInfo(ByVal memo As String, ByVal width As Int32, ByVal height As Int32)
         ' StartPDF and MakeOutline split this record on commas and read its fields by position: 0
-        ' is the index, 1 the memo, 2 the width and 3 the height.
-        Me.PageInfos.Add(Me.SaveCount.ToString + "," + memo + "," + width.ToString + "," + height.ToString)
+        ' is the index, 1 the width, 2 the height and 3 the memo. The memo comes last and is split
+        ' off with a limit of 4, so commas inside it stay in it.
+        Me.PageInfos.Add(Me.SaveCount.ToString + "," + width.ToString + "," + height.ToString + "," + memo)
         Me.SaveCount += 1
     End Sub
 
@@ -104,15 +105,15 @@ Public Class CPDF
 		ObjectIndex += 1
 		ReDim Preserve ObjectPosArray(ObjectIndex)
 
-		Dim page As UInt16
+		Dim page As Int32
 		Dim PageNo As Int32
 		Dim Memo As String
 		Dim Width, Height As String
 		For page = (0) To (m_ImageCount - 1)
 			PageNo = PageInfos.Item(page).split(",")(0)
-			Memo = PageInfos.Item(page).split(",")(1)
-			Width = PageInfos.Item(page).split(",")(2)
-			Height = PageInfos.Item(page).split(",")(3)
+			Memo = Split(PageInfos.Item(page), ",", 4)(3)
+			Width = PageInfos.Item(page).split(",")(1)
+			Height = PageInfos.Item(page).split(",")(2)
 
 			ObjectPosArray(ObjectIndex) = CUInt(m_AStream.Position)
 
@@ -218,8 +219,8 @@ Public Class CPDF
 
         ObjectIndex += 1
         ReDim Preserve ObjectPosArray(ObjectIndex)
-        ' This slot holds where the xref begins. Write_CrossReferenceTable lists it and startxref
-        ' prints it.
+        ' This slot holds where the xref begins. Write_CrossReferenceTable lists the slots before
+        ' it and startxref prints it.
         ObjectPosArray((ObjectIndex)) = CUInt(m_AStream.Position)
 
 
@@ -274,7 +275,7 @@ Public Class CPDF
         MemoS = New System.IO.MemoryStream
         Img.Save(MemoS, Encoder, QualityEncoder)
         MemoS.Close()
-        Image2JpegBuff = MemoS.GetBuffer
+        Image2JpegBuff = MemoS.ToArray
     End Function
     ''' <summary>
     ''' Compresses the buffer from CImageConv.ConvBuff at the best zlib compression, for use with
@@ -295,7 +296,7 @@ Public Class CPDF
         ' been written to Away.
         z.Close()
         Away.Close()
-        Image2ZlibBuff = Away.GetBuffer
+        Image2ZlibBuff = Away.ToArray
     End Function
     ''' <summary>
     ''' Copies in 2000-byte chunks until Read returns 0, then flushes the output.
@@ -376,13 +377,14 @@ Public Class CPDF
     '　cross reference table
     '######################################################################
     Private Sub Write_CrossReferenceTable(ByRef AStream As System.IO.FileStream, ByRef ObjectPosArray() As UInt32, ByVal count As Int32)
-        'size = count(0からカウントする)+2
+        'size = count(0からカウントする)+1
         FPrintF(AStream, "xref" + vbCrLf)
-        ' Lists count + 2 entries: the free entry plus slots 0 through count. For example, count
-        ' 11 gives "0 13".
-        FPrintF(AStream, "0 " & (count + 2).ToString + " " + vbCrLf)
+        ' Lists count + 1 entries: the free entry plus slots 0 through count - 1 (objects 1 to
+        ' count). Slot count holds this table's own offset and is not an object. For example,
+        ' count 11 gives "0 12", matching the trailer's /Size.
+        FPrintF(AStream, "0 " & (count + 1).ToString + " " + vbCrLf)
         FPrintF(AStream, "0000000000 65535 f" + vbCrLf)
-        For I As Int32 = 0 To count
+        For I As Int32 = 0 To count - 1
             FPrintF(AStream, ObjectPosArray(I).ToString("0000000000") & " 00000 n" + vbCrLf)
         Next I
     End Sub
@@ -433,9 +435,9 @@ Public Class CPDF
         ReDim Preserve ObjectPosArray(ObjectIndex)
     End Sub
     ''' <summary>
-    ''' Returns a literal string in parentheses when every character has a non-negative Asc value.
-    ''' Otherwise it returns a hex string: FFFE followed by each UTF-16 little-endian byte as two
-    ''' hex digits. For example, U+3042 adds "4230". Nothing returns "&lt;&gt;".
+    ''' Returns a literal string in parentheses, with \, ( and ) escaped, when every character is
+    ''' ASCII. Otherwise it returns a hex string: FEFF followed by each UTF-16 big-endian byte as two
+    ''' hex digits. For example, U+3042 adds "3042". Nothing returns "&lt;&gt;".
     ''' </summary>
     Private Function GetHexString(ByVal Text As String) As String
         If Text Is Nothing Then Return "<>"
@@ -443,19 +445,19 @@ Public Class CPDF
 
         Dim c As String
         For Each c In Text
-            If Asc(c) < 0 Then
+            If AscW(c) > &H7F Then
                 MJ = True
                 Exit For
             End If
         Next c
 
         If (MJ = False) Then
-            Return ("(" + Text + ")")
+            Return ("(" + Text.Replace("\", "\\").Replace("(", "\(").Replace(")", "\)") + ")")
         End If
-        GetHexString = "FFFE"
+        GetHexString = "FEFF"
         If (Text = "") Then Exit Function
 
-        Dim Buff() As Byte = System.Text.Encoding.Unicode.GetBytes(Text)
+        Dim Buff() As Byte = System.Text.Encoding.BigEndianUnicode.GetBytes(Text)
         For I As Int32 = 0 To Buff.Length - 1
             Dim Str As String
             Str = Hex(Buff(I))
@@ -509,8 +511,8 @@ Public Class CPDF
         Dim I As Int32
         Dim RealPages As New System.Collections.ArrayList
         For Each strx As String In PageInfos
-            Dim wrk() As String = Split(strx, ",")
-            If Trim(wrk(1)) <> "" Then
+            Dim wrk() As String = Split(strx, ",", 4)
+            If Trim(wrk(3)) <> "" Then
                 RealPages.Add(strx)
             End If
         Next
@@ -566,9 +568,9 @@ Public Class CPDF
         For Page = (0) To CType(RealPages.Count - 1, UInt16)
 
             ObjectNumber = RealPages.Item(Page).split(",")(0)
-            Memo = RealPages.Item(Page).split(",")(1)
-            Width = RealPages.Item(Page).split(",")(2)
-            Height = RealPages.Item(Page).split(",")(3)
+            Memo = Split(RealPages.Item(Page), ",", 4)(3)
+            Width = RealPages.Item(Page).split(",")(1)
+            Height = RealPages.Item(Page).split(",")(2)
 
             ObjectPosArray(ObjectIndex) = CUInt(AStream.Position())
             FPrintF(AStream, "" + (ObjectIndex + 1).ToString + " 0 obj" & vbCrLf)

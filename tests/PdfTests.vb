@@ -90,4 +90,40 @@ Public Class PdfTests
                 Assert.Equal(expected.ToArray, FlatePixels(File.ReadAllBytes(fn)))
             End Sub)
     End Sub
+
+    ''' <summary>
+    ''' A page memo with a comma and a Japanese title: the first cross-reference table lists each
+    ''' object once (as many entries as the trailer's /Size, each at its "n 0 obj"), the page keeps
+    ''' its size, the bookmark its whole memo, and the title is written as PDF text (FEFF, then
+    ''' UTF-16 big-endian).
+    ''' </summary>
+    <Fact>
+    Public Sub CommaMemoAndJapaneseTitleMakeAWellFormedPdf()
+        TestFiles.InTempDir(
+            Sub(d)
+                Dim fn As String = Path.Combine(d, "memo.pdf")
+                Dim pdf As New CPDF
+                pdf.SetPageInfo("第一章,猫", 16, 8)
+                Assert.True(pdf.StartPDF(TestFiles.BookInfo(), False, fn))
+                pdf.Image2Doc(Ramp(), CImageConv.eMime.PNG, 80, 8, CImageConv.eディザ.ディザなし, 3)
+                pdf.EndPDF()
+
+                Dim raw As String = System.Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(fn))
+                Dim x As Integer = raw.IndexOf("xref" & vbCrLf)
+                Dim lines() As String = raw.Substring(x).Split({vbCrLf}, StringSplitOptions.None)
+                Dim n As Integer = CInt(lines(1).Split(" "c)(1))
+                Assert.Contains("/Size " & n & vbCrLf, raw.Substring(raw.IndexOf("trailer", x), 30))
+                For k As Integer = 1 To n - 1
+                    Assert.StartsWith(k & " 0 obj", raw.Substring(CInt(lines(k + 2).Substring(0, 10))))
+                Next
+
+                Dim o As String = "", e As String = ""
+                Assert.Equal(0, TestFiles.Run("pdfinfo", """" & fn & """", o, e))
+                Assert.Matches("Page size:\s+16 x 8 pts", o)
+                Assert.Equal(0, TestFiles.Run("pdftohtml", "-xml -i -stdout """ & fn & """", o, e))
+                Assert.Contains("<item page=""1"">第一章,猫</item>", o)
+                Dim hex As String = String.Concat(System.Text.Encoding.BigEndianUnicode.GetBytes("吾輩は猫である").Select(Function(b) b.ToString("X2")))
+                Assert.Contains("/Title <FEFF" & hex & ">", raw)
+            End Sub)
+    End Sub
 End Class
