@@ -109,10 +109,10 @@ Public Class CLRF
         oZos.Write(m_OriBuf, 0, m_OriBuf.Length)
         oZos.Flush()
         ' Closing the zlib stream finishes the deflate data, so every compressed byte is in ms2
-        ' before GetBuffer is called.
+        ' before ToArray takes exactly those bytes.
         oZos.Close()
         ms2.Close()
-        m_CompBuf = ms2.GetBuffer
+        m_CompBuf = ms2.ToArray
         ms2.Dispose()
 
         'ヘッダーの書き込み
@@ -180,6 +180,7 @@ Public Class CLRF
             g.Dispose()
             '最初のイメージの後にサムネイル化を書き込む
             WriteThumbnail(tgtImage, m_LrfHeader)
+            tgtImage.Dispose()
 
             WriteTagHeader()
             WriteTagFooter()
@@ -208,6 +209,7 @@ Public Class CLRF
             g.Dispose()
             '最初のイメージの後にサムネイル化を書き込む
             WriteThumbnail(tgtImage, m_LrfHeader)
+            tgtImage.Dispose()
 
             WriteTagHeader()
             WriteTagFooter()
@@ -742,9 +744,9 @@ Public Class CLRF
             Case CImageConv.eMime.JPEG
                 m_bw.Write(CType(&HF554, UShort))
                 m_bw.Write(CType(&H11, UShort))
-                ' For JPEG the Quality, Depth, dither and GrayMode arguments are not used. Fixed
-                ' values are passed instead.
-                buff = CImageConv.GetSaveImageBuff(Img, CImageConv.eMime.JPEG, 24, 0, CImageConv.eディザ.ディザなし, 0)
+                ' JPEG takes the caller's Quality at 24 bits; the Depth, dither and GrayMode
+                ' arguments are not used.
+                buff = CImageConv.GetSaveImageBuff(Img, CImageConv.eMime.JPEG, Quality, 24, CImageConv.eディザ.ディザなし, 0)
             Case CImageConv.eMime.GIF
                 m_bw.Write(CType(&HF554, UShort))
                 m_bw.Write(CType(&H14, UShort))
@@ -1231,15 +1233,16 @@ Public Class CLRF
     End Sub
 
     ''' <summary>
-    ''' Writes a JPEG of Img at the current position (quality argument 80) and records its type and
-    ''' size in lLrfHeader. It must run right after the book details so the thumbnail follows them
-    ''' in the file.
+    ''' Writes a JPEG of Img at a tenth of its size at the current position (quality argument 80)
+    ''' and records its type and size in lLrfHeader. It must run right after the book details so
+    ''' the thumbnail follows them in the file.
     ''' </summary>
     Public Function WriteThumbnail(ByVal Img As Bitmap, ByRef lLrfHeader As sLrfHeader) As Boolean
         Dim thum As Bitmap
         thum = Img.GetThumbnailImage(Img.Width / 10, Img.Height / 10, Nothing, IntPtr.Zero)
         Dim buf() As Byte
-        buf = CImageConv.GetSaveImageBuff(Img, CImageConv.eMime.JPEG, 80, 24, CImageConv.eディザ.ディザなし, 0)
+        buf = CImageConv.GetSaveImageBuff(thum, CImageConv.eMime.JPEG, 80, 24, CImageConv.eディザ.ディザなし, 0)
+        thum.Dispose()
         ' 0x11 is the same code WriteImageStream uses for JPEG.
         lLrfHeader.ThumbnailType = &H11
         ' lLrfHeader is ByRef, so these values reach m_LrfHeader, and the final header carries

@@ -47,4 +47,27 @@ Public Class LrfTests
                 Assert.Contains("No.722 MeTiltran", info)
             End Sub)
     End Sub
+
+    ''' <summary>
+    ''' A JPEG page is the page encoded at the caller's quality in 24 bits.
+    ''' </summary>
+    <Fact>
+    Public Sub JpegPageTakesTheCallersQuality()
+        TestFiles.InTempDir(
+            Sub(d)
+                Dim fn As String = Path.Combine(d, "jpeg.lrf")
+                Dim lrf As New CLRF
+                Dim expected() As Byte
+                Assert.True(lrf.StartLRF(TestFiles.BookInfo(), 60, 80, False, fn))
+                Using b As New Bitmap(60, 80), g As Graphics = Graphics.FromImage(b)
+                    g.Clear(Color.SkyBlue)
+                    g.FillEllipse(Brushes.Red, 10, 10, 40, 60)
+                    lrf.Image2Doc(b, CImageConv.eMime.JPEG, 95, 24, CImageConv.eディザ.ディザなし, 3, "")
+                    expected = CImageConv.GetSaveImageBuff(b, CImageConv.eMime.JPEG, 95, 24, CImageConv.eディザ.ディザなし, 0)
+                End Using
+                lrf.EndLRF()
+                Dim latin As System.Text.Encoding = System.Text.Encoding.GetEncoding(28591)
+                Assert.True(latin.GetString(File.ReadAllBytes(fn)).Contains(latin.GetString(expected)))
+            End Sub)
+    End Sub
 End Class
