@@ -118,7 +118,7 @@ Public Class CImage2Doc
                                                 intDocCount.ToString(New String("0", FileInfo.intSplitCol)) & ")"
                         DocInfo.Title += tmpSuff
                         DocInfo.TitleReading += tmpSuff
-                        DocInfo.BookID = "F" & Now.ToString("yyMMddHHmmss") & intDocCount.ToString("000")
+                        DocInfo.BookID = "F" & Now.ToString("yyMMddHHmmss") & ii.ToString("000")
                         ' Inserts the bind string and padded volume number before the extension:
                         ' with "_", "C:\out\book.pdf" becomes "C:\out\book_00002.pdf" for the
                         ' second volume.
@@ -177,7 +177,7 @@ Public Class CImage2Doc
     ''' <summary>
     ''' Writes one page and must follow StartDoc. Each successful call counts one page, and the
     ''' volume index advances by the same boundary rule as SetPdfPageInfo. It returns False only
-    ''' when archiving or temporary-file IO fails, and in that case the page is not counted.
+    ''' when archiving or file IO fails, and in that case the page is not counted.
     ''' </summary>
     Public Function Image2Doc(ByRef Img As Bitmap, ByVal filename As String, _
                               ByVal Mime As CImageConv.eMime, ByVal Quality As Integer, _
@@ -185,7 +185,9 @@ Public Class CImage2Doc
                               ByVal gray As Integer, ByVal memo As String) As Boolean
         If (intPageCount = 0) OrElse _
            (FileInfo.SplitLine > 0 AndAlso intPageCount Mod FileInfo.SplitLine = 0) Then
-            intDocIndex += 1
+            ' Taken from the page count, so a page that failed and is written again stays in its
+            ' volume.
+            intDocIndex = If(FileInfo.SplitLine > 0, intPageCount \ FileInfo.SplitLine, 0)
         End If
         ' The output name takes the extension of the chosen image format, whatever extension the
         ' caller passed.
@@ -217,7 +219,9 @@ Public Class CImage2Doc
                 Dim buff() As Byte = CImageConv.GetSaveImageBuff(Img, Mime, Quality, Depth, dither, gray)
                 Try
                     'ここでは同時確定しない  定義ファイルを作成する時に一括
-                    SetCompressMem(Arc.eArcMode.Lha, buff, ArcFilename, IO.Path.GetFileName(filename), FileInfo.strLHA_Comp, FileInfo.strZIP_Comp)
+                    If SetCompressMem(Arc.eArcMode.Lha, buff, ArcFilename, IO.Path.GetFileName(filename), FileInfo.strLHA_Comp, FileInfo.strZIP_Comp) = False Then
+                        Return False        '圧縮失敗
+                    End If
                 Catch ex As Exception
                     Return False
                 End Try
@@ -240,16 +244,16 @@ Public Class CImage2Doc
                 '一旦テンポラリに出力
                 sTmpPath &= "\" & IO.Path.GetFileName(filename)
                 Try
-                    Dim strm As New IO.FileStream(sTmpPath, IO.FileMode.Create, IO.FileAccess.Write)
-                    CImageConv.SaveImage(strm, Img, Mime, Quality, Depth, dither, gray)
-                    strm.Close()
-                    strm.Dispose()
+                    Using strm As New IO.FileStream(sTmpPath, IO.FileMode.Create, IO.FileAccess.Write)
+                        CImageConv.SaveImage(strm, Img, Mime, Quality, Depth, dither, gray)
+                    End Using
                     If SetCompressFile(Arc.eArcMode.Zip, sTmpPath, ArcFilename, IO.Path.GetFileName(filename), FileInfo.strLHA_Comp, FileInfo.strZIP_Comp) = False Then
                         Kill(sTmpPath)
                         Return False        '圧縮失敗
                     End If
                     Kill(sTmpPath)
                 Catch ex As Exception
+                    If IO.File.Exists(sTmpPath) Then IO.File.Delete(sTmpPath)
                     Return False            'ファイルIO出来ない
                 End Try
 
@@ -269,29 +273,28 @@ Public Class CImage2Doc
                 '一旦テンポラリに出力
                 sTmpPath &= "\" & IO.Path.GetFileName(filename)
                 Try
-                    Dim strm As New IO.FileStream(sTmpPath, IO.FileMode.Create, IO.FileAccess.Write)
-                    CImageConv.SaveImage(strm, Img, Mime, Quality, Depth, dither, gray)
-                    strm.Close()
-                    strm.Dispose()
+                    Using strm As New IO.FileStream(sTmpPath, IO.FileMode.Create, IO.FileAccess.Write)
+                        CImageConv.SaveImage(strm, Img, Mime, Quality, Depth, dither, gray)
+                    End Using
                     If SetCompressFile(Arc.eArcMode.SevenZip, sTmpPath, ArcFilename, IO.Path.GetFileName(filename), FileInfo.strLHA_Comp, FileInfo.strZIP_Comp) = False Then
                         Kill(sTmpPath)
                         Return False        '圧縮失敗
                     End If
                     Kill(sTmpPath)
                 Catch ex As Exception
+                    If IO.File.Exists(sTmpPath) Then IO.File.Delete(sTmpPath)
                     Return False            'ファイルIO出来ない
                 End Try
 
-            ' File mode writes straight to filename. IO errors are swallowed, so this mode still
-            ' returns True and counts the page.
+            ' File mode writes straight to filename. An IO error returns False and the page is not
+            ' counted.
             Case CImage2Doc.eOutputMode.File
                 Try
-                    Dim strm As New IO.FileStream(filename, IO.FileMode.Create, IO.FileAccess.Write)
-                    CImageConv.SaveImage(strm, Img, Mime, Quality, Depth, dither, gray)
-                    strm.Close()
-                    strm.Dispose()
+                    Using strm As New IO.FileStream(filename, IO.FileMode.Create, IO.FileAccess.Write)
+                        CImageConv.SaveImage(strm, Img, Mime, Quality, Depth, dither, gray)
+                    End Using
                 Catch ex As Exception
-                    '特に処理無し
+                    Return False            'ファイルIO出来ない
                 End Try
 
         End Select
@@ -331,8 +334,8 @@ Public Class CImage2Doc
     '文字列を入力し、パス名の末尾に"\"が無ければ追加する
     Friend Shared Function YenMark(ByVal txt As String) As String
         ' Checks only the last character, so "C:\out" gains a backslash and "C:\out\" is returned
-        ' unchanged.
-        If Mid(txt, txt.Length, 1) = "\" Then Return txt
+        ' unchanged. An empty folder (a file name with no folder) stays empty.
+        If txt = "" OrElse Mid(txt, txt.Length, 1) = "\" Then Return txt
         Return txt & "\"
     End Function
 

@@ -47,4 +47,23 @@ Public Class Image2DocTests
                 Assert.Equal(expected, String.Join("|", found))
             End Sub)
     End Sub
+
+    ''' <summary>
+    ''' A page that the LHA archiver cannot add (the archive's folder is missing) is not written.
+    ''' </summary>
+    <Fact>
+    Public Sub LhaPageTheArchiverRefusesFails()
+        TestFiles.InTempDir(
+            Sub(d)
+                Dim fi As CImage2Doc.sFileInfo
+                fi.OutputMode = CImage2Doc.eOutputMode.Lha
+                fi.BaseFilename = d & "\missing\book.lzh"
+                fi.strLHA_Comp = "2"
+                Dim doc As New CImage2Doc(fi, TestFiles.BookInfo())
+                Assert.True(doc.StartDoc())
+                Using b As New Bitmap(60, 80)
+                    Assert.False(doc.Image2Doc(b, d & "\00001.bmp", CImageConv.eMime.PNG, 80, 8, CImageConv.eディザ.ディザなし, 3, ""))
+                End Using
+            End Sub)
+    End Sub
 End Class
