@@ -71,8 +71,10 @@ Partial Public Class frmMetilMain
 					Next
 				End If
 				' The last slot is always hidden, because its contents have either moved up or
-				' were the entry being removed.
+				' were the entry being removed; its Tag is cleared so that a later erase moves no
+				' stale name up.
 				objMenuOutputs(8).Visible = False
+				objMenuOutputs(8).Tag = ""
 				m_Outputs.RemoveAt(i)
 				Exit For
 			End If

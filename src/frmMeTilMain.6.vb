@@ -248,8 +248,10 @@ Partial Public Class frmMetilMain
                         End If
                     Next
                 End If
-                ' After a full shift the last slot is a stale copy, so it is always hidden.
+                ' After a full shift the last slot is a stale copy, so it is always hidden, and its
+                ' Tag is cleared so that a later erase moves no stale name up.
                 objMenuInputs(8).Visible = False
+                objMenuInputs(8).Tag = ""
                 ' Only the first match is removed; Exit For stops the search so later duplicates
                 ' stay in the list.
                 m_Inputs.RemoveAt(i)
@@ -404,6 +406,7 @@ Partial Public Class frmMetilMain
                     Next
                 End If
                 objMenuArcFiles(8).Visible = False
+                objMenuArcFiles(8).Tag = ""
                 m_ArcFiles.RemoveAt(i)
                 Exit For
             End If

@@ -397,8 +397,9 @@ Partial Public Class frmMetilMain
                     Next
                 End If
                 ' The last slot is always hidden, since its entry has moved up or was the one
-                ' removed.
+                ' removed; its Tag is cleared so that a later erase moves no stale name up.
                 objMenuProjects(8).Visible = False
+                objMenuProjects(8).Tag = ""
 
                 m_Relocations.RemoveAt(i)
                 Exit Sub

@@ -349,9 +349,9 @@ Partial Public Class frmMetilMain
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the selected line with its right edge moved to the rightmost rubi of its
-    ''' characters. The line is rescanned and split into characters again, and it replaces the old
-    ''' line in its group while keeping the user's flags.
+    ''' Rebuilds the selected line with its right edge moved out to the rightmost rubi of its
+    ''' characters, where that lies beyond it. The line is rescanned and split into characters
+    ''' again, and it replaces the old line in its group while keeping the user's flags.
     ''' </summary>
     Private Sub btnLineRubiMelt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLineRubiMelt.Click
         If bLoading Or bBusy Then Exit Sub
@@ -363,10 +363,10 @@ Partial Public Class frmMetilMain
         'よってルビの右端を行幅右端とする。
         Dim nMoji As CCompMoji
         Dim nOnce As COnceMoji
-        Dim nRight As Integer = 0
+        Dim nRight As Integer = m_SelectObject.rect.Right
 
-        ' nRight becomes the largest Right over all rubi rectangles of all characters of the line.
-        ' Left, top and bottom stay those of the current line.
+        ' nRight becomes the largest Right over the line and all rubi rectangles of its characters,
+        ' so the line only widens. Left, top and bottom stay those of the current line.
         For Each nMoji In m_SelectObject.MojiList
             For Each nOnce In nMoji.RubiList
                 If nRight < nOnce.Rect.Right Then nRight = nOnce.Rect.Right

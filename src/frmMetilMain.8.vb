@@ -8,7 +8,8 @@ Partial Public Class frmMetilMain
     ''' Reads a Shift-JIS project file in three parts: a header of key,value lines ending at
     ''' FileCount, then exactly that many grid rows, then nested analysis records up to an EOF line.
     ''' It returns False without touching the grid or labels if the file cannot be opened, the first
-    ''' field is not MeTilTran, or no positive FileCount is found.
+    ''' field is not MeTilTran, or no positive FileCount is found; a file that breaks off after that
+    ''' returns False with the grid emptied.
     ''' </summary>
     Private Function LoadRelocation(ByVal Filename As String) As Boolean
 
@@ -94,63 +95,79 @@ Partial Public Class frmMetilMain
         Dim i As Integer
         Dim j As Integer
         Dim k As Integer
-        For i = 0 To counter - 1
-            work = SplitEX(s.ReadLine)
+        Try
+            For i = 0 To counter - 1
+                work = SplitEX(s.ReadLine)
 
-            ' Short rows are padded with empty strings up to index 13, so a row of 8 fields
-            ' (UBound 7) gets work(8) to work(13) set to "" and every mode can index without
-            ' running past the array.
-            If UBound(work) < 13 Then
-                j = UBound(work)
-                ReDim Preserve work(13)
-                For k = j + 1 To 13
-                    work(k) = ""
-                Next
-            End If
+                ' Short rows are padded with empty strings up to index 13, so a row of 8 fields
+                ' (UBound 7) gets work(8) to work(13) set to "" and every mode can index without
+                ' running past the array.
+                If UBound(work) < 13 Then
+                    j = UBound(work)
+                    ReDim Preserve work(13)
+                    For k = j + 1 To 13
+                        work(k) = ""
+                    Next
+                End If
 
-            ' Every mode yields 14 values per row; mode 0 fills column 11 with the Input path, 12
-            ' with "0" and 13 with "-", mode 1 moves field 11 into column 5, and mode 2 shifts
-            ' fields 3 to 9 one column right.
-            Select Case Mode
-                Case 0
-                    data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", "", work(3), work(4), work(5), work(6), work(7), str_in, "0", "-"})
-                Case 1
-                    data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(Me.CELL_PATH), work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(Me.CELL_NOMBRE)})
-                Case 2
-                    data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(Me.CELL_NOMBRE), work(Me.CELL_PATH)})
-                Case 3
-                    ' Mode 3 stores the split line as the row unchanged.
-                    data.Rows.Add(work)
-                Case Else
-                    'バージョン認証で区別すべき。
-            End Select
-        Next
-        Me.labMessage.Text = "プロジェクト読み込み中"
-        Me.labMessage.Visible = True
-        ' A fully transparent label docked to fill the form covers it while the analysis records
-        ' load.
-        Me.labMessage.BackColor = Color.FromArgb(0, 0, 0, 0)
-        Me.labMessage.Dock = DockStyle.Fill
-        ' The bar counts bytes of the file; LoadAnalyze sets it to the stream position, which
-        ' moves in buffer-sized steps, so progress advances in jumps.
-        Me.ProgressBar1.Maximum = CInt(s.BaseStream.Length)
-        Me.ProgressBar1.Value = 0
-        ' The old analysis list is dropped and collected before the new one is built.
-        Me.m_AnalyzeList = Nothing
-        GC.Collect()
-        Me.m_AnalyzeList = New System.Collections.ArrayList
-        ' Only AnalyzeCount and EOF lines are acted on; the loop has no other exit than an EOF
-        ' line.
-        Do
-            Dim value_1 As String = s.ReadLine
-            work = value_1.Split(","c)
-            Select Case Trim(work(0))
-                Case "AnalyzeCount"
-                    LoadAnalyze(s, CInt(work(1)), Me.m_AnalyzeList)
-                Case "EOF"
-                    Exit Do
-            End Select
-        Loop
+                ' Every mode yields 14 values per row; mode 0 fills column 11 with the Input path, 12
+                ' with "0" and 13 with "-", mode 1 moves field 11 into column 5, and mode 2 shifts
+                ' fields 3 to 9 one column right.
+                Select Case Mode
+                    Case 0
+                        data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", "", work(3), work(4), work(5), work(6), work(7), str_in, "0", "-"})
+                    Case 1
+                        data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(Me.CELL_PATH), work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(Me.CELL_NOMBRE)})
+                    Case 2
+                        data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(Me.CELL_NOMBRE), work(Me.CELL_PATH)})
+                    Case 3
+                        ' Mode 3 stores the split line as the row unchanged.
+                        data.Rows.Add(work)
+                    Case Else
+                        'バージョン認証で区別すべき。
+                End Select
+            Next
+            Me.labMessage.Text = "プロジェクト読み込み中"
+            Me.labMessage.Visible = True
+            ' A fully transparent label docked to fill the form covers it while the analysis records
+            ' load.
+            Me.labMessage.BackColor = Color.FromArgb(0, 0, 0, 0)
+            Me.labMessage.Dock = DockStyle.Fill
+            ' The bar counts bytes of the file; LoadAnalyze sets it to the stream position, which
+            ' moves in buffer-sized steps, so progress advances in jumps.
+            Me.ProgressBar1.Maximum = CInt(s.BaseStream.Length)
+            Me.ProgressBar1.Value = 0
+            ' The old analysis list is dropped and collected before the new one is built.
+            Me.m_AnalyzeList = Nothing
+            GC.Collect()
+            Me.m_AnalyzeList = New System.Collections.ArrayList
+            ' Only AnalyzeCount and EOF lines are acted on; the loop has no other exit than an EOF
+            ' line (a file without one ends in the Catch below).
+            Do
+                Dim value_1 As String = s.ReadLine
+                work = value_1.Split(","c)
+                Select Case Trim(work(0))
+                    Case "AnalyzeCount"
+                        LoadAnalyze(s, CInt(work(1)), Me.m_AnalyzeList)
+                    Case "EOF"
+                        Exit Do
+                End Select
+            Loop
+        Catch ex As Exception
+            ' A line that is missing (the file ends early or has no EOF line) or unreadable ends
+            ' the load as a failed one, with the file closed. The old analysis may be gone by
+            ' then, so the grid is emptied with it, its page leaves the view as in PreScan, and
+            ' the form is unlocked.
+            s.Close()
+            gridDir.DataSource = Nothing
+            m_SrcImage = Nothing
+            picView.BackgroundImage = Nothing
+            bLoading = False
+            Me.labMessage.Visible = False
+            Me.ProgressBar1.Value = 0
+            SetButton(True)
+            Return False
+        End Try
         s.Close()
         s = Nothing
 

@@ -195,4 +195,73 @@ Public Class ProjectFileTests
         Assert.True(MenuItem(f, "mnuFileOutput").Enabled)
         Assert.False(MenuItem(f, "mnuFileOutputs").Enabled)
     End Sub
+
+    ''' <summary>
+    ''' A project file that breaks off (here: no EOF line) is not loaded: the load returns False,
+    ''' the form is unlocked again and no grid row is left without its page analysis.
+    ''' </summary>
+    <Fact>
+    Public Sub ProjectFileCutShortFailsAndUnlocksTheForm()
+        Dim f As frmMetilMain = Scanned()
+        Dim fn As String = Path.Combine(m_Dir, "book.prj")
+        Assert.True(CBool(Invoke(f, "SaveRelocation", fn)))
+        Dim lines() As String = File.ReadAllLines(fn, Text.Encoding.GetEncoding("Shift-JIS"))
+        File.WriteAllLines(fn, lines.Take(lines.Length - 1), Text.Encoding.GetEncoding("Shift-JIS"))
+
+        Assert.False(CBool(Invoke(f, "LoadRelocation", fn)))
+        Assert.False(f.bLoading)
+        Assert.True(MenuItem(f, "mnuFile").Enabled)
+        Assert.True(Ctl(Of Button)(f, "btnInput").Enabled)
+        Assert.InRange(Grid(f).Rows.Count, 0, CType(Field(f, "m_AnalyzeList"), ArrayList).Count)
+    End Sub
+
+    ''' <summary>
+    ''' Two entries erased one after the other from a full recent list (output folders that could
+    ''' not be made; folders, archives and projects that could not be opened) leave the menu
+    ''' showing the list as it is, each name once.
+    ''' </summary>
+    <Fact>
+    Public Sub RecentMenusFollowTheirListAfterTwoErases()
+        Dim f As frmMetilMain = NewForm()
+        Invoke(f, "frmMetilMain_Load", f, EventArgs.Empty)
+        For Each kind As String() In {New String() {"Outputs", "Outputs", "EraseMenuOutput"}, New String() {"Inputs", "Inputs", "EraseMenuFile"},
+                                      New String() {"ArcFiles", "ArcFiles", "EraseMenuArc"}, New String() {"Relocations", "Projects", "EraseMenuProject"}}
+            For i As Integer = 1 To 9
+                Invoke(f, "Add" & kind(0), kind(0) & i, False)
+            Next
+            Invoke(f, kind(2), kind(0) & "1")
+            Invoke(f, kind(2), kind(0) & "2")
+            Dim shown As New ArrayList
+            For Each item As ToolStripMenuItem In CType(Field(f, "objMenu" & kind(1)), ToolStripMenuItem())
+                If item.Available Then shown.Add(item.Tag)
+            Next
+            Assert.Equal(CType(Field(f, "m_" & kind(0)), ArrayList).ToArray, shown.ToArray)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' 偽ルビ融合 widens the selected line over its ruby and never narrows it: a line that already
+    ''' covers its ruby keeps its right edge and its characters.
+    ''' </summary>
+    <Fact>
+    Public Sub RubiMeltWidensTheLineOverItsRubyOnly()
+        Dim f As frmMetilMain = Scanned()
+        Dim line As CCompTate = Nothing
+        Dim nRubiRight As Integer = 0
+        For Each c As CCompTate In CType(CType(Field(f, "m_GroupList"), ArrayList)(0), CGroup).CompTategaki
+            For Each m As CCompMoji In c.MojiList
+                For Each r As COnceMoji In m.RubiList
+                    line = c
+                    nRubiRight = Math.Max(nRubiRight, r.Rect.Right)
+                Next
+            Next
+        Next
+        line.Rect = Rectangle.FromLTRB(line.Rect.Left, line.Rect.Top, nRubiRight + 1, line.Rect.Bottom)
+        SetField(f, "m_SelectObject", line)
+        Invoke(f, "btnLineRubiMelt_Click", Nothing, EventArgs.Empty)
+
+        Dim melted As CCompTate = Field(f, "m_SelectObject")
+        Assert.Equal(nRubiRight + 1, melted.Rect.Right)
+        Assert.NotEmpty(melted.MojiList)
+    End Sub
 End Class
