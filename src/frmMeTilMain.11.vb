@@ -658,7 +658,7 @@ ByVal e As System.EventArgs) Handles btnPage_Line.Click, btnPage_Group.Click, bt
 		End If
 		If m_GroupList.Contains(m_SelectObject) Then
 			' DefaultButton2 makes No the default answer, so pressing Enter cancels the deletion.
-			If MsgBox("選択したグループを削除します。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, Nothing) = MsgBoxResult.No Then
+			If MsgBox("選択したグループを削除します。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question, Nothing) = MsgBoxResult.No Then
 				Exit Sub
 			End If
 			m_GroupList.Remove(m_SelectObject)

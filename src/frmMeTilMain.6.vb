@@ -72,7 +72,7 @@ Partial Public Class frmMetilMain
         End If
         ' The ID is a fixed prefix followed by the current time to the second, so two loads within
         ' the same second get the same ID.
-        DOC_DocInfo.BookID = "FBLP" & Now.ToString("yyMMddhhmmss")
+        DOC_DocInfo.BookID = "FBLP" & Now.ToString("yyMMddHHmmss")
 
         '[031205-1.235]↓
         If bTrimKakko Then
@@ -561,13 +561,14 @@ Partial Public Class frmMetilMain
                 dtop = rRect.Top
                 dbottom = rRect.Bottom
                 drightbtn = rRect.Right
-                ' A move outside the image is dropped but the key is still reported as handled.
-                ' With a width of 1000, a right edge of 999 is the largest accepted; Shift+Right
-                ' from there gives 1000, which is rejected.
+                ' A move outside the image, or a shrink to no width, is dropped but the key is
+                ' still reported as handled. With a width of 1000, a right edge of 999 is the
+                ' largest accepted; Shift+Right from there gives 1000, which is rejected.
                 If dleft < 0 Then Return True
                 If dtop < 0 Then Return True
                 If drightbtn >= m_Size.Width Then Return True
                 If dbottom >= m_Size.Height Then Return True
+                If drightbtn <= dleft Then Return True
                 ' Marks the page as edited before the rect is written, so the confirmation prompts
                 ' apply from the first keystroke.
                 Me.SetEditing(True)
@@ -608,8 +609,8 @@ Partial Public Class frmMetilMain
             End If
 
         ElseIf (keyData And Keys.KeyCode) = Keys.Up Then  'Keys.Up
-            ' Shift+Up reduces the height and a plain Up raises the group; the top must stay at 0
-            ' or more.
+            ' Shift+Up reduces the height, down to 1, and a plain Up raises the group; the top
+            ' must stay at 0 or more.
             If m_SelectObject Is Nothing Then Return False
             sTemp = m_SelectObject.GetType.ToString
             'add lines - v.0.08
@@ -628,6 +629,7 @@ Partial Public Class frmMetilMain
                 If dtop < 0 Then Return True
                 If drightbtn >= m_Size.Width Then Return True
                 If dbottom >= m_Size.Height Then Return True
+                If dbottom <= dtop Then Return True
                 Me.SetEditing(True)
                 m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, drightbtn, dbottom)
                 Call SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)

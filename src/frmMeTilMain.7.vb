@@ -305,7 +305,7 @@ NextGroup:
                                                     g.FillRectangle(sbr, ms.Rect)
                                                     sbr.Dispose()
                                                     If i > 0.5 Then
-                                                        g.DrawString(i.ToString("0.000"), fnt, New SolidBrush(Color.Blue), ms.Rect.Right, ms.Rect.Y)
+                                                        g.DrawString(i.ToString("0.000"), fnt, Brushes.Blue, ms.Rect.Right, ms.Rect.Y)
                                                         Dim p As System.Drawing.Pen
                                                         p = New Pen(Color.CornflowerBlue, 2)
                                                         g.DrawRectangle(p, ms.Rect)
@@ -362,7 +362,7 @@ NextGroup:
                                     If ctate.IsHead Then
                                         Dim r As Rectangle
                                         r = New Rectangle(ctate.Rect.Left, ctate.Rect.Top - CELL_NOMBRE, ctate.Rect.Width, 5)
-                                        g.FillRectangle(New SolidBrush(Color.DarkBlue), r)
+                                        g.FillRectangle(Brushes.DarkBlue, r)
                                     End If
 
                                     If ctate.IsFoot Then
@@ -371,7 +371,7 @@ NextGroup:
                                         ' IsAddCr is set, so lines that add a line break stand
                                         ' out.
                                         r = New Rectangle(ctate.Rect.Left, ctate.Rect.Bottom + CELL_NOMBRE, ctate.Rect.Width, 5 * CType(IIf(ctate.IsAddCr, 4, 1), Integer))
-                                        g.FillRectangle(New SolidBrush(Color.DarkRed), r)
+                                        g.FillRectangle(Brushes.DarkRed, r)
                                     End If
                                 End If
 
@@ -530,6 +530,7 @@ NextGroup:
         g.SmoothingMode = Drawing2D.SmoothingMode.None
         g.Transform = mtxcopy
         g.Dispose()
+        mtxcopy.Dispose()
 
         ' The previous background bitmap is disposed before being replaced. bmpView then stays in
         ' use as picView's background until the next call replaces it.
@@ -538,8 +539,11 @@ NextGroup:
         End If
         picView.BackgroundImage = bmpView
 
-        ' fnt is released here because it was created for this drawing pass only.
+        ' fnt and the two string formats are released here because they were created for this
+        ' drawing pass only.
         fnt.Dispose()
+        sf.Dispose()
+        sfRot.Dispose()
     End Sub
 
 #End Region

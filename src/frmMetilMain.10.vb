@@ -176,11 +176,12 @@ Partial Public Class frmMetilMain
                 Me.Location = New Point(lLeft, lTop)
                 Me.Size = New Size(lWidth, lHeight)
             End If
-            ' The splitter receives -1 when the file had no SPLITTERDISTANCE line.
-            SplitContainer1.SplitterDistance = lSplitterDistance
+            ' The splitter keeps its place when the file had no SPLITTERDISTANCE line.
+            If lSplitterDistance <> -1 Then SplitContainer1.SplitterDistance = lSplitterDistance
 
             Return True
         Catch ex As Exception
+            If SR IsNot Nothing Then SR.Close()
             Return False
         End Try
 

@@ -23,7 +23,7 @@ Partial Public Class frmMetilMain
             If mGrp.GroupStatus = CGroup.eGroupStatus.Text Then
                 If mGrp.CompTategaki.Contains(Me.m_SelectObject) = True Then
                     ' DefaultButton2 makes No the default, so pressing Enter cancels the deletion.
-                    If MsgBox("選択した行を削除します。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question Or MsgBoxStyle.Critical) = MsgBoxResult.No Then
+                    If MsgBox("選択した行を削除します。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question) = MsgBoxResult.No Then
                         Exit Sub
                     End If
 
@@ -56,7 +56,7 @@ Partial Public Class frmMetilMain
         For Each mGrp As CGroup In Me.m_GroupList
             If mGrp.GroupStatus = CGroup.eGroupStatus.Text Then
                 If mGrp.CompTategaki.Contains(Me.m_SelectObject) = True Then
-                    If MsgBox("選択した行のルビを削除します。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question Or MsgBoxStyle.Critical) = MsgBoxResult.No Then
+                    If MsgBox("選択した行のルビを削除します。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question) = MsgBoxResult.No Then
                         Exit Sub
                     End If
 

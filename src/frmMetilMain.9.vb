@@ -319,7 +319,7 @@ Partial Public Class frmMetilMain
             btnInput.Enabled = True
             btnOutput.Enabled = True
             gridDir.Enabled = True
-            mnuToolTestView.Enabled = True
+            mnuToolTestView.Enabled = (gridDir.Rows.Count > 0)
             mnuFileExit.Enabled = True
             mnuHelpIndex.Enabled = True
             tabEditMode.Enabled = (gridDir.Rows.Count > 0)
@@ -556,7 +556,7 @@ Partial Public Class frmMetilMain
         writeStream.Close()
         writeStream.Dispose()
         writeStream = Nothing
-
+        Return True
     End Function
 
 
