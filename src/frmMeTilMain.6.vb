@@ -72,7 +72,7 @@ Partial Public Class frmMetilMain
         End If
         ' The ID is a fixed prefix followed by the current time to the second, so two loads within
         ' the same second get the same ID.
-        DOC_DocInfo.BookID = "FBLP" & Now.ToString("yyMMddhhmmss")
+        DOC_DocInfo.BookID = "FBLP" & Now.ToString("yyMMddHHmmss")
 
         '[031205-1.235]↓
         If bTrimKakko Then
@@ -248,8 +248,10 @@ Partial Public Class frmMetilMain
                         End If
                     Next
                 End If
-                ' After a full shift the last slot is a stale copy, so it is always hidden.
+                ' After a full shift the last slot is a stale copy, so it is always hidden, and its
+                ' Tag is cleared so that a later erase moves no stale name up.
                 objMenuInputs(8).Visible = False
+                objMenuInputs(8).Tag = ""
                 ' Only the first match is removed; Exit For stops the search so later duplicates
                 ' stay in the list.
                 m_Inputs.RemoveAt(i)
@@ -404,6 +406,7 @@ Partial Public Class frmMetilMain
                     Next
                 End If
                 objMenuArcFiles(8).Visible = False
+                objMenuArcFiles(8).Tag = ""
                 m_ArcFiles.RemoveAt(i)
                 Exit For
             End If
@@ -558,13 +561,14 @@ Partial Public Class frmMetilMain
                 dtop = rRect.Top
                 dbottom = rRect.Bottom
                 drightbtn = rRect.Right
-                ' A move outside the image is dropped but the key is still reported as handled.
-                ' With a width of 1000, a right edge of 999 is the largest accepted; Shift+Right
-                ' from there gives 1000, which is rejected.
+                ' A move outside the image, or a shrink to no width, is dropped but the key is
+                ' still reported as handled. With a width of 1000, a right edge of 999 is the
+                ' largest accepted; Shift+Right from there gives 1000, which is rejected.
                 If dleft < 0 Then Return True
                 If dtop < 0 Then Return True
                 If drightbtn >= m_Size.Width Then Return True
                 If dbottom >= m_Size.Height Then Return True
+                If drightbtn <= dleft Then Return True
                 ' Marks the page as edited before the rect is written, so the confirmation prompts
                 ' apply from the first keystroke.
                 Me.SetEditing(True)
@@ -605,8 +609,8 @@ Partial Public Class frmMetilMain
             End If
 
         ElseIf (keyData And Keys.KeyCode) = Keys.Up Then  'Keys.Up
-            ' Shift+Up reduces the height and a plain Up raises the group; the top must stay at 0
-            ' or more.
+            ' Shift+Up reduces the height, down to 1, and a plain Up raises the group; the top
+            ' must stay at 0 or more.
             If m_SelectObject Is Nothing Then Return False
             sTemp = m_SelectObject.GetType.ToString
             'add lines - v.0.08
@@ -625,6 +629,7 @@ Partial Public Class frmMetilMain
                 If dtop < 0 Then Return True
                 If drightbtn >= m_Size.Width Then Return True
                 If dbottom >= m_Size.Height Then Return True
+                If dbottom <= dtop Then Return True
                 Me.SetEditing(True)
                 m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, drightbtn, dbottom)
                 Call SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)

@@ -176,11 +176,12 @@ Partial Public Class frmMetilMain
                 Me.Location = New Point(lLeft, lTop)
                 Me.Size = New Size(lWidth, lHeight)
             End If
-            ' The splitter receives -1 when the file had no SPLITTERDISTANCE line.
-            SplitContainer1.SplitterDistance = lSplitterDistance
+            ' The splitter keeps its place when the file had no SPLITTERDISTANCE line.
+            If lSplitterDistance <> -1 Then SplitContainer1.SplitterDistance = lSplitterDistance
 
             Return True
         Catch ex As Exception
+            If SR IsNot Nothing Then SR.Close()
             Return False
         End Try
 
@@ -397,8 +398,9 @@ Partial Public Class frmMetilMain
                     Next
                 End If
                 ' The last slot is always hidden, since its entry has moved up or was the one
-                ' removed.
+                ' removed; its Tag is cleared so that a later erase moves no stale name up.
                 objMenuProjects(8).Visible = False
+                objMenuProjects(8).Tag = ""
 
                 m_Relocations.RemoveAt(i)
                 Exit Sub
