@@ -46,6 +46,8 @@ Public Class frmTestView
 		m_Rearrange.EndRelocation()
 		If m_Rearrange.ImageBank.Count = 0 Then
 			MsgBox("再配置に失敗しました。", MsgBoxStyle.Exclamation)
+			m_Rearrange.Dispose()
+			objOwner.m_Setting.出力画像形式 = backupMime
 			Exit Sub
 		End If
 		With cmbPage
@@ -65,9 +67,11 @@ Public Class frmTestView
 	End Sub
 
 	Private Sub btnSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetting.Click
+		' The dialog shows (and saves) the user's own format, not the forced JPEG. ChangeSetting may
+		' change the settings, so the format is read again and JPEG is forced again before the
+		' pages are rebuilt.
+		objOwner.m_Setting.出力画像形式 = backupMime
 		objOwner.ChangeSetting()
-		' ChangeSetting may change the settings, so the format is read again and JPEG is forced
-		' again before the pages are rebuilt.
 		backupMime = objOwner.m_Setting.出力画像形式
 		objOwner.m_Setting.出力画像形式 = CMeTilSetting.e画像形式.JPEG
 		Rearrenge()

@@ -6,7 +6,7 @@ Public Class frmWiz
 
     ''' <summary>
     ''' Starts True so the change handlers do nothing while the designer code and ShowDlg fill the
-    ''' controls. It is cleared just before the dialog appears.
+    ''' controls. It is cleared just before the dialog appears, and set again by キャンセル.
     ''' </summary>
     Private bBusy As Boolean = True
     Private objOwner As frmMetilMain
@@ -80,9 +80,10 @@ Public Class frmWiz
         numLineCount.Value = iWidth / (iMojiWidth + iMojiWidth * objOwner.m_Setting._行間割合 / 100)
 
         ' Cleared before the modal call so the user's edits can trigger previews. ShowDialog
-        ' blocks until DialogResult is set.
+        ' blocks until DialogResult is set. Closed by other means than 設定 or キャンセル (the
+        ' window's close), the previews are undone as by キャンセル.
         bBusy = False
-        ShowDialog(rTestView)
+        If ShowDialog(rTestView) <> Windows.Forms.DialogResult.OK And Not bBusy Then btnCancel_Click(Nothing, Nothing)
         objOwner = Nothing
         objTestView = Nothing
     End Sub
@@ -156,6 +157,7 @@ Public Class frmWiz
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' All nine snapshot values are restored before the rearrange, so the test view redraws the
         ' original layout.
+        bBusy = True
         objOwner.m_Setting._出力画像サイズ = backup_出力画像サイズ
         objOwner.m_Setting._出力画像拡大率 = backup_出力画像拡大率
         objOwner.m_Setting._出力余白左 = backup_出力余白左

@@ -1,6 +1,7 @@
 ''' <summary>
-''' The dialogs' own work that runs without a modal box: frmHist's histogram drawing and frmWiz's
-''' layout calculation. Private members are reached by reflection, as ShowDlg would set them.
+''' The dialogs' own work: frmHist's histogram drawing, frmWiz's layout calculation and closing,
+''' frmTestView's output format. Private members are reached by reflection, as ShowDlg would set
+''' them; a modal box is answered from a timer on its message loop.
 ''' </summary>
 Public Class DialogTests
     Private Shared Function Field(ByVal obj As Object, ByVal name As String) As Reflection.FieldInfo
@@ -59,28 +60,50 @@ Public Class DialogTests
         Return wiz
     End Function
 
+    ''' <summary>
+    ''' A test view as its ShowDlg leaves it: one picture page of src, JPEG forced over the user's
+    ''' format userMime (kept in backupMime).
+    ''' </summary>
+    Private Shared Function NewView(ByVal owner As frmMetilMain, ByVal src As Bitmap, ByVal userMime As CMeTilSetting.e画像形式) As frmTestView
+        Dim view As New frmTestView
+        With owner.m_Setting
+            ._出力画像形式 = CMeTilSetting.e画像形式.JPEG
+            ._出力画像色深度 = CMeTilSetting.e色深度.C24bit
+            ._Jpegクオリティ = 80
+            ._行間タイプ = CMeTilSetting.e行間タイプ.ピクセル
+        End With
+        Dim ana As New CMeTilAnalyze(owner.m_Setting, owner.m_Option)
+        ana.Image = src
+        Field(view, "objOwner").SetValue(view, owner)
+        Field(view, "nAna").SetValue(view, ana)
+        Field(view, "GroupList").SetValue(view, New ArrayList From {New CGroup(New Rectangle(0, 0, src.Width, src.Height), CGroup.eGroupStatus.Picture)})
+        Field(view, "EstSize").SetValue(view, New Size(20, 20))
+        Field(view, "backupMime").SetValue(view, userMime)
+        Field(view, "m_Rearrange").SetValue(view, New CMeTilRearrange(owner.m_Setting, owner.m_Option, Nothing, owner.DOC_DocInfo))
+        Return view
+    End Function
+
+    ''' <summary>
+    ''' Runs show, which opens a modal box, and act from that box's message loop.
+    ''' </summary>
+    Private Shared Sub WhileModal(ByVal show As Action, ByVal act As Action)
+        Using t As New Windows.Forms.Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub()
+                                   t.Stop()
+                                   act()
+                               End Sub
+            t.Start()
+            show()
+        End Using
+    End Sub
+
     Private Shared Function SetCalc(ByVal wiz As frmWiz) As Boolean
         Return wiz.GetType().GetMethod("SetCalc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(wiz, Nothing)
     End Function
 
     <Fact>
     Public Sub WizardWritesALayoutThatShowDlgsEstimateReadsBackAndRedrawsThePreview()
-        Using owner As New frmMetilMain, view As New frmTestView, src As New Bitmap(300, 400)
-            With owner.m_Setting
-                ._出力画像形式 = CMeTilSetting.e画像形式.JPEG
-                ._出力画像色深度 = CMeTilSetting.e色深度.C24bit
-                ._Jpegクオリティ = 80
-                ._行間タイプ = CMeTilSetting.e行間タイプ.ピクセル
-            End With
-            ' The test view holds one picture page, as after its ShowDlg.
-            Dim ana As New CMeTilAnalyze(owner.m_Setting, owner.m_Option)
-            ana.Image = src
-            Field(view, "objOwner").SetValue(view, owner)
-            Field(view, "nAna").SetValue(view, ana)
-            Field(view, "GroupList").SetValue(view, New ArrayList From {New CGroup(New Rectangle(0, 0, 300, 400), CGroup.eGroupStatus.Picture)})
-            Field(view, "EstSize").SetValue(view, New Size(20, 20))
-            Field(view, "m_Rearrange").SetValue(view, New CMeTilRearrange(owner.m_Setting, owner.m_Option, Nothing, owner.DOC_DocInfo))
-
+        Using owner As New frmMetilMain, src As New Bitmap(300, 400), view As frmTestView = NewView(owner, src, CMeTilSetting.e画像形式.JPEG)
             Using wiz As frmWiz = NewWiz(owner, view, 18, 36, False)
                 Assert.True(SetCalc(wiz))
                 ' 設定 now closes the wizard with this layout.
@@ -117,6 +140,63 @@ Public Class DialogTests
             Assert.Equal(7, owner.m_Setting._出力余白左)
             Assert.Equal(65, owner.m_Setting._行間割合)
             Assert.Equal(Size.Empty, owner.m_Setting._出力画像サイズ)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The wizard closed by its window (not キャンセル) after a preview puts the layout back.
+    ''' </summary>
+    <Fact>
+    Public Sub WizardClosedByItsWindowUndoesThePreview()
+        Using owner As New frmMetilMain, src As New Bitmap(300, 400), view As frmTestView = NewView(owner, src, CMeTilSetting.e画像形式.JPEG), wiz As New frmWiz
+            With owner.m_Setting
+                ._出力画像サイズ = New Size(600, 800)
+                ._出力画像拡大率 = 100
+                ._出力余白左 = 20
+                ._行間割合 = 65
+            End With
+            Dim previewed As Integer
+            WhileModal(Sub() wiz.ShowDlg(owner, view, 20),
+                       Sub()
+                           Ctl(Of Windows.Forms.NumericUpDown)(wiz, "numLineCount").Value += 1
+                           previewed = owner.m_Setting._行間割合
+                           wiz.Close()
+                       End Sub)
+            Assert.NotEqual(65, previewed)
+            Assert.Equal(20, owner.m_Setting._出力余白左)
+            Assert.Equal(65, owner.m_Setting._行間割合)
+            Assert.Equal(CMeTilSetting.e行間タイプ.ピクセル, owner.m_Setting._行間タイプ)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The preview forces JPEG while it is open: its 設定 shows the user's own format, and closing
+    ''' gives it back, also when there is no page to show.
+    ''' </summary>
+    <Fact>
+    Public Sub TestViewKeepsTheUsersOutputFormat()
+        Using owner As New frmMetilMain, src As New Bitmap(300, 400), view As frmTestView = NewView(owner, src, CMeTilSetting.e画像形式.PNG)
+            owner.m_Setting._出力画像サイズ = New Size(600, 800)
+            owner.m_Setting._出力画像拡大率 = 100
+            Dim shown As CMeTilSetting.e画像形式
+            WhileModal(Sub() view.GetType().GetMethod("btnSetting_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(view, {Nothing, EventArgs.Empty}),
+                       Sub()
+                           Dim dlg As frmSetting = Windows.Forms.Application.OpenForms.OfType(Of frmSetting)().Last()
+                           shown = dlg.m_Setting._出力画像形式
+                           dlg.DialogResult = Windows.Forms.DialogResult.OK
+                       End Sub)
+            Assert.Equal(CMeTilSetting.e画像形式.PNG, shown)
+            Assert.Equal(CMeTilSetting.e画像形式.JPEG, owner.m_Setting._出力画像形式)
+            Assert.Equal(CMeTilSetting.e画像形式.PNG, Field(view, "backupMime").GetValue(view))
+
+            ' No groups, no pages: ShowDlg says so and stops.
+            owner.m_Setting._出力画像形式 = CMeTilSetting.e画像形式.PNG
+            Using empty As New frmTestView
+                WhileModal(Sub() empty.ShowDlg(owner, New CMeTilAnalyze(owner.m_Setting, owner.m_Option), New ArrayList, New Size(20, 20)),
+                           Sub() Windows.Forms.Application.OpenForms(Windows.Forms.Application.OpenForms.Count - 1).Close())
+                Assert.Empty(CType(Field(empty, "m_Rearrange").GetValue(empty), CMeTilRearrange).ImageBank)
+            End Using
+            Assert.Equal(CMeTilSetting.e画像形式.PNG, owner.m_Setting._出力画像形式)
         End Using
     End Sub
 End Class
