@@ -12,7 +12,8 @@ Public Class CMeTilOption
     ''' <summary>
     ''' Each setting pairs an XmlIgnore property with a public field. XmlSerializer writes the
     ''' field, while the Category, Description and DefaultValue attributes serve a PropertyGrid that
-    ''' shows the property.
+    ''' shows the property. A Color or Font field, which XmlSerializer cannot write, is XmlIgnore too
+    ''' and goes to the XML through a hidden property of its own (ARGB number, font text).
     ''' </summary>
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("プレビュー")> _
@@ -64,7 +65,17 @@ Public Class CMeTilOption
     ''' <summary>
     ''' Opaque white: alpha 255 with full red, green and blue.
     ''' </summary>
+    <System.Xml.Serialization.XmlIgnore()> _
     Public _背景色 As Color = Color.FromArgb(255, 255, 255, 255)
+    <System.ComponentModel.Browsable(False)> _
+    Public Property _背景色ARGB() As Integer
+        Get
+            Return _背景色.ToArgb
+        End Get
+        Set(ByVal Value As Integer)
+            _背景色 = Color.FromArgb(Value)
+        End Set
+    End Property
 
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("グリッド")> _
@@ -98,7 +109,17 @@ Public Class CMeTilOption
     ''' <summary>
     ''' Alpha &amp;H80 is 128 of 255, so grid lines are drawn about half transparent.
     ''' </summary>
+    <System.Xml.Serialization.XmlIgnore()> _
     Public _グリッド色 As Color = Color.FromArgb(&H80, &HF0, &H80, &H80)
+    <System.ComponentModel.Browsable(False)> _
+    Public Property _グリッド色ARGB() As Integer
+        Get
+            Return _グリッド色.ToArgb
+        End Get
+        Set(ByVal Value As Integer)
+            _グリッド色 = Color.FromArgb(Value)
+        End Set
+    End Property
 
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("グリッド")> _
@@ -115,7 +136,17 @@ Public Class CMeTilOption
     ''' <summary>
     ''' Also uses alpha 128, here with red &amp;H8B and no green or blue.
     ''' </summary>
+    <System.Xml.Serialization.XmlIgnore()> _
     Public _中心色 As Color = Color.FromArgb(&H80, &H8B, 0, 0)
+    <System.ComponentModel.Browsable(False)> _
+    Public Property _中心色ARGB() As Integer
+        Get
+            Return _中心色.ToArgb
+        End Get
+        Set(ByVal Value As Integer)
+            _中心色 = Color.FromArgb(Value)
+        End Set
+    End Property
 
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("全般")> _
@@ -138,7 +169,17 @@ Public Class CMeTilOption
     ''' A new 9-point regular Font is made for every CMeTilOption instance. It is declared before
     ''' its property but serves as the backing field like the others.
     ''' </summary>
+    <System.Xml.Serialization.XmlIgnore()> _
     Public _リスト表示フォント As Font = New Font("MS UI Gothic", CType(9, Single), FontStyle.Regular, GraphicsUnit.Point)
+    <System.ComponentModel.Browsable(False)> _
+    Public Property _リスト表示フォント文字列() As String
+        Get
+            Return New FontConverter().ConvertToInvariantString(_リスト表示フォント)
+        End Get
+        Set(ByVal value As String)
+            _リスト表示フォント = New FontConverter().ConvertFromInvariantString(value)
+        End Set
+    End Property
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("リスト表示")> _
     <System.ComponentModel.Description("リスト表示のフォントを設定します。")> _

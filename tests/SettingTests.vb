@@ -1,5 +1,6 @@
 ''' <summary>
-''' CMeTilSetting.SaveXml / LoadXml: the path of frmSetting's save and load buttons and of default.xml.
+''' CMeTilSetting.SaveXml / LoadXml: the path of frmSetting's save and load buttons and of default.xml;
+''' and CMeTilOption through XmlSerializer.
 ''' </summary>
 Public Class SettingTests
     <Fact>
@@ -41,5 +42,26 @@ Public Class SettingTests
         Finally
             File.Delete(fn)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' CMeTilOption through XmlSerializer, as its summary describes: colours and the list font come back.
+    ''' </summary>
+    <Fact>
+    Public Sub OptionsComeBackThroughXmlSerializer()
+        Dim o As New CMeTilOption
+        o.背景色 = Color.FromArgb(255, 10, 20, 30)
+        o.グリッド色 = Color.FromArgb(&H40, 1, 2, 3)
+        o.リスト表示フォント = New Font(FontFamily.GenericSansSerif, 12.0F, FontStyle.Bold)
+        Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(CMeTilOption))
+        Dim sw As New StringWriter
+        xs.Serialize(sw, o)
+        Dim r As CMeTilOption = xs.Deserialize(New StringReader(sw.ToString))
+        Assert.Equal(Color.FromArgb(255, 10, 20, 30).ToArgb, r.背景色.ToArgb)
+        Assert.Equal(Color.FromArgb(&H40, 1, 2, 3).ToArgb, r.グリッド色.ToArgb)
+        Assert.Equal(o.中心色.ToArgb, r.中心色.ToArgb)
+        Assert.Equal(o.リスト表示フォント.Name, r.リスト表示フォント.Name)
+        Assert.Equal(12.0F, r.リスト表示フォント.Size)
+        Assert.True(r.リスト表示フォント.Bold)
     End Sub
 End Class
