@@ -97,7 +97,7 @@ Public Class CMeTilOption
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("グリッド")> _
     <System.ComponentModel.Description("グリッド線の色を指定します。")> _
-    <System.ComponentModel.DefaultValue(GetType(Color), "AliceBlue")> _
+    <System.ComponentModel.DefaultValue(GetType(Color), "128, 240, 128, 128")> _
     Public Property グリッド色() As Color
         Get
             Return _グリッド色
@@ -124,7 +124,7 @@ Public Class CMeTilOption
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("グリッド")> _
     <System.ComponentModel.Description("中心線の色を指定します。")> _
-    <System.ComponentModel.DefaultValue(GetType(Color), "AliceBlue")> _
+    <System.ComponentModel.DefaultValue(GetType(Color), "128, 139, 0, 0")> _
     Public Property 中心色() As Color
         Get
             Return _中心色
@@ -213,7 +213,7 @@ Public Class CMeTilOption
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("全般")> _
     <System.ComponentModel.Description("画像解析を行う際の、優先タイプを設定します。優先タイプを正しく設定することで解析処理が短くて済みます。")> _
-    <System.ComponentModel.DefaultValue(GetType(e優先タイプ), "Comic")> _
+    <System.ComponentModel.DefaultValue(GetType(e優先タイプ), "右綴じ本")> _
     Public Property 優先タイプ() As e優先タイプ
         Get
             Return _優先タイプ

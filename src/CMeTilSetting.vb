@@ -448,7 +448,7 @@ Public Class CMeTilSetting
     ''' </summary>
     <CategoryAttribute("ページ分割設定"), _
     DescriptionAttribute("PDFやLRF、圧縮ファイルを出力するときの、連番分割を実行するかどうか設定します。"), _
-    DefaultValueAttribute(GetType(Integer), "50"), _
+    DefaultValueAttribute(GetType(eBool), "なし"), _
     XmlIgnoreAttribute()> _
     Public Property ページ分割() As CMeTilSetting.eBool
         Get
@@ -1438,7 +1438,7 @@ Public Class CMeTilSetting
     ''' </summary>
     <CategoryAttribute("Output"), _
     DescriptionAttribute("挿絵を配置するときに、出力の縦横比と一致しないとき自動回転させます。(90度単位)"), _
-    DefaultValueAttribute(GetType(e回転), "なし"), _
+    DefaultValueAttribute(GetType(e自動挿絵回転), "なし"), _
     XmlIgnoreAttribute()> _
     Public Property 自動挿絵回転() As e自動挿絵回転
         Get
@@ -1632,7 +1632,7 @@ Public Class CMeTilSetting
     ''' </summary>
     <CategoryAttribute("ノンブル"), _
     DescriptionAttribute("ノンブル認識を行う際の、ノンブルの種類を設定します。"), _
-    DefaultValueAttribute(GetType(eノンブル種類), "左右"), _
+    DefaultValueAttribute(GetType(eノンブル種類), "左右下"), _
     XmlIgnoreAttribute()> _
     Public Property ノンブル種類() As eノンブル種類
         Get
@@ -2062,7 +2062,7 @@ Public Class CMeTilSetting
     <CategoryAttribute("暫定"), _
     DescriptionAttribute("上下に分割されてしまったグループを融合するときの" & _
     "融合距離の割合を指定します。この割合は、文字幅の割合となります。"), _
-   DefaultValueAttribute(GetType(eBool), "あり"), _
+   DefaultValueAttribute(GetType(Single), "1.5"), _
     XmlIgnoreAttribute()> _
     Public Property 暫定_上下グループ融合割合() As Single
         Get
