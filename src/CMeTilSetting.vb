@@ -2511,8 +2511,7 @@ Public Class CMeTilSetting
 #Region "設定のロード・セーブ"
     ''' <summary>
     ''' Writes every public field of cls to Filename as XML; cls is only read, never replaced. Any
-    ''' exception is caught and dropped, so the caller sees a normal return whether or not the file
-    ''' was written.
+    ''' exception is caught and told to the user in a message box; the file is closed either way.
     ''' </summary>
     Public Shared Sub SaveXml(ByRef cls As CMeTilSetting, ByVal Filename As String)
         Try
@@ -2522,16 +2521,17 @@ Public Class CMeTilSetting
             With New XmlSerializer(GetType(CMeTilSetting)) '.xmlファイルへ保存
                 ' FileMode.Create creates the file or truncates an existing one to zero length
                 ' before anything is written.
-                Dim fs As New FileStream(Filename, FileMode.Create)
-                ' Enums are written as member names, Booleans as true or false, Singles as
-                ' numbers, and Size as nested Width and Height elements.
-                .Serialize(fs, cls)
-                fs.Close()
-                fs.Dispose()
+                Using fs As New FileStream(Filename, FileMode.Create)
+                    ' Enums are written as member names, Booleans as true or false, Singles as
+                    ' numbers, and Size as nested Width and Height elements.
+                    .Serialize(fs, cls)
+                    fs.Close()
+                    fs.Dispose()
+                End Using
             End With
 
         Catch ex As Exception
-
+            MsgBox("""" & System.IO.Path.GetFileName(Filename) & """ に保存できませんでした。", MsgBoxStyle.Exclamation, "保存")
         End Try
     End Sub
     ''' <summary>
@@ -2544,15 +2544,16 @@ Public Class CMeTilSetting
             With New XmlSerializer(GetType(CMeTilSetting)) 'xmlファイルから読み込み
                 ' FileMode.Open requires the file to exist; a missing file throws, and the Catch
                 ' turns that into Nothing.
-                Dim fs As New FileStream(Filename, FileMode.Open)
-                ' Elements with unknown names are skipped, and fields missing from the file keep a
-                ' fresh instance's values: 0, False, Nothing or the first enum member. Enum text
-                ' that matches no member name throws, which ends in Nothing.
-                Dim cls As CMeTilSetting = CType(.Deserialize(fs), CMeTilSetting)
-                fs.Close()
-                fs.Dispose()
+                Using fs As New FileStream(Filename, FileMode.Open)
+                    ' Elements with unknown names are skipped, and fields missing from the file keep a
+                    ' fresh instance's values: 0, False, Nothing or the first enum member. Enum text
+                    ' that matches no member name throws, which ends in Nothing.
+                    Dim cls As CMeTilSetting = CType(.Deserialize(fs), CMeTilSetting)
+                    fs.Close()
+                    fs.Dispose()
 
-                Return cls
+                    Return cls
+                End Using
 
             End With
 
