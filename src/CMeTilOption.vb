@@ -53,7 +53,7 @@ Public Class CMeTilOption
     <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Category("全般")> _
     <System.ComponentModel.Description("画像の背景色を指定します。傾き補正やトリミング、リサイズで発生した余白は、この色で埋められます。")> _
-    <System.ComponentModel.DefaultValue(GetType(Color), "White")> _
+    <System.ComponentModel.DefaultValue(GetType(Color), "255, 255, 255, 255")> _
     Public Property 背景色() As Color
         Get
             Return _背景色
