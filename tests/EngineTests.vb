@@ -268,17 +268,16 @@ Public Class EngineTests
         Dim a As New CMeTilAnalyze(s, New CMeTilOption)
         Select Case rCase
             Case "autolevel"
-                Dim file As String = Path.Combine(Path.GetTempPath(), "metil_level_" & Guid.NewGuid.ToString("N") & ".png")
-                Using bmp As Bitmap = DrawTatePage(1, 3, 0, False)
-                    bmp.Save(file, Imaging.ImageFormat.Png)
-                End Using
                 s.自動レベル調整 = CMeTilSetting.eBool.あり
                 s.モノクロ評価CH = CMeTilSetting.eCH.G
-                Try
-                    Assert.True(a.Load(file, False))
-                Finally
-                    IO.File.Delete(file)
-                End Try
+                TestFiles.InTempDir(
+                    Sub(d)
+                        Dim file As String = Path.Combine(d, "level.png")
+                        Using bmp As Bitmap = DrawTatePage(1, 3, 0, False)
+                            bmp.Save(file, Imaging.ImageFormat.Png)
+                        End Using
+                        Assert.True(a.Load(file, False))
+                    End Sub)
             Case "blt"
                 Dim src As New CMeTilAnalyze(s, New CMeTilOption)
                 src.Init(8, 8)
