@@ -183,12 +183,12 @@ Public Class CFileIO
 					Loop Until Asc(c) = 13
 				End If
 			Else
-				GoTo tag100
+				GoTo TokenRead
 			End If
 		Loop Until m_bEof
 		' Reached only when EOF arrives while comment tokens are being discarded.
 		Return ""
-tag100:
+TokenRead:
 
 	End Function
 	''' <summary>

@@ -720,9 +720,9 @@ Partial Public Class CMeTilRearrange
     Public Sub ImageFit(ByRef rSrcImage As Bitmap)
         If bRelocation Then
             If Setting.自動挿絵回転 <> CMeTilSetting.e自動挿絵回転.なし Then
-                Dim bWaka As Boolean = rSrcImage.Height > rSrcImage.Width
+                Dim bSrc As Boolean = rSrcImage.Height > rSrcImage.Width
                 Dim bDesc As Boolean = m_OutWork.Height > m_OutWork.Width
-                If bWaka <> bDesc Then
+                If bSrc <> bDesc Then
                     Select Case Setting.自動挿絵回転
                         Case CMeTilSetting.e自動挿絵回転.時計回り
                             rSrcImage.RotateFlip(RotateFlipType.Rotate90FlipNone)
@@ -782,9 +782,9 @@ Partial Public Class CMeTilRearrange
             Dim bRot As Boolean = False
 
             If Setting.自動挿絵回転 <> CMeTilSetting.e自動挿絵回転.なし Then
-                Dim bWaka As Boolean = w > h
+                Dim bSrc As Boolean = w > h
                 Dim bDesc As Boolean = m_OutWork.Width > m_OutWork.Height
-                If bWaka <> bDesc Then
+                If bSrc <> bDesc Then
                     Dim iWork As Integer = w
                     w = h
                     h = iWork
@@ -928,13 +928,13 @@ Partial Public Class CMeTilRearrange
                         ByRef rDesc As Bitmap, _
                         ByRef rDescRect As Rectangle)
         If bRelocation Then
-            Dim oModeRect As New RectangleF(rSrcRect.X, rSrcRect.Y, rSrcRect.Width, rSrcRect.Height) '縮小率
+            Dim oSrcRect As New RectangleF(rSrcRect.X, rSrcRect.Y, rSrcRect.Width, rSrcRect.Height) '縮小率
 
             Dim rDstRect As New RectangleF(rDescRect.X, rDescRect.Y, rDescRect.Width, rDescRect.Height)
 
             Dim iWork As Graphics = Graphics.FromImage(rDesc)
             iWork.InterpolationMode = CMeTilSetting.GetInterpolationMode(Setting.出力補間法)
-            iWork.DrawImage(rSrc, rDstRect, oModeRect, GraphicsUnit.Pixel)
+            iWork.DrawImage(rSrc, rDstRect, oSrcRect, GraphicsUnit.Pixel)
             iWork.InterpolationMode = InterpolationMode.Default
 
             iWork.Dispose()
