@@ -802,11 +802,11 @@ Partial Public Class CMeTilRearrange
 
             If bRot = False Then
                 Dim dstRect1 As New Rectangle((m_OutWork.Width - w * Perc) / 2.0F, _
-                                               CSng(m_OutWork.Height - CSng(h) * Perc) / 2.0F, _
+                                               (m_OutWork.Height - h * Perc) / 2.0F, _
                                                img1.Width * Perc, _
                                                img1.Height * Perc)
                 Dim dstRect2 As New Rectangle((m_OutWork.Width - w * Perc) / 2.0F + img1.Width * Perc, _
-                                               CSng(m_OutWork.Height - CSng(h) * Perc) / 2.0F, _
+                                               (m_OutWork.Height - h * Perc) / 2.0F, _
                                                img2.Width * Perc, _
                                                img2.Height * Perc)
 
@@ -830,11 +830,11 @@ Partial Public Class CMeTilRearrange
                         img2.RotateFlip(RotateFlipType.Rotate270FlipNone)
                 End Select
                 Dim dstRect1 As New Rectangle((m_OutWork.Width - w * Perc) / 2.0F, _
-                                                (m_OutWork.Height - CSng(h) * Perc) / 2.0F + img1.Height * Perc, _
+                                                (m_OutWork.Height - h * Perc) / 2.0F + img1.Height * Perc, _
                                                 img1.Width * Perc, _
                                                 img1.Height * Perc)
                 Dim dstRect2 As New Rectangle((m_OutWork.Width - w * Perc) / 2.0F, _
-                                                (m_OutWork.Height - CSng(h) * Perc) / 2.0F, _
+                                                (m_OutWork.Height - h * Perc) / 2.0F, _
                                                 img2.Width * Perc, _
                                                 img2.Height * Perc)
                 iWork1.InterpolationMode = CMeTilSetting.GetInterpolationMode(Setting.出力補間法)
