@@ -527,7 +527,7 @@ Public Class CImageConv
 	Public Shared Function SetLevel(ByRef src As Bitmap, ByVal ch As Integer, Optional ByVal Min As Integer = -1, Optional ByVal Half As Integer = -1, Optional ByVal Max As Integer = -1) As Boolean
 		Dim nMin As Integer, nHalf As Integer, nMax As Integer
 		If Min = -1 Or Half = -1 Or Max = -1 Then
-			Dim ret() As Long = GetHist(src, ch, nMin, nHalf, nMax)
+			GetHist(src, ch, nMin, nHalf, nMax)
 		Else
 			nMin = Min
 			nHalf = Half
