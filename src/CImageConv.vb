@@ -137,7 +137,7 @@ Public Class CImageConv
 					w = srcByp * yCnt + xCnt * x
 					'要ディザ
 					Dim Gray As Byte
-					If GrayMode = 3 Then
+					If GrayMode = CMeTilSetting.eグレースケール.心理物理量 Then
 						Gray = RGB2Gray(tmp(w), tmp(w + 1), tmp(w + 2))
 					Else
 						Gray = tmp(w + GrayMode)
@@ -231,7 +231,7 @@ Public Class CImageConv
 					' and xx Mod 8 = 2 selects the shift of 4.
 					yLine = (zz * yCnt) + ((xCnt * Depth) \ 8)
 					Dim Gray As Byte
-					If GrayMode = 3 Then
+					If GrayMode = CMeTilSetting.eグレースケール.心理物理量 Then
 						Gray = RGB2Gray(tmp(w), tmp(w + 1), tmp(w + 2))
 					Else
 						Gray = tmp(w + GrayMode)
