@@ -245,7 +245,7 @@ Partial Public Class CMeTilAnalyze
     Public Sub Analyze()
         ' Starting merge width; it is replaced below only when a character size can be estimated.
         Dim estMoji As Integer = Me.Setting.分布_初期仮定文字幅
-        Dim mele As Single
+        Dim rAngle As Single
         Dim rAlgorithm As Integer = 1
         ' Resets orientation and tilt so that results from a previous page cannot leak into this
         ' one.
@@ -254,13 +254,13 @@ Partial Public Class CMeTilAnalyze
         MakePreTategaki(Me.PreGroupList, rAlgorithm)
         ' Sets bAngle only if at least one vertical line yields enough centre points to fit a
         ' slope.
-        mele = Me.GetCenterAngle(Me.PreGroupList)
+        rAngle = Me.GetCenterAngle(Me.PreGroupList)
         ' No vertical line gave an angle, so the page is regrouped and measured as horizontal
         ' text.
         If Not bAngle Then
             PreGroupList = MakeGroup(Me.Setting.分布_初期仮定文字幅, True)
             MakePreYokogaki(Me.PreGroupList, 1)
-            mele = Me.GetCenterAngle(Me.PreGroupList)
+            rAngle = Me.GetCenterAngle(Me.PreGroupList)
             If bAngle Then
                 isYokogaki = True
                 EstSize = GetEstimatedSize(PreGroupList, 10)
@@ -1308,10 +1308,10 @@ Partial Public Class CMeTilAnalyze
 
         ' GetCenterAngle also refreshes Angle and bAngle, so the return value below reflects this
         ' measurement.
-        Dim mele As Single = GetCenterAngle(rPreGroup)
+        Dim rAngle As Single = GetCenterAngle(rPreGroup)
         ' With no measurable line the angle is 0, which falls below any positive lower bound and
         ' so ends in Err.
-        If Math.Abs(mele) < Setting.傾き補正下限 OrElse Math.Abs(mele) > Setting.傾き補正上限 Then
+        If Math.Abs(rAngle) < Setting.傾き補正下限 OrElse Math.Abs(rAngle) > Setting.傾き補正上限 Then
             If bAngle Then Return eRoleReturn.None Else Return eRoleReturn.Err
         Else
             ' A same-size canvas cleared to white means corners rotated in from outside the page
@@ -1329,7 +1329,7 @@ Partial Public Class CMeTilAnalyze
             ' グラフィック要素情報をリセットする
             g.ResetTransform()
             ' Rotates about the image centre by the measured angle in degrees.
-            mat.RotateAt(mele, rctr, MatrixOrder.Append)
+            mat.RotateAt(rAngle, rctr, MatrixOrder.Append)
             g.Transform = mat
             g.DrawImage(Image, 0, 0)
             mat.Dispose()
