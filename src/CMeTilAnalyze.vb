@@ -1754,7 +1754,7 @@ Partial Public Class CMeTilAnalyze
         Dim x2 As Integer
         Dim y2 As Integer
         Dim x01 As Integer = -1
-        Dim y012 As Integer = -1
+        Dim y01 As Integer = -1
         Dim x2_1 As Integer = -1
         Dim y2_1 As Integer = -1
         ' A zero-sized rectangle adds nothing.
@@ -1779,25 +1779,25 @@ Partial Public Class CMeTilAnalyze
             ' The first row with no ink closes the current run and resets the trackers; ink rows
             ' 10..25 and 31..50 give two rectangles.
             If bFoundWidth Then
-                If y012 = -1 OrElse y012 > y Then y012 = y
+                If y01 = -1 OrElse y01 > y Then y01 = y
                 If y2_1 = -1 OrElse y2_1 < y Then y2_1 = y
             Else
-                If Not (x01 = -1 Or x2_1 = -1 Or y012 = -1 Or y2_1 = -1) Then
+                If Not (x01 = -1 Or x2_1 = -1 Or y01 = -1 Or y2_1 = -1) Then
                     If bLock Then
-                        rColImageZoon.Add(New Rectangle(x0, y012, x2 - x0, y2_1 - y012 + 1))
+                        rColImageZoon.Add(New Rectangle(x0, y01, x2 - x0, y2_1 - y01 + 1))
                     Else
-                        rColImageZoon.Add(New Rectangle(x01, y012, x2_1 - x01 + 1, y2_1 - y012 + 1))
+                        rColImageZoon.Add(New Rectangle(x01, y01, x2_1 - x01 + 1, y2_1 - y01 + 1))
                     End If
                 End If
-                x01 = -1 : x2_1 = -1 : y012 = -1 : y2_1 = -1
+                x01 = -1 : x2_1 = -1 : y01 = -1 : y2_1 = -1
             End If
         Next
         ' A run that reaches the last row is closed here.
-        If Not (x01 = -1 Or x2_1 = -1 Or y012 = -1 Or y2_1 = -1) Then
+        If Not (x01 = -1 Or x2_1 = -1 Or y01 = -1 Or y2_1 = -1) Then
             If bLock Then
-                rColImageZoon.Add(New Rectangle(x0, y012, x2 - x0, y2_1 - y012 + 1))
+                rColImageZoon.Add(New Rectangle(x0, y01, x2 - x0, y2_1 - y01 + 1))
             Else
-                rColImageZoon.Add(New Rectangle(x01, y012, x2_1 - x01 + 1, y2_1 - y012 + 1))
+                rColImageZoon.Add(New Rectangle(x01, y01, x2_1 - x01 + 1, y2_1 - y01 + 1))
             End If
         End If
     End Sub
@@ -1814,7 +1814,7 @@ Partial Public Class CMeTilAnalyze
         Dim x2 As Integer
         Dim y2 As Integer
         Dim x01 As Integer = -1
-        Dim y012 As Integer = -1
+        Dim y01 As Integer = -1
         Dim x2_1 As Integer = -1
         Dim y2_1 As Integer = -1
         If srcRect.Width = 0 Or srcRect.Height = 0 Then Exit Sub
@@ -1833,7 +1833,7 @@ Partial Public Class CMeTilAnalyze
                 For y = y0 To y2
                     If BW(x + y * Width) Then
                         bFoundWidth = True
-                        If y012 = -1 OrElse y012 > y Then y012 = y
+                        If y01 = -1 OrElse y01 > y Then y01 = y
                         If y2_1 = -1 OrElse y2_1 < y Then y2_1 = y
                     End If
                 Next
@@ -1842,21 +1842,21 @@ Partial Public Class CMeTilAnalyze
                     If x01 = -1 OrElse x01 > x Then x01 = x
                     If x2_1 = -1 OrElse x2_1 < x Then x2_1 = x
                 Else
-                    If Not (x01 = -1 Or x2_1 = -1 Or y012 = -1 Or y2_1 = -1) Then
+                    If Not (x01 = -1 Or x2_1 = -1 Or y01 = -1 Or y2_1 = -1) Then
                         If bLock Then
                             rColImageZoon.Add(New Rectangle(x01, y0, x2_1 - x01 + 1, y2 - y0))
                         Else
-                            rColImageZoon.Add(New Rectangle(x01, y012, x2_1 - x01 + 1, y2_1 - y012 + 1))
+                            rColImageZoon.Add(New Rectangle(x01, y01, x2_1 - x01 + 1, y2_1 - y01 + 1))
                         End If
                     End If
-                    x01 = -1 : x2_1 = -1 : y012 = -1 : y2_1 = -1
+                    x01 = -1 : x2_1 = -1 : y01 = -1 : y2_1 = -1
                 End If
             Next
-            If Not (x01 = -1 Or x2_1 = -1 Or y012 = -1 Or y2_1 = -1) Then
+            If Not (x01 = -1 Or x2_1 = -1 Or y01 = -1 Or y2_1 = -1) Then
                 If bLock Then
                     rColImageZoon.Add(New Rectangle(x01, y0, x2_1 - x01 + 1, y2 - y0))
                 Else
-                    rColImageZoon.Add(New Rectangle(x01, y012, x2_1 - x01 + 1, y2_1 - y012 + 1))
+                    rColImageZoon.Add(New Rectangle(x01, y01, x2_1 - x01 + 1, y2_1 - y01 + 1))
                 End If
             End If
         Catch ex As Exception
