@@ -957,7 +957,7 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Sub TransCompMoji(ByRef rGroupList As ArrayList, ByVal EstMoji As Size)
         Dim rGroup As CGroup
-        Dim nenkei As Integer
+        Dim nMojiWidth As Integer
         For Each rGroup In rGroupList
             With rGroup
                 .CompTategaki = New ArrayList
@@ -966,9 +966,9 @@ Partial Public Class CMeTilAnalyze
                         ' The per-group estimate ignores extents below 0.8 times the page width
                         ' and never falls below the page width; with page width 40, a group
                         ' estimate of 36 becomes 40.
-                        nenkei = GetEstimatedSize(rGroup, CInt(EstMoji.Width * 0.8)).Width
-                        If nenkei < EstMoji.Width Then nenkei = EstMoji.Width
-                        TransCompMoji(rGroup, nenkei)
+                        nMojiWidth = GetEstimatedSize(rGroup, CInt(EstMoji.Width * 0.8)).Width
+                        If nMojiWidth < EstMoji.Width Then nMojiWidth = EstMoji.Width
+                        TransCompMoji(rGroup, nMojiWidth)
                         If Me.Setting._暫定_一文字行グループ削除 Then
                             ' Same band test as in Analyze1_MakeGroup, but here the group is
                             ' dropped when its longest composed line holds at most two non-blank
