@@ -1488,8 +1488,8 @@ Partial Public Class CMeTilAnalyze
     ''' at 0.4, 0.6 and 0.5 degrees give 0.5.
     ''' </summary>
     Public Function GetCenterAngle(ByRef rGroupList As ArrayList) As Double
-        Dim i As Double = 0
-        Dim GroupCount As Integer = 0
+        Dim rAngleSum As Double = 0
+        Dim LineCount As Integer = 0
         Dim Group As CGroup
         For Each Group In rGroupList
             If Group.GroupStatus = CGroup.eGroupStatus.Text Then
@@ -1503,8 +1503,8 @@ Partial Public Class CMeTilAnalyze
                             ' centre points leave bAngle False.
                             preTate.Angle = GetTateAngle(preTate)
                             If preTate.bAngle Then
-                                i += preTate.Angle
-                                GroupCount += 1
+                                rAngleSum += preTate.Angle
+                                LineCount += 1
                             End If
                         End If
                     Next
@@ -1518,8 +1518,8 @@ Partial Public Class CMeTilAnalyze
                             If preYoko.bAngle Then
                                 ' Horizontal angles are subtracted rather than added, so both
                                 ' orientations share one sign convention for the rotation.
-                                i -= preYoko.Angle
-                                GroupCount += 1
+                                rAngleSum -= preYoko.Angle
+                                LineCount += 1
                             End If
                         End If
                     Next
@@ -1527,9 +1527,9 @@ Partial Public Class CMeTilAnalyze
             End If
         Next
         ' With no contributing line, the tilt is reset to zero and marked as unmeasured.
-        If GroupCount = 0 Then Angle = 0 : bAngle = False : Return 0
-        Angle = i / GroupCount : bAngle = True
-        Return i / GroupCount
+        If LineCount = 0 Then Angle = 0 : bAngle = False : Return 0
+        Angle = rAngleSum / LineCount : bAngle = True
+        Return rAngleSum / LineCount
     End Function
     ''' <summary>
     ''' Fits a straight line through a vertical line's centre points, with X as a function of Y, and
