@@ -2609,9 +2609,8 @@ Partial Public Class CMeTilAnalyze
         Dim FlatTable(256, 256) As Integer
         Dim IntoTable(256, 256) As Integer
         Dim Hist(256) As Integer
-        ' sy holds Width and sx holds Height; the loops below use them that way.
-        Dim sy As Integer = Width
-        Dim sx As Integer = Height
+        Dim sx As Integer = Width
+        Dim sy As Integer = Height
         Dim cnt As Integer
 
         ' For a 256 × 100 image, each output level is meant to receive 100 pixels.
@@ -2619,8 +2618,8 @@ Partial Public Class CMeTilAnalyze
         For v = 0 To 255 'クリア
             Hist(v) = 0
         Next
-        For y = 0 To sx - 1
-            For x = 0 To sy - 1
+        For y = 0 To sy - 1
+            For x = 0 To sx - 1
                 Pos = MyStride * y + x * MyBitWide
                 Hist(BitImage(Pos)) += 1
             Next
@@ -2684,8 +2683,8 @@ Partial Public Class CMeTilAnalyze
         Next
         ' Each pixel takes the first output level whose quota for its input level is not yet used
         ' up, with IntoTable counting what has been used so far.
-        For y = 0 To sx - 1
-            For x = 0 To sy - 1
+        For y = 0 To sy - 1
+            For x = 0 To sx - 1
                 Pos = MyStride * y + x * MyBitWide
                 v = BitImage(Pos)
                 k = 0
