@@ -1338,7 +1338,7 @@ Partial Public Class CMeTilAnalyze
             ' The old bitmap is disposed only after drawing from it, and the rotated one becomes
             ' Image.
             Image.Dispose()
-            Image = CType(bmp, System.Drawing.Bitmap)
+            Image = bmp
             ' Colour status, BitImage and BW are all rebuilt from the rotated pixels; the stored
             ' levels are not recalculated on this path.
             PageStatus = IsColor(Image) : ToBitImage()
@@ -1372,7 +1372,7 @@ Partial Public Class CMeTilAnalyze
         mat.Dispose()
         g.Transform = saveMat
         g.Dispose()
-        Return CType(bmp, System.Drawing.Bitmap)
+        Return bmp
     End Function
     ''' <summary>
     ''' Iterative thinning of one rectangle of BW. Each pass deletes foreground pixels away from the
@@ -2122,7 +2122,7 @@ Partial Public Class CMeTilAnalyze
             ' Each edge is tested by counting consecutive foreground pixels; with limit 2, an ink
             ' run of 3 stops the edge, while runs of 2 separated by gaps do not.
             For y = Top To Bottom
-                nCheck = CInt(Left + y * Width)
+                nCheck = Left + y * Width
                 If 0 <= nCheck And nCheck <= UBound(BW) Then
                     If BW(nCheck) Then
                         nLineCount += 1
@@ -2141,7 +2141,7 @@ Partial Public Class CMeTilAnalyze
         Do
             nLineCount = 0
             For y = Top To Bottom
-                nCheck = CInt(Right + y * Width)
+                nCheck = Right + y * Width
                 If 0 <= nCheck And nCheck <= UBound(BW) Then
                     If BW(nCheck) Then
                         nLineCount += 1
@@ -2160,7 +2160,7 @@ Partial Public Class CMeTilAnalyze
         Do
             nLineCount = 0
             For x = Left To Right
-                nCheck = CInt(x + Top * Width)
+                nCheck = x + Top * Width
                 If 0 <= nCheck And nCheck <= UBound(BW) Then
                     If BW(nCheck) Then
                         nLineCount += 1
@@ -2177,7 +2177,7 @@ Partial Public Class CMeTilAnalyze
         Do
             nLineCount = 0
             For x = Left To Right
-                nCheck = CInt(x + Bottom * Width)
+                nCheck = x + Bottom * Width
                 If 0 <= nCheck And nCheck <= UBound(BW) Then
                     If BW(nCheck) Then
                         nLineCount += 1
@@ -2361,8 +2361,8 @@ Partial Public Class CMeTilAnalyze
     ''' and then reloads BitImage.
     ''' </summary>
     Public Sub ImageBlt(ByRef rSrc As CMeTilAnalyze, ByVal rSrcRect As Rectangle, ByRef rDescRect As Rectangle)
-        Dim srcRectF As New RectangleF(CInt(rSrcRect.X), CInt(rSrcRect.Y), CInt(rSrcRect.Width), CInt(rSrcRect.Height))
-        Dim descRectF As New RectangleF(CInt(rDescRect.X), CInt(rDescRect.Y), CInt(rDescRect.Width), CInt(rDescRect.Height))
+        Dim srcRectF As New RectangleF(rSrcRect.X, rSrcRect.Y, rSrcRect.Width, rSrcRect.Height)
+        Dim descRectF As New RectangleF(rDescRect.X, rDescRect.Y, rDescRect.Width, rDescRect.Height)
         FromBitImage()
         Dim g As Graphics
         g = System.Drawing.Graphics.FromImage(Image)
@@ -2435,7 +2435,7 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Function GetBWPixel(ByRef rBW() As Boolean, ByVal X As Integer, ByVal Y As Integer) As Boolean
         Dim nProperXY As Long
-        nProperXY = (CType((X + Y * Width), Long))
+        nProperXY = X + Y * Width
         Return nProperXY >= 0 And nProperXY <= UBound(rBW) AndAlso rBW(nProperXY)
     End Function
 
@@ -2447,7 +2447,7 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Sub SetBWPixel(ByRef rBW() As Boolean, ByVal X As Integer, ByVal Y As Integer, ByVal Value As Boolean)
         Dim nProperXY As Long
-        nProperXY = CType((X + Y * Width), Long)
+        nProperXY = X + Y * Width
         If 0 <= nProperXY And nProperXY <= UBound(rBW) Then
             rBW(nProperXY) = Value
         End If
