@@ -2464,9 +2464,8 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Sub FromBitImage()
         'BitImageからイメージ作成
-        Dim img As Bitmap = Me.Image
         Dim rc As New Rectangle(0, 0, Me.Image.Width, Me.Image.Height)
-        Dim bmpDat As BitmapData = img.LockBits(rc, ImageLockMode.WriteOnly, Me.Image.PixelFormat)
+        Dim bmpDat As BitmapData = Me.Image.LockBits(rc, ImageLockMode.WriteOnly, Me.Image.PixelFormat)
         Dim chpPtr As IntPtr = bmpDat.Scan0
         Dim nLen As Integer = Me.Image.Height * Me.MyStride
         System.Runtime.InteropServices.Marshal.Copy(Me.BitImage, 0, chpPtr, nLen)
@@ -2480,10 +2479,9 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Sub ToBitImage()
         'imageのBITMAP１から全てのRGBを配列に格納する
-        Dim img As Bitmap = Me.Image
         Dim rc As New Rectangle(0, 0, Me.Image.Width, Me.Image.Height)
         Dim bmpDat As BitmapData = _
-            img.LockBits(rc, ImageLockMode.ReadOnly, Me.Image.PixelFormat)
+            Me.Image.LockBits(rc, ImageLockMode.ReadOnly, Me.Image.PixelFormat)
         Dim chpPtr As IntPtr = bmpDat.Scan0
         Me.MyStride = bmpDat.Stride
         ' For a 101-pixel-wide 24-bit image the stride is padded to 304, and 304 / 101 rounds to 3
@@ -2915,9 +2913,8 @@ Partial Public Class CMeTilAnalyze
 
         rImage = New _
             Bitmap(Width, Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-        Dim img As Bitmap = rImage
         rc = New Rectangle(0, 0, Width, Height)
-        Dim bmpDat As BitmapData = img.LockBits(rc, ImageLockMode.WriteOnly, rImage.PixelFormat)
+        Dim bmpDat As BitmapData = rImage.LockBits(rc, ImageLockMode.WriteOnly, rImage.PixelFormat)
         Dim chpPtr As IntPtr = bmpDat.Scan0
         ' The byte count uses the stride recorded for BitImage, which is why the layouts must
         ' match.
