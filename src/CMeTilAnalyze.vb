@@ -475,7 +475,6 @@ Partial Public Class CMeTilAnalyze
     ''' flag, so a mixed page is handled group by group.
     ''' </summary>
     Public Sub MakePreTateYoko(ByRef rPreGroup As ArrayList, Optional ByVal limit As Integer = 1)
-        Dim rGroupList As New ArrayList
         For Each Group As CGroup In rPreGroup
             If Not Group.bYokogaki Then
                 MakePreTategaki(Group, limit)
@@ -485,7 +484,6 @@ Partial Public Class CMeTilAnalyze
         Next
     End Sub
     Public Sub MakePreTategaki(ByRef rPreGroup As ArrayList, Optional ByVal limit As Integer = 1)
-        Dim rGroupList As New ArrayList
         For Each Group As CGroup In rPreGroup
             MakePreTategaki(Group, limit)
         Next
@@ -531,7 +529,6 @@ Partial Public Class CMeTilAnalyze
         End With
     End Sub
     Public Sub MakePreYokogaki(ByRef rPreGroup As ArrayList, Optional ByVal limit As Integer = 1)
-        Dim rGroupList As New ArrayList
         For Each Group As CGroup In rPreGroup
             MakePreYokogaki(Group, limit)
         Next
