@@ -246,12 +246,11 @@ Partial Public Class CMeTilAnalyze
         ' Starting merge width; it is replaced below only when a character size can be estimated.
         Dim estMoji As Integer = Me.Setting.分布_初期仮定文字幅
         Dim rAngle As Single
-        Dim rAlgorithm As Integer = 1
         ' Resets orientation and tilt so that results from a previous page cannot leak into this
         ' one.
         isYokogaki = False : bAngle = False : Angle = 0
         PreGroupList = MakeGroup(Me.Setting.分布_初期仮定文字幅, False)
-        MakePreTategaki(Me.PreGroupList, rAlgorithm)
+        MakePreTategaki(Me.PreGroupList, 1)
         ' Sets bAngle only if at least one vertical line yields enough centre points to fit a
         ' slope.
         rAngle = Me.GetCenterAngle(Me.PreGroupList)
