@@ -245,22 +245,21 @@ Partial Public Class CMeTilAnalyze
     Public Sub Analyze()
         ' Starting merge width; it is replaced below only when a character size can be estimated.
         Dim estMoji As Integer = Me.Setting.分布_初期仮定文字幅
-        Dim mele As Single
-        Dim rAlgorithm As Integer = 1
+        Dim rAngle As Single
         ' Resets orientation and tilt so that results from a previous page cannot leak into this
         ' one.
         isYokogaki = False : bAngle = False : Angle = 0
         PreGroupList = MakeGroup(Me.Setting.分布_初期仮定文字幅, False)
-        MakePreTategaki(Me.PreGroupList, rAlgorithm)
+        MakePreTategaki(Me.PreGroupList, 1)
         ' Sets bAngle only if at least one vertical line yields enough centre points to fit a
         ' slope.
-        mele = Me.GetCenterAngle(Me.PreGroupList)
+        rAngle = Me.GetCenterAngle(Me.PreGroupList)
         ' No vertical line gave an angle, so the page is regrouped and measured as horizontal
         ' text.
         If Not bAngle Then
             PreGroupList = MakeGroup(Me.Setting.分布_初期仮定文字幅, True)
             MakePreYokogaki(Me.PreGroupList, 1)
-            mele = Me.GetCenterAngle(Me.PreGroupList)
+            rAngle = Me.GetCenterAngle(Me.PreGroupList)
             If bAngle Then
                 isYokogaki = True
                 EstSize = GetEstimatedSize(PreGroupList, 10)
@@ -475,7 +474,6 @@ Partial Public Class CMeTilAnalyze
     ''' flag, so a mixed page is handled group by group.
     ''' </summary>
     Public Sub MakePreTateYoko(ByRef rPreGroup As ArrayList, Optional ByVal limit As Integer = 1)
-        Dim rGroupList As New ArrayList
         For Each Group As CGroup In rPreGroup
             If Not Group.bYokogaki Then
                 MakePreTategaki(Group, limit)
@@ -485,7 +483,6 @@ Partial Public Class CMeTilAnalyze
         Next
     End Sub
     Public Sub MakePreTategaki(ByRef rPreGroup As ArrayList, Optional ByVal limit As Integer = 1)
-        Dim rGroupList As New ArrayList
         For Each Group As CGroup In rPreGroup
             MakePreTategaki(Group, limit)
         Next
@@ -531,7 +528,6 @@ Partial Public Class CMeTilAnalyze
         End With
     End Sub
     Public Sub MakePreYokogaki(ByRef rPreGroup As ArrayList, Optional ByVal limit As Integer = 1)
-        Dim rGroupList As New ArrayList
         For Each Group As CGroup In rPreGroup
             MakePreYokogaki(Group, limit)
         Next
@@ -957,7 +953,7 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Sub TransCompMoji(ByRef rGroupList As ArrayList, ByVal EstMoji As Size)
         Dim rGroup As CGroup
-        Dim nenkei As Integer
+        Dim nMojiWidth As Integer
         For Each rGroup In rGroupList
             With rGroup
                 .CompTategaki = New ArrayList
@@ -966,9 +962,9 @@ Partial Public Class CMeTilAnalyze
                         ' The per-group estimate ignores extents below 0.8 times the page width
                         ' and never falls below the page width; with page width 40, a group
                         ' estimate of 36 becomes 40.
-                        nenkei = GetEstimatedSize(rGroup, CInt(EstMoji.Width * 0.8)).Width
-                        If nenkei < EstMoji.Width Then nenkei = EstMoji.Width
-                        TransCompMoji(rGroup, nenkei)
+                        nMojiWidth = GetEstimatedSize(rGroup, CInt(EstMoji.Width * 0.8)).Width
+                        If nMojiWidth < EstMoji.Width Then nMojiWidth = EstMoji.Width
+                        TransCompMoji(rGroup, nMojiWidth)
                         If Me.Setting._暫定_一文字行グループ削除 Then
                             ' Same band test as in Analyze1_MakeGroup, but here the group is
                             ' dropped when its longest composed line holds at most two non-blank
@@ -1308,10 +1304,10 @@ Partial Public Class CMeTilAnalyze
 
         ' GetCenterAngle also refreshes Angle and bAngle, so the return value below reflects this
         ' measurement.
-        Dim mele As Single = GetCenterAngle(rPreGroup)
+        Dim rAngle As Single = GetCenterAngle(rPreGroup)
         ' With no measurable line the angle is 0, which falls below any positive lower bound and
         ' so ends in Err.
-        If Math.Abs(mele) < Setting.傾き補正下限 OrElse Math.Abs(mele) > Setting.傾き補正上限 Then
+        If Math.Abs(rAngle) < Setting.傾き補正下限 OrElse Math.Abs(rAngle) > Setting.傾き補正上限 Then
             If bAngle Then Return eRoleReturn.None Else Return eRoleReturn.Err
         Else
             ' A same-size canvas cleared to white means corners rotated in from outside the page
@@ -1329,7 +1325,7 @@ Partial Public Class CMeTilAnalyze
             ' グラフィック要素情報をリセットする
             g.ResetTransform()
             ' Rotates about the image centre by the measured angle in degrees.
-            mat.RotateAt(mele, rctr, MatrixOrder.Append)
+            mat.RotateAt(rAngle, rctr, MatrixOrder.Append)
             g.Transform = mat
             g.DrawImage(Image, 0, 0)
             mat.Dispose()
@@ -1338,7 +1334,7 @@ Partial Public Class CMeTilAnalyze
             ' The old bitmap is disposed only after drawing from it, and the rotated one becomes
             ' Image.
             Image.Dispose()
-            Image = CType(bmp, System.Drawing.Bitmap)
+            Image = bmp
             ' Colour status, BitImage and BW are all rebuilt from the rotated pixels; the stored
             ' levels are not recalculated on this path.
             PageStatus = IsColor(Image) : ToBitImage()
@@ -1372,7 +1368,7 @@ Partial Public Class CMeTilAnalyze
         mat.Dispose()
         g.Transform = saveMat
         g.Dispose()
-        Return CType(bmp, System.Drawing.Bitmap)
+        Return bmp
     End Function
     ''' <summary>
     ''' Iterative thinning of one rectangle of BW. Each pass deletes foreground pixels away from the
@@ -1488,8 +1484,8 @@ Partial Public Class CMeTilAnalyze
     ''' at 0.4, 0.6 and 0.5 degrees give 0.5.
     ''' </summary>
     Public Function GetCenterAngle(ByRef rGroupList As ArrayList) As Double
-        Dim i As Double = 0
-        Dim GroupCount As Integer = 0
+        Dim rAngleSum As Double = 0
+        Dim LineCount As Integer = 0
         Dim Group As CGroup
         For Each Group In rGroupList
             If Group.GroupStatus = CGroup.eGroupStatus.Text Then
@@ -1503,8 +1499,8 @@ Partial Public Class CMeTilAnalyze
                             ' centre points leave bAngle False.
                             preTate.Angle = GetTateAngle(preTate)
                             If preTate.bAngle Then
-                                i += preTate.Angle
-                                GroupCount += 1
+                                rAngleSum += preTate.Angle
+                                LineCount += 1
                             End If
                         End If
                     Next
@@ -1518,8 +1514,8 @@ Partial Public Class CMeTilAnalyze
                             If preYoko.bAngle Then
                                 ' Horizontal angles are subtracted rather than added, so both
                                 ' orientations share one sign convention for the rotation.
-                                i -= preYoko.Angle
-                                GroupCount += 1
+                                rAngleSum -= preYoko.Angle
+                                LineCount += 1
                             End If
                         End If
                     Next
@@ -1527,9 +1523,9 @@ Partial Public Class CMeTilAnalyze
             End If
         Next
         ' With no contributing line, the tilt is reset to zero and marked as unmeasured.
-        If GroupCount = 0 Then Angle = 0 : bAngle = False : Return 0
-        Angle = i / GroupCount : bAngle = True
-        Return i / GroupCount
+        If LineCount = 0 Then Angle = 0 : bAngle = False : Return 0
+        Angle = rAngleSum / LineCount : bAngle = True
+        Return rAngleSum / LineCount
     End Function
     ''' <summary>
     ''' Fits a straight line through a vertical line's centre points, with X as a function of Y, and
@@ -1754,7 +1750,7 @@ Partial Public Class CMeTilAnalyze
         Dim x2 As Integer
         Dim y2 As Integer
         Dim x01 As Integer = -1
-        Dim y012 As Integer = -1
+        Dim y01 As Integer = -1
         Dim x2_1 As Integer = -1
         Dim y2_1 As Integer = -1
         ' A zero-sized rectangle adds nothing.
@@ -1779,25 +1775,25 @@ Partial Public Class CMeTilAnalyze
             ' The first row with no ink closes the current run and resets the trackers; ink rows
             ' 10..25 and 31..50 give two rectangles.
             If bFoundWidth Then
-                If y012 = -1 OrElse y012 > y Then y012 = y
+                If y01 = -1 OrElse y01 > y Then y01 = y
                 If y2_1 = -1 OrElse y2_1 < y Then y2_1 = y
             Else
-                If Not (x01 = -1 Or x2_1 = -1 Or y012 = -1 Or y2_1 = -1) Then
+                If Not (x01 = -1 Or x2_1 = -1 Or y01 = -1 Or y2_1 = -1) Then
                     If bLock Then
-                        rColImageZoon.Add(New Rectangle(x0, y012, x2 - x0, y2_1 - y012 + 1))
+                        rColImageZoon.Add(New Rectangle(x0, y01, x2 - x0, y2_1 - y01 + 1))
                     Else
-                        rColImageZoon.Add(New Rectangle(x01, y012, x2_1 - x01 + 1, y2_1 - y012 + 1))
+                        rColImageZoon.Add(New Rectangle(x01, y01, x2_1 - x01 + 1, y2_1 - y01 + 1))
                     End If
                 End If
-                x01 = -1 : x2_1 = -1 : y012 = -1 : y2_1 = -1
+                x01 = -1 : x2_1 = -1 : y01 = -1 : y2_1 = -1
             End If
         Next
         ' A run that reaches the last row is closed here.
-        If Not (x01 = -1 Or x2_1 = -1 Or y012 = -1 Or y2_1 = -1) Then
+        If Not (x01 = -1 Or x2_1 = -1 Or y01 = -1 Or y2_1 = -1) Then
             If bLock Then
-                rColImageZoon.Add(New Rectangle(x0, y012, x2 - x0, y2_1 - y012 + 1))
+                rColImageZoon.Add(New Rectangle(x0, y01, x2 - x0, y2_1 - y01 + 1))
             Else
-                rColImageZoon.Add(New Rectangle(x01, y012, x2_1 - x01 + 1, y2_1 - y012 + 1))
+                rColImageZoon.Add(New Rectangle(x01, y01, x2_1 - x01 + 1, y2_1 - y01 + 1))
             End If
         End If
     End Sub
@@ -1814,7 +1810,7 @@ Partial Public Class CMeTilAnalyze
         Dim x2 As Integer
         Dim y2 As Integer
         Dim x01 As Integer = -1
-        Dim y012 As Integer = -1
+        Dim y01 As Integer = -1
         Dim x2_1 As Integer = -1
         Dim y2_1 As Integer = -1
         If srcRect.Width = 0 Or srcRect.Height = 0 Then Exit Sub
@@ -1833,7 +1829,7 @@ Partial Public Class CMeTilAnalyze
                 For y = y0 To y2
                     If BW(x + y * Width) Then
                         bFoundWidth = True
-                        If y012 = -1 OrElse y012 > y Then y012 = y
+                        If y01 = -1 OrElse y01 > y Then y01 = y
                         If y2_1 = -1 OrElse y2_1 < y Then y2_1 = y
                     End If
                 Next
@@ -1842,21 +1838,21 @@ Partial Public Class CMeTilAnalyze
                     If x01 = -1 OrElse x01 > x Then x01 = x
                     If x2_1 = -1 OrElse x2_1 < x Then x2_1 = x
                 Else
-                    If Not (x01 = -1 Or x2_1 = -1 Or y012 = -1 Or y2_1 = -1) Then
+                    If Not (x01 = -1 Or x2_1 = -1 Or y01 = -1 Or y2_1 = -1) Then
                         If bLock Then
                             rColImageZoon.Add(New Rectangle(x01, y0, x2_1 - x01 + 1, y2 - y0))
                         Else
-                            rColImageZoon.Add(New Rectangle(x01, y012, x2_1 - x01 + 1, y2_1 - y012 + 1))
+                            rColImageZoon.Add(New Rectangle(x01, y01, x2_1 - x01 + 1, y2_1 - y01 + 1))
                         End If
                     End If
-                    x01 = -1 : x2_1 = -1 : y012 = -1 : y2_1 = -1
+                    x01 = -1 : x2_1 = -1 : y01 = -1 : y2_1 = -1
                 End If
             Next
-            If Not (x01 = -1 Or x2_1 = -1 Or y012 = -1 Or y2_1 = -1) Then
+            If Not (x01 = -1 Or x2_1 = -1 Or y01 = -1 Or y2_1 = -1) Then
                 If bLock Then
                     rColImageZoon.Add(New Rectangle(x01, y0, x2_1 - x01 + 1, y2 - y0))
                 Else
-                    rColImageZoon.Add(New Rectangle(x01, y012, x2_1 - x01 + 1, y2_1 - y012 + 1))
+                    rColImageZoon.Add(New Rectangle(x01, y01, x2_1 - x01 + 1, y2_1 - y01 + 1))
                 End If
             End If
         Catch ex As Exception
@@ -2122,7 +2118,7 @@ Partial Public Class CMeTilAnalyze
             ' Each edge is tested by counting consecutive foreground pixels; with limit 2, an ink
             ' run of 3 stops the edge, while runs of 2 separated by gaps do not.
             For y = Top To Bottom
-                nCheck = CInt(Left + y * Width)
+                nCheck = Left + y * Width
                 If 0 <= nCheck And nCheck <= UBound(BW) Then
                     If BW(nCheck) Then
                         nLineCount += 1
@@ -2141,7 +2137,7 @@ Partial Public Class CMeTilAnalyze
         Do
             nLineCount = 0
             For y = Top To Bottom
-                nCheck = CInt(Right + y * Width)
+                nCheck = Right + y * Width
                 If 0 <= nCheck And nCheck <= UBound(BW) Then
                     If BW(nCheck) Then
                         nLineCount += 1
@@ -2160,7 +2156,7 @@ Partial Public Class CMeTilAnalyze
         Do
             nLineCount = 0
             For x = Left To Right
-                nCheck = CInt(x + Top * Width)
+                nCheck = x + Top * Width
                 If 0 <= nCheck And nCheck <= UBound(BW) Then
                     If BW(nCheck) Then
                         nLineCount += 1
@@ -2177,7 +2173,7 @@ Partial Public Class CMeTilAnalyze
         Do
             nLineCount = 0
             For x = Left To Right
-                nCheck = CInt(x + Bottom * Width)
+                nCheck = x + Bottom * Width
                 If 0 <= nCheck And nCheck <= UBound(BW) Then
                     If BW(nCheck) Then
                         nLineCount += 1
@@ -2361,8 +2357,8 @@ Partial Public Class CMeTilAnalyze
     ''' and then reloads BitImage.
     ''' </summary>
     Public Sub ImageBlt(ByRef rSrc As CMeTilAnalyze, ByVal rSrcRect As Rectangle, ByRef rDescRect As Rectangle)
-        Dim srcRectF As New RectangleF(CInt(rSrcRect.X), CInt(rSrcRect.Y), CInt(rSrcRect.Width), CInt(rSrcRect.Height))
-        Dim descRectF As New RectangleF(CInt(rDescRect.X), CInt(rDescRect.Y), CInt(rDescRect.Width), CInt(rDescRect.Height))
+        Dim srcRectF As New RectangleF(rSrcRect.X, rSrcRect.Y, rSrcRect.Width, rSrcRect.Height)
+        Dim descRectF As New RectangleF(rDescRect.X, rDescRect.Y, rDescRect.Width, rDescRect.Height)
         FromBitImage()
         Dim g As Graphics
         g = System.Drawing.Graphics.FromImage(Image)
@@ -2435,7 +2431,7 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Function GetBWPixel(ByRef rBW() As Boolean, ByVal X As Integer, ByVal Y As Integer) As Boolean
         Dim nProperXY As Long
-        nProperXY = (CType((X + Y * Width), Long))
+        nProperXY = X + Y * Width
         Return nProperXY >= 0 And nProperXY <= UBound(rBW) AndAlso rBW(nProperXY)
     End Function
 
@@ -2447,7 +2443,7 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Sub SetBWPixel(ByRef rBW() As Boolean, ByVal X As Integer, ByVal Y As Integer, ByVal Value As Boolean)
         Dim nProperXY As Long
-        nProperXY = CType((X + Y * Width), Long)
+        nProperXY = X + Y * Width
         If 0 <= nProperXY And nProperXY <= UBound(rBW) Then
             rBW(nProperXY) = Value
         End If
@@ -2464,9 +2460,8 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Sub FromBitImage()
         'BitImageからイメージ作成
-        Dim img As Bitmap = Me.Image
         Dim rc As New Rectangle(0, 0, Me.Image.Width, Me.Image.Height)
-        Dim bmpDat As BitmapData = img.LockBits(rc, ImageLockMode.WriteOnly, Me.Image.PixelFormat)
+        Dim bmpDat As BitmapData = Me.Image.LockBits(rc, ImageLockMode.WriteOnly, Me.Image.PixelFormat)
         Dim chpPtr As IntPtr = bmpDat.Scan0
         Dim nLen As Integer = Me.Image.Height * Me.MyStride
         System.Runtime.InteropServices.Marshal.Copy(Me.BitImage, 0, chpPtr, nLen)
@@ -2480,10 +2475,9 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Sub ToBitImage()
         'imageのBITMAP１から全てのRGBを配列に格納する
-        Dim img As Bitmap = Me.Image
         Dim rc As New Rectangle(0, 0, Me.Image.Width, Me.Image.Height)
         Dim bmpDat As BitmapData = _
-            img.LockBits(rc, ImageLockMode.ReadOnly, Me.Image.PixelFormat)
+            Me.Image.LockBits(rc, ImageLockMode.ReadOnly, Me.Image.PixelFormat)
         Dim chpPtr As IntPtr = bmpDat.Scan0
         Me.MyStride = bmpDat.Stride
         ' For a 101-pixel-wide 24-bit image the stride is padded to 304, and 304 / 101 rounds to 3
@@ -2609,9 +2603,8 @@ Partial Public Class CMeTilAnalyze
         Dim FlatTable(256, 256) As Integer
         Dim IntoTable(256, 256) As Integer
         Dim Hist(256) As Integer
-        ' sy holds Width and sx holds Height; the loops below use them that way.
-        Dim sy As Integer = Width
-        Dim sx As Integer = Height
+        Dim sx As Integer = Width
+        Dim sy As Integer = Height
         Dim cnt As Integer
 
         ' For a 256 × 100 image, each output level is meant to receive 100 pixels.
@@ -2619,8 +2612,8 @@ Partial Public Class CMeTilAnalyze
         For v = 0 To 255 'クリア
             Hist(v) = 0
         Next
-        For y = 0 To sx - 1
-            For x = 0 To sy - 1
+        For y = 0 To sy - 1
+            For x = 0 To sx - 1
                 Pos = MyStride * y + x * MyBitWide
                 Hist(BitImage(Pos)) += 1
             Next
@@ -2684,8 +2677,8 @@ Partial Public Class CMeTilAnalyze
         Next
         ' Each pixel takes the first output level whose quota for its input level is not yet used
         ' up, with IntoTable counting what has been used so far.
-        For y = 0 To sx - 1
-            For x = 0 To sy - 1
+        For y = 0 To sy - 1
+            For x = 0 To sx - 1
                 Pos = MyStride * y + x * MyBitWide
                 v = BitImage(Pos)
                 k = 0
@@ -2916,9 +2909,8 @@ Partial Public Class CMeTilAnalyze
 
         rImage = New _
             Bitmap(Width, Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-        Dim img As Bitmap = rImage
         rc = New Rectangle(0, 0, Width, Height)
-        Dim bmpDat As BitmapData = img.LockBits(rc, ImageLockMode.WriteOnly, rImage.PixelFormat)
+        Dim bmpDat As BitmapData = rImage.LockBits(rc, ImageLockMode.WriteOnly, rImage.PixelFormat)
         Dim chpPtr As IntPtr = bmpDat.Scan0
         ' The byte count uses the stride recorded for BitImage, which is why the layouts must
         ' match.
