@@ -46,7 +46,7 @@ Public Class frmLevelCopy
 		Dim strItem As String
 		rCmb.Items.Clear()
 		For i = 0 To rGrid.Rows.Count - 1
-			strItem = rGrid.Rows(i).Cells(1).Value
+			strItem = rGrid.Rows(i).Cells(frmMetilMain.CELL_FILE).Value
 			rCmb.Items.Add(strItem)
 		Next
 	End Sub
@@ -141,21 +141,21 @@ Public Class frmLevelCopy
 
 		Dim strLevel As Object = frmMetilMain.Level2Text(m_Level)
 		Dim tblGrid As DataTable = objOwner.CreateGridTable
-		Dim strRow(13) As String
+		Dim strRow(frmMetilMain.CELL_MAX) As String
 		With objOwner.gridDir
 			ProgressBar1.Value = 0
 			ProgressBar1.Maximum = .Rows.Count
 
 			For i As Integer = 0 To .Rows.Count - 1
 				Dim drv As DataGridViewRow = .Rows(i)
-				For j As Integer = 0 To 13
+				For j As Integer = 0 To frmMetilMain.CELL_MAX
 					strRow(j) = drv.Cells(j).Value
 				Next j
 
 				' The range check is skipped for nothing else: rows outside it are still copied
 				' unchanged.
 				If (cmbStart.SelectedIndex <= i And i <= cmbEnd.SelectedIndex) Then
-					Dim lNum As Long = CMeTilAnalyze.GetFileNumber(strRow(1))
+					Dim lNum As Long = CMeTilAnalyze.GetFileNumber(strRow(frmMetilMain.CELL_FILE))
 					' 範囲が’全体’あるいは奇偶と一致している時
 					Dim bPageMode As Boolean
 					If cmbPageMode.SelectedIndex <> 0 Then
@@ -173,7 +173,7 @@ Public Class frmLevelCopy
 					Dim bPageType As Boolean
 					If cmbPageType.SelectedIndex <> 0 Then
 						' Cell 2 must hold exactly the combo's label text to match.
-						If strRow(2) = cmbPageType.Text Then
+						If strRow(frmMetilMain.CELL_TYPE) = cmbPageType.Text Then
 							bPageType = CBool(1)
 						Else
 							bPageType = CBool(0)
@@ -182,7 +182,7 @@ Public Class frmLevelCopy
 						bPageType = CBool(1)
 					End If
 					If bPageMode And bPageType Then
-						strRow(13) = strLevel
+						strRow(frmMetilMain.CELL_LEVEL) = strLevel
 					End If
 				End If
 				' Every row is added, because the table replaces the grid's entire contents.

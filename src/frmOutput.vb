@@ -134,7 +134,7 @@ Public Class frmOutput
 
         For loopVar = 0 To rGrid.Rows.Count - 1
 
-            DataString = CStr(rGrid.Rows(loopVar).Cells(1).Value)
+            DataString = CStr(rGrid.Rows(loopVar).Cells(frmMetilMain.CELL_FILE).Value)
             rCmb.Items.Add(DataString)
 
         Next loopVar
