@@ -170,7 +170,7 @@ Public Class CMeTilOption
     ''' its property but serves as the backing field like the others.
     ''' </summary>
     <System.Xml.Serialization.XmlIgnore()> _
-    Public _リスト表示フォント As Font = New Font("MS UI Gothic", CType(9, Single), FontStyle.Regular, GraphicsUnit.Point)
+    Public _リスト表示フォント As Font = New Font("MS UI Gothic", 9, FontStyle.Regular, GraphicsUnit.Point)
     <System.ComponentModel.Browsable(False)> _
     Public Property _リスト表示フォント文字列() As String
         Get

@@ -21,9 +21,9 @@ Public Class frmLevelCopy
 		' spinners.
 		m_Level = Level.Clone
 		'   レベル調節値コントロールを設定
-		frmMetilMain.SetNumericValue(numLevelMin, CDec(Level.Black))
-		frmMetilMain.SetNumericValue(numLevelHalf, CDec(Level.Gray))
-		frmMetilMain.SetNumericValue(numLevelMax, CDec(Level.White))
+		frmMetilMain.SetNumericValue(numLevelMin, Level.Black)
+		frmMetilMain.SetNumericValue(numLevelHalf, Level.Gray)
+		frmMetilMain.SetNumericValue(numLevelMax, Level.White)
 		'   全ページコピー用のリストボックスを設定
 		SetPagelist(cmbStart, rOwner.gridDir)
 		' Needs at least one grid row, since selecting index 0 of an empty list throws.
@@ -162,24 +162,24 @@ Public Class frmLevelCopy
 						' Index 1 picks even numbers (remainder 0), index 2 odd (remainder 1);
 						' page 7 with index 2 gives 7 Mod 2 = 1 = 2 − 1, a match.
 						If lNum Mod 2 = cmbPageMode.SelectedIndex - 1 Then
-							bPageMode = CBool(1)
+							bPageMode = True
 						Else
-							bPageMode = CBool(0)
+							bPageMode = False
 						End If
 					Else
-						bPageMode = CBool(1)
+						bPageMode = True
 					End If
 					' 範囲が’全体’あるいはページタイプと一致している時
 					Dim bPageType As Boolean
 					If cmbPageType.SelectedIndex <> 0 Then
 						' Cell 2 must hold exactly the combo's label text to match.
 						If strRow(frmMetilMain.CELL_TYPE) = cmbPageType.Text Then
-							bPageType = CBool(1)
+							bPageType = True
 						Else
-							bPageType = CBool(0)
+							bPageType = False
 						End If
 					Else
-						bPageType = CBool(1)
+						bPageType = True
 					End If
 					If bPageMode And bPageType Then
 						strRow(frmMetilMain.CELL_LEVEL) = strLevel
