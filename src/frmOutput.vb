@@ -128,14 +128,11 @@ Public Class frmOutput
 
         rCmb.Items.Clear()
 
-        Dim DataString As String
-
         Dim loopVar As Integer
 
         For loopVar = 0 To rGrid.Rows.Count - 1
 
-            DataString = CStr(rGrid.Rows(loopVar).Cells(frmMetilMain.CELL_FILE).Value)
-            rCmb.Items.Add(DataString)
+            rCmb.Items.Add(CStr(rGrid.Rows(loopVar).Cells(frmMetilMain.CELL_FILE).Value))
 
         Next loopVar
 
