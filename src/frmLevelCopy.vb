@@ -21,9 +21,9 @@ Public Class frmLevelCopy
 		' spinners.
 		m_Level = Level.Clone
 		'   レベル調節値コントロールを設定
-		frmMetilMain.SetNumericValue(numLevelMin, CDec(Level.Black))
-		frmMetilMain.SetNumericValue(numLevelHalf, CDec(Level.Gray))
-		frmMetilMain.SetNumericValue(numLevelMax, CDec(Level.White))
+		frmMetilMain.SetNumericValue(numLevelMin, Level.Black)
+		frmMetilMain.SetNumericValue(numLevelHalf, Level.Gray)
+		frmMetilMain.SetNumericValue(numLevelMax, Level.White)
 		'   全ページコピー用のリストボックスを設定
 		SetPagelist(cmbStart, rOwner.gridDir)
 		' Needs at least one grid row, since selecting index 0 of an empty list throws.
@@ -46,7 +46,7 @@ Public Class frmLevelCopy
 		Dim strItem As String
 		rCmb.Items.Clear()
 		For i = 0 To rGrid.Rows.Count - 1
-			strItem = rGrid.Rows(i).Cells(1).Value
+			strItem = rGrid.Rows(i).Cells(frmMetilMain.CELL_FILE).Value
 			rCmb.Items.Add(strItem)
 		Next
 	End Sub
@@ -141,48 +141,48 @@ Public Class frmLevelCopy
 
 		Dim strLevel As Object = frmMetilMain.Level2Text(m_Level)
 		Dim tblGrid As DataTable = objOwner.CreateGridTable
-		Dim strRow(13) As String
+		Dim strRow(frmMetilMain.CELL_MAX) As String
 		With objOwner.gridDir
 			ProgressBar1.Value = 0
 			ProgressBar1.Maximum = .Rows.Count
 
 			For i As Integer = 0 To .Rows.Count - 1
 				Dim drv As DataGridViewRow = .Rows(i)
-				For j As Integer = 0 To 13
+				For j As Integer = 0 To frmMetilMain.CELL_MAX
 					strRow(j) = drv.Cells(j).Value
 				Next j
 
 				' The range check is skipped for nothing else: rows outside it are still copied
 				' unchanged.
 				If (cmbStart.SelectedIndex <= i And i <= cmbEnd.SelectedIndex) Then
-					Dim lNum As Long = CMeTilAnalyze.GetFileNumber(strRow(1))
+					Dim lNum As Long = CMeTilAnalyze.GetFileNumber(strRow(frmMetilMain.CELL_FILE))
 					' 範囲が’全体’あるいは奇偶と一致している時
 					Dim bPageMode As Boolean
 					If cmbPageMode.SelectedIndex <> 0 Then
 						' Index 1 picks even numbers (remainder 0), index 2 odd (remainder 1);
 						' page 7 with index 2 gives 7 Mod 2 = 1 = 2 − 1, a match.
 						If lNum Mod 2 = cmbPageMode.SelectedIndex - 1 Then
-							bPageMode = CBool(1)
+							bPageMode = True
 						Else
-							bPageMode = CBool(0)
+							bPageMode = False
 						End If
 					Else
-						bPageMode = CBool(1)
+						bPageMode = True
 					End If
 					' 範囲が’全体’あるいはページタイプと一致している時
 					Dim bPageType As Boolean
 					If cmbPageType.SelectedIndex <> 0 Then
 						' Cell 2 must hold exactly the combo's label text to match.
-						If strRow(2) = cmbPageType.Text Then
-							bPageType = CBool(1)
+						If strRow(frmMetilMain.CELL_TYPE) = cmbPageType.Text Then
+							bPageType = True
 						Else
-							bPageType = CBool(0)
+							bPageType = False
 						End If
 					Else
-						bPageType = CBool(1)
+						bPageType = True
 					End If
 					If bPageMode And bPageType Then
-						strRow(13) = strLevel
+						strRow(frmMetilMain.CELL_LEVEL) = strLevel
 					End If
 				End If
 				' Every row is added, because the table replaces the grid's entire contents.
