@@ -104,7 +104,7 @@ Public Class CLRF
         ' リーダー情報の圧縮
         Dim ms2 As New IO.MemoryStream
         ' Level 9 asks zlib for maximum compression.
-        Dim oZos As New zlib.ZOutputStream(ms2, 9)
+        Dim oZos As New zlib.ZOutputStream(ms2, zlib.zlibConst.Z_BEST_COMPRESSION)
         'デフレート圧縮
         oZos.Write(m_OriBuf, 0, m_OriBuf.Length)
         oZos.Flush()

@@ -303,11 +303,11 @@ Public Class CPDF
     ''' </summary>
     Private Shared Sub CopyStream(ByRef input As System.IO.Stream, ByRef output As System.IO.Stream)
         Dim buffer(1999) As Byte
-        Dim len As Int32 = input.Read(buffer, 0, &H7D0)
+        Dim len As Int32 = input.Read(buffer, 0, buffer.Length)
 
         Do While len > 0
             output.Write(buffer, 0, len)
-            len = input.Read(buffer, 0, &H7D0)
+            len = input.Read(buffer, 0, buffer.Length)
         Loop
         output.Flush()
     End Sub
