@@ -268,7 +268,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(lID, UInteger))        'ObjetcID
+        m_bw.Write(lID)        'ObjetcID
 
         'Tag BBStart
         m_bw.Write(CType(&H3, UShort))          '03 00
@@ -297,7 +297,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(lID, UInteger))        'ObjetcID
+        m_bw.Write(lID)        'ObjetcID
 
         'Tag BBStart
         m_bw.Write(CType(&H4, UShort))          '04 00
@@ -326,7 +326,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(lID, UInteger))        'ObjetcID
+        m_bw.Write(lID)        'ObjetcID
 
         'Tag BBStart
         m_bw.Write(CType(&H5, UShort))          '05 00
@@ -387,7 +387,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(lID, UInteger))        'ObjetcID
+        m_bw.Write(lID)        'ObjetcID
 
         'Tag BBStart
         m_bw.Write(CType(&H7, UShort))          '07 00
@@ -463,7 +463,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
         m_bw.Write(CType(&H1D, UShort)) '1D 00
 
         ' UTF-16 little-endian, so each character of txt takes 2 bytes (or 4 for a surrogate
@@ -515,7 +515,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
         m_bw.Write(CType(&HA, UShort)) '0A 00
 
         Dim line() As Byte = System.Text.Encoding.Unicode.GetBytes(txt)
@@ -560,7 +560,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
         m_bw.Write(CType(&HA, UShort)) '0A 00
 
         Dim line() As Byte
@@ -608,7 +608,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
 
         'Tag BBStart
         m_bw.Write(CType(&HB, UShort))          '0B 00
@@ -734,7 +734,7 @@ Public Class CLRF
         Dim buff() As Byte
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
         m_bw.Write(CType(&H11, UShort)) '11 00
 
         buff = Nothing
@@ -782,7 +782,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
         m_bw.Write(CType(&HC, UShort)) '0C 00
 
         ' The rectangle runs from 0,0 to ScreenWidth,ScreenHeight. F54B then repeats the size.
@@ -814,7 +814,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
         m_bw.Write(CType(&H6, UShort)) '06 00
 
         m_bw.Write(CType(&HF504, UShort))       'F5 04
@@ -847,7 +847,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
         m_bw.Write(CType(&H1A, UShort)) '1A 00
 
         m_bw.Write(CType(&HF554, UShort))       'F5 54
@@ -881,7 +881,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))        'ObjetcID
+        m_bw.Write(ID)        'ObjetcID
         m_bw.Write(CType(&H2, UShort)) '02 00
 
         m_bw.Write(CType(&HF502, UShort))       'F5 02 SetPageLayoutID
@@ -940,7 +940,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))         'ObjetcID
+        m_bw.Write(ID)         'ObjetcID
         m_bw.Write(CType(&H1A, UShort)) '1A 00
 
         m_bw.Write(CType(&HF554, UShort))       'F5 54
@@ -976,11 +976,11 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(lID, UInteger))         'ObjetcID
+        m_bw.Write(lID)         'ObjetcID
         m_bw.Write(CType(&H1, UShort)) '01 00
 
         m_bw.Write(CType(&HF502, UShort))       'F5 02
-        m_bw.Write(CType(PageCountID, UInteger))
+        m_bw.Write(PageCountID)
 
         m_bw.Write(CType(&HF55C, UShort))       'F5 5C
         ' The count is written as 2 bytes here, unlike the 4-byte count in WriteTagPageCount.
@@ -1004,7 +1004,7 @@ Public Class CLRF
         Dim ObjectStartIndex As UInteger
         ObjectStartIndex = CType(m_bw.BaseStream.Position, UInteger)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))         'ObjetcID
+        m_bw.Write(ID)         'ObjetcID
         m_bw.Write(CType(&H1C, UShort)) '1C 00
 
         m_bw.Write(CType(&HF575, UShort))       'F5 75
@@ -1085,7 +1085,7 @@ Public Class CLRF
         Dim Buff() As Byte
         Buff = GetOutlineBuff(Outline)
         m_bw.Write(CType(&HF500, UShort))       'F5 00 Tag ObjectStart
-        m_bw.Write(CType(ID, UInteger))         'ObjetcID
+        m_bw.Write(ID)         'ObjetcID
         m_bw.Write(CType(&H1E, UShort)) '1E 00
 
         m_bw.Write(CType(&HF504, UShort))       'F5 04
@@ -1125,7 +1125,7 @@ Public Class CLRF
             For i As Integer = 0 To arry.Count - 1
                 buff = GetIndexPageBuff(CStr(arry(i)))
                 ' Running offset. Entries of 20 and 26 bytes give offsets 0 and 20.
-                bw.Write(CType(a, UInt32))
+                bw.Write(a)
                 a = a + buff.Length
             Next
             For i As Integer = 0 To arry.Count - 1
@@ -1197,9 +1197,9 @@ Public Class CLRF
         m_bw.Write(lLrfHeader.DPI)
         m_bw.Write(CType(0, UShort))
 
-        m_bw.Write(CType(lLrfHeader.ScreenWidth, UInt16))
-        m_bw.Write(CType(lLrfHeader.ScreenHeight, UInt16))
-        m_bw.Write(CType(lLrfHeader.ColorDepth, UInt16)) '***colordepth
+        m_bw.Write(lLrfHeader.ScreenWidth)
+        m_bw.Write(lLrfHeader.ScreenHeight)
+        m_bw.Write(lLrfHeader.ColorDepth) '***colordepth
 
         For i As Integer = 1 To 10
             m_bw.Write(CType(0, UInt16))
@@ -1207,7 +1207,7 @@ Public Class CLRF
 
         m_bw.Write(lLrfHeader.TocObjectID)
         m_bw.Write(lLrfHeader.TocObjectOffset)
-        m_bw.Write(CType(lLrfHeader.DocInfoCompSize, UInt16))
+        m_bw.Write(lLrfHeader.DocInfoCompSize)
 
         ' Version is set to 1000 in StartLRF, so the thumbnail fields are always written and the
         ' header size stays 84 in both writes.
