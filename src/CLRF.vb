@@ -1262,10 +1262,9 @@ Public Class CLRF
         ' Taken after Flush, so it is the exact offset of the first index entry.
         m_LrfHeader.ObjectIndexOffset = m_bw.BaseStream.Position()
         For cnt As Integer = 0 To m_ObjectCount - 1
-            Dim cnt2 As Integer = cnt
-            m_bw.Write(m_ObjectIndex(cnt2).ID)
-            m_bw.Write(m_ObjectIndex(cnt2).Offset)
-            m_bw.Write(m_ObjectIndex(cnt2).Lengs)
+            m_bw.Write(m_ObjectIndex(cnt).ID)
+            m_bw.Write(m_ObjectIndex(cnt).Offset)
+            m_bw.Write(m_ObjectIndex(cnt).Lengs)
             m_bw.Write(CType(0, UInteger))
         Next
     End Function

@@ -312,10 +312,8 @@ Public Class CPDF
         output.Flush()
     End Sub
     Private Function SwapEndian(ByVal S As UInt16) As UInt16
-        Dim Temp As UInt16
         ' Swaps the two bytes, so 0x1234 becomes 0x3412.
-        Temp = (S And 255I) << 8 Or (S And &HFF00I) >> 8
-        SwapEndian = Temp
+        SwapEndian = (S And 255I) << 8 Or (S And &HFF00I) >> 8
     End Function
     Private Function GetFileSize(ByRef fp As System.IO.FileStream) As UInt32
         GetFileSize = CUInt(fp.Length)
