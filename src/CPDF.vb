@@ -282,21 +282,21 @@ Public Class CPDF
     ''' FlateDecode.
     ''' </summary>
     Private Function Image2ZlibBuff(ByRef src As System.Drawing.Bitmap, ByVal Depth As Int32, ByVal Dither As Int32, ByVal GrayMode As Int32) As Byte()
-        Dim Away As System.IO.MemoryStream
+        Dim MDest As System.IO.MemoryStream
         Dim MSrc As System.IO.MemoryStream
 
-        Away = New System.IO.MemoryStream
-        Dim z As New zlib.ZOutputStream(Away, zlib.zlibConst.Z_BEST_COMPRESSION)
+        MDest = New System.IO.MemoryStream
+        Dim z As New zlib.ZOutputStream(MDest, zlib.zlibConst.Z_BEST_COMPRESSION)
         Dim Buff() As Byte
         Buff = CImageConv.ConvBuff(src, Depth, Dither, GrayMode)
 
         MSrc = New System.IO.MemoryStream(Buff)
         CopyStream(MSrc, z)
         ' The zlib stream is closed before the buffer is taken, so the final compressed block has
-        ' been written to Away.
+        ' been written to MDest.
         z.Close()
-        Away.Close()
-        Image2ZlibBuff = Away.ToArray
+        MDest.Close()
+        Image2ZlibBuff = MDest.ToArray
     End Function
     ''' <summary>
     ''' Copies in 2000-byte chunks until Read returns 0, then flushes the output.
