@@ -37,7 +37,7 @@ Public Class CTextConv
 
     ''' <summary>
     ''' The reading of a text, in katakana when bKatakana is set (フリガナ), else in hiragana. hWnd
-    ''' was the text box the IME worked in; the reading now comes from the Ime stand-in.
+    ''' is the text box that asks; Ime gives the reading without it.
     ''' </summary>
     Public Shared Function Kanji2Yomi(ByVal hWnd As IntPtr, ByVal txt As String, ByVal bKatakana As Boolean) As String
         Return Ime.GetReading(txt, If(bKatakana, Ime.eReading.Katakana, Ime.eReading.Hiragana))
