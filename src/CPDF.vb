@@ -282,40 +282,38 @@ Public Class CPDF
     ''' FlateDecode.
     ''' </summary>
     Private Function Image2ZlibBuff(ByRef src As System.Drawing.Bitmap, ByVal Depth As Int32, ByVal Dither As Int32, ByVal GrayMode As Int32) As Byte()
-        Dim Away As System.IO.MemoryStream
+        Dim MDest As System.IO.MemoryStream
         Dim MSrc As System.IO.MemoryStream
 
-        Away = New System.IO.MemoryStream
-        Dim z As New zlib.ZOutputStream(Away, zlib.zlibConst.Z_BEST_COMPRESSION)
+        MDest = New System.IO.MemoryStream
+        Dim z As New zlib.ZOutputStream(MDest, zlib.zlibConst.Z_BEST_COMPRESSION)
         Dim Buff() As Byte
         Buff = CImageConv.ConvBuff(src, Depth, Dither, GrayMode)
 
         MSrc = New System.IO.MemoryStream(Buff)
         CopyStream(MSrc, z)
         ' The zlib stream is closed before the buffer is taken, so the final compressed block has
-        ' been written to Away.
+        ' been written to MDest.
         z.Close()
-        Away.Close()
-        Image2ZlibBuff = Away.ToArray
+        MDest.Close()
+        Image2ZlibBuff = MDest.ToArray
     End Function
     ''' <summary>
     ''' Copies in 2000-byte chunks until Read returns 0, then flushes the output.
     ''' </summary>
     Private Shared Sub CopyStream(ByRef input As System.IO.Stream, ByRef output As System.IO.Stream)
         Dim buffer(1999) As Byte
-        Dim len As Int32 = input.Read(buffer, 0, &H7D0)
+        Dim len As Int32 = input.Read(buffer, 0, buffer.Length)
 
         Do While len > 0
             output.Write(buffer, 0, len)
-            len = input.Read(buffer, 0, &H7D0)
+            len = input.Read(buffer, 0, buffer.Length)
         Loop
         output.Flush()
     End Sub
     Private Function SwapEndian(ByVal S As UInt16) As UInt16
-        Dim Temp As UInt16
         ' Swaps the two bytes, so 0x1234 becomes 0x3412.
-        Temp = (S And 255I) << 8 Or (S And &HFF00I) >> 8
-        SwapEndian = Temp
+        SwapEndian = (S And 255I) << 8 Or (S And &HFF00I) >> 8
     End Function
     Private Function GetFileSize(ByRef fp As System.IO.FileStream) As UInt32
         GetFileSize = CUInt(fp.Length)
