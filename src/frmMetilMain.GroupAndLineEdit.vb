@@ -52,7 +52,7 @@ Partial Public Class frmMetilMain
                         ' the group itself. Every later step depends on EstSize, so it must be
                         ' nonzero here.
                         If m_NovelAnalyze.EstSize.Width = 0 Then
-                            m_NovelAnalyze.EstSize = m_NovelAnalyze.GetEstimatedSize(Obj, CELL_NOMBRE)
+                            m_NovelAnalyze.EstSize = m_NovelAnalyze.GetEstimatedSize(Obj, 10)
                         End If
                         '③ルビを切り出し、前縦書きを溶かす
                         m_NovelAnalyze.MeltPreTategaki(Obj, m_NovelAnalyze.EstSize)
@@ -108,7 +108,7 @@ Partial Public Class frmMetilMain
         End With
 
         '推定ルビ幅の再セット
-        RubiSize = m_NovelAnalyze.GetEstimatedSize(m_GroupList, CELL_NOMBRE)
+        RubiSize = m_NovelAnalyze.GetEstimatedSize(m_GroupList, 10)
         ' The estimate covers every group on the page, not just the edited one. IIf evaluates both
         ' branches, so Size2Text runs even when "-" is written.
         nRow.Cells(9).Value = IIf(RubiSize.Width = 0, "-", Size2Text(RubiSize))
@@ -136,7 +136,7 @@ Partial Public Class frmMetilMain
 
     ''' <summary>
     ''' The X/Y/幅/高さ boxes move or resize the selected group, with the mouse path's bounds: at
-    ''' least CELL_NOMBRE wide and high, left and top from 0, right and bottom inside m_Size. A
+    ''' least 10 wide and high, left and top from 0, right and bottom inside m_Size. A
     ''' value outside them puts the group's values back in the boxes. The group is then rescanned
     ''' as after a drag. ViewSelectObject fills the boxes under bBusy, and its empty form clears
     ''' them only after the selection has gone, so neither counts as an edit.
@@ -147,8 +147,8 @@ Partial Public Class frmMetilMain
         If Not TypeOf m_SelectObject Is CGroup OrElse Not m_GroupList.Contains(m_SelectObject) Then Exit Sub
 
         Dim rct As New Rectangle(CInt(numGroupX.Value), CInt(numGroupY.Value), CInt(numGroupW.Value), CInt(numGroupH.Value))
-        If rct.Width < CELL_NOMBRE Then rct.Width = CELL_NOMBRE
-        If rct.Height < CELL_NOMBRE Then rct.Height = CELL_NOMBRE
+        If rct.Width < 10 Then rct.Width = 10
+        If rct.Height < 10 Then rct.Height = 10
         If rct.Left < 0 Or rct.Top < 0 Or rct.Right >= m_Size.Width Or rct.Bottom >= m_Size.Height Then
             ViewSelectObject(m_SelectObject)
             Exit Sub

@@ -328,12 +328,12 @@ Partial Public Class frmMetilMain
             ' The minimum size is enforced by growing width or height, which moves the right or
             ' bottom edge; a Left drag that leaves Width 5 at X=145 becomes Width 10 and pushes
             ' the right edge from 150 to 155.
-            If rct.Width < CELL_NOMBRE Then
-                rct.Width = CELL_NOMBRE
+            If rct.Width < 10 Then
+                rct.Width = 10
             End If
 
-            If rct.Height < CELL_NOMBRE Then
-                rct.Height = CELL_NOMBRE
+            If rct.Height < 10 Then
+                rct.Height = 10
             End If
 
             Dim Left As Integer = rct.Left

@@ -28,7 +28,7 @@ Partial Public Class frmMetilMain
         Dim zoomH As Single
         Dim t As Single, l As Single '平行移動用マージン
         ' With bFit the bitmap takes the panel's client size and scrolling is turned off, so the
-        ' whole page is shrunk or stretched to fit. Otherwise the bitmap is (img size + CELL_SIZE)
+        ' whole page is shrunk or stretched to fit. Otherwise the bitmap is (img size + 12)
         ' times ViewZoom and the panel scrolls. In both cases the drawing scale is worked out
         ' below from m_Size, not from img. The view bitmap is 32-bit: Mono's libgdiplus shows no
         ' 24-bit bitmap on screen.
@@ -37,8 +37,8 @@ Partial Public Class frmMetilMain
             picView.Size = New Size(pnlView.ClientRectangle.Width, pnlView.ClientRectangle.Height)
             pnlView.AutoScroll = False
         Else
-            bmpView = New Bitmap(CInt((img.Width + CELL_SIZE) * ViewZoom), CInt((img.Height + CELL_SIZE) * ViewZoom), Imaging.PixelFormat.Format32bppRgb)
-            picView.Size = New Size(CInt((img.Width + CELL_SIZE) * ViewZoom), CInt((img.Height + CELL_SIZE) * ViewZoom))
+            bmpView = New Bitmap(CInt((img.Width + 12) * ViewZoom), CInt((img.Height + 12) * ViewZoom), Imaging.PixelFormat.Format32bppRgb)
+            picView.Size = New Size(CInt((img.Width + 12) * ViewZoom), CInt((img.Height + 12) * ViewZoom))
             pnlView.AutoScroll = True
         End If
         ' This Graphics belongs to this method only. It is disposed near the end, after its
@@ -61,13 +61,13 @@ Partial Public Class frmMetilMain
         w = m_Size.Width
         h = m_Size.Height
         '倍率計算
-        m_Zoom = (bmpView.Width - CELL_SIZE) / w '倍率X
-        zoomH = (bmpView.Height - CELL_SIZE) / h '倍率Y
+        m_Zoom = (bmpView.Width - 12) / w '倍率X
+        zoomH = (bmpView.Height - 12) / h '倍率Y
         If zoomH < m_Zoom Then m_Zoom = zoomH '倍率の小さかった方を採用
 
         '真ん中に配置
-        t = ((bmpView.Width - CELL_SIZE) - w * m_Zoom) / 2 / m_Zoom + 6
-        l = ((bmpView.Height - CELL_SIZE) - h * m_Zoom) / 2 / m_Zoom + 6
+        t = ((bmpView.Width - 12) - w * m_Zoom) / 2 / m_Zoom + 6
+        l = ((bmpView.Height - 12) - h * m_Zoom) / 2 / m_Zoom + 6
         '                               有効エリア           原寸        拡大率      マージン
         m_Mtx.Translate(t, l, Drawing.Drawing2D.MatrixOrder.Append)
         '拡大は最後に
@@ -135,7 +135,7 @@ Partial Public Class frmMetilMain
                             Dim plist() As PointF
                             ReDim ptl(2)
                             ptl(0) = New PointF(.Rect.Right - 20, .Rect.Top - 20)
-                            ptl(1) = New PointF(.Rect.Right - CELL_NOMBRE, .Rect.Top - CELL_NOMBRE)
+                            ptl(1) = New PointF(.Rect.Right - 10, .Rect.Top - 10)
                             ptl(2) = New PointF(.Rect.Right, .Rect.Top - 20)
 
                             ' ptl is already a PointF array, so this CType only copies the
@@ -329,7 +329,7 @@ NextGroup:
                                         ReDim ptl(2)
                                         ptl(0) = New PointF(ctate.Rect.Right - ctate.Rect.Width / 2, ctate.Rect.Top - 30)
                                         ptl(1) = New PointF(ctate.Rect.Right, ctate.Rect.Top - 30)
-                                        ptl(2) = New PointF(ctate.Rect.Right, ctate.Rect.Top - CELL_NOMBRE)
+                                        ptl(2) = New PointF(ctate.Rect.Right, ctate.Rect.Top - 10)
 
                                         plist = CType(ptl, Drawing.PointF())
                                         g.FillPolygon(System.Drawing.Brushes.DarkGreen, plist)
@@ -341,7 +341,7 @@ NextGroup:
                                         ReDim ptl(2)
                                         ptl(0) = New PointF(ctate.Rect.Left + ctate.Rect.Width / 2, ctate.Rect.Top - 30)
                                         ptl(1) = New PointF(ctate.Rect.Left, ctate.Rect.Top - 30)
-                                        ptl(2) = New PointF(ctate.Rect.Left, ctate.Rect.Top - CELL_NOMBRE)
+                                        ptl(2) = New PointF(ctate.Rect.Left, ctate.Rect.Top - 10)
 
                                         plist = CType(ptl, Drawing.PointF())
                                         g.FillPolygon(System.Drawing.Brushes.DarkGreen, plist)
@@ -361,7 +361,7 @@ NextGroup:
 
                                     If ctate.IsHead Then
                                         Dim r As Rectangle
-                                        r = New Rectangle(ctate.Rect.Left, ctate.Rect.Top - CELL_NOMBRE, ctate.Rect.Width, 5)
+                                        r = New Rectangle(ctate.Rect.Left, ctate.Rect.Top - 10, ctate.Rect.Width, 5)
                                         g.FillRectangle(Brushes.DarkBlue, r)
                                     End If
 
@@ -370,7 +370,7 @@ NextGroup:
                                         ' The foot bar is 5 page units tall, or 5 * 4 = 20 when
                                         ' IsAddCr is set, so lines that add a line break stand
                                         ' out.
-                                        r = New Rectangle(ctate.Rect.Left, ctate.Rect.Bottom + CELL_NOMBRE, ctate.Rect.Width, 5 * CType(IIf(ctate.IsAddCr, 4, 1), Integer))
+                                        r = New Rectangle(ctate.Rect.Left, ctate.Rect.Bottom + 10, ctate.Rect.Width, 5 * CType(IIf(ctate.IsAddCr, 4, 1), Integer))
                                         g.FillRectangle(Brushes.DarkRed, r)
                                     End If
                                 End If

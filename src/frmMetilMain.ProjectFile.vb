@@ -117,9 +117,9 @@ Partial Public Class frmMetilMain
                     Case 0
                         data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", "", work(3), work(4), work(5), work(6), work(7), str_in, "0", "-"})
                     Case 1
-                        data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(Me.CELL_PATH), work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(Me.CELL_NOMBRE)})
+                        data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(11), work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(10)})
                     Case 2
-                        data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(Me.CELL_NOMBRE), work(Me.CELL_PATH)})
+                        data.Rows.Add(New Object() {work(0), work(1), work(2), "", "", work(3), work(4), work(5), work(6), work(7), work(8), work(9), work(10), work(11)})
                     Case 3
                         ' Mode 3 stores the split line as the row unchanged.
                         data.Rows.Add(work)
@@ -442,9 +442,9 @@ Partial Public Class frmMetilMain
                     .IsVisible = CBool(Str2Val(work(9)))
                     ' Field 10 is the picture flag and field 11 the number of CompMoji lines that
                     ' follow.
-                    .IsPicture = CBool(Str2Val(work(Me.CELL_NOMBRE)))
+                    .IsPicture = CBool(Str2Val(work(10)))
                 End With
-                LoadCompMoji(fn, CInt(Str2Val(work(Me.CELL_PATH))), x(i))
+                LoadCompMoji(fn, CInt(Str2Val(work(11))), x(i))
             Else
                 Debugger.Break()
             End If
