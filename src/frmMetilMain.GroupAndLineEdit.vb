@@ -47,7 +47,7 @@ Partial Public Class frmMetilMain
                         '①成立前縦書きをする
                         m_NovelAnalyze.MakePreTategaki(Obj, 1)
                         '②ルビ込み文字の推定サイズを求める
-                        m_NovelAnalyze.EstSize = Text2Size(CStr(nRow.Cells(9).Value))
+                        m_NovelAnalyze.EstSize = Text2Size(CStr(nRow.Cells(CELL_MOJI).Value))
                         ' When the stored size text gives zero width, the size is estimated from
                         ' the group itself. Every later step depends on EstSize, so it must be
                         ' nonzero here.
@@ -111,7 +111,7 @@ Partial Public Class frmMetilMain
         RubiSize = m_NovelAnalyze.GetEstimatedSize(m_GroupList, 10)
         ' The estimate covers every group on the page, not just the edited one. IIf evaluates both
         ' branches, so Size2Text runs even when "-" is written.
-        nRow.Cells(9).Value = IIf(RubiSize.Width = 0, "-", Size2Text(RubiSize))
+        nRow.Cells(CELL_MOJI).Value = IIf(RubiSize.Width = 0, "-", Size2Text(RubiSize))
         'ノンブル領域の再セット
         nRatio = m_NovelAnalyze.OrignalWidth / m_NovelAnalyze.Width
         Dim nPos As Rectangle = m_NovelAnalyze.GetNombreRect(m_GroupList)
@@ -119,11 +119,11 @@ Partial Public Class frmMetilMain
         ' A zero-width nombre rectangle writes "-" here and clears the mark in cell 4. The two
         ' cells therefore always agree.
         nRow.Cells(CELL_NOMBRE).Value = IIf(nNombreRect.Width = 0, "-", Rectangle2Text(nNombreRect))
-        nRow.Cells(4).Value = IIf(nNombreRect.Width = 0, "", "あり")
+        nRow.Cells(CELL_NOMBRE_OK).Value = IIf(nNombreRect.Width = 0, "", "あり")
         ' The column count is taken from the re-sorted group list, so a reclassified group changes
         ' it at once.
         nColumnCount = CMeTilAnalyze.GetColumnCount(m_GroupList)
-        nRow.Cells(3).Value = IIf(nColumnCount = 0, "", nColumnCount.ToString())
+        nRow.Cells(CELL_COL).Value = IIf(nColumnCount = 0, "", nColumnCount.ToString())
         SetCellColor(nRow)
         '選択されているセルの選択を変更、Imageを変える
         SetSelectedRowChange(False, False, 0, 127, 255, True)
@@ -170,7 +170,7 @@ Partial Public Class frmMetilMain
         If gridDir.SelectedRows.Count = 0 Then Exit Sub
         'すぐに画面表示を行う
         Dim nRow As DataGridViewRow = gridDir.SelectedRows.Item(0)
-        nRow.Cells(8).Value = numPageAngle.Value.ToString("0.00")
+        nRow.Cells(CELL_ANGLE).Value = numPageAngle.Value.ToString("0.00")
         ' The rotation uses the preview interpolation option from m_Option. SetPreview then
         ' rebuilds the preview from m_SrcImage, m_RoleImage and m_BWImage.
         ImageRole(CDbl(numPageAngle.Value), 0, 0, 100, CType(m_Option.プレビュー補間法, CMeTilSetting.e補間法))
@@ -218,7 +218,7 @@ Partial Public Class frmMetilMain
         m_Level.Gray = CInt(numLevelHalf.Value)
         m_Level.White = CInt(numLevelMax.Value)
         'ページのlevelも変わる
-        nRow.Cells(13).Value = Level2Text(m_Level)
+        nRow.Cells(CELL_LEVEL).Value = Level2Text(m_Level)
         SetEditing(True)
         SetButton(True)
         SetCellColor(nRow)

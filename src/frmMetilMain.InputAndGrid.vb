@@ -749,7 +749,7 @@ Partial Public Class frmMetilMain
 
         Try
             If iPage > 0 Then
-                gridDir.CurrentCell = gridDir.Rows(iPage - 1).Cells(1)
+                gridDir.CurrentCell = gridDir.Rows(iPage - 1).Cells(CELL_FILE)
             End If
         Catch ee As Exception
         End Try
@@ -770,7 +770,7 @@ Partial Public Class frmMetilMain
         iPage = rRow.Index
         Try
             If iPage < gridDir.Rows.Count - 1 Then
-                gridDir.CurrentCell = gridDir.Rows(iPage + 1).Cells(1)
+                gridDir.CurrentCell = gridDir.Rows(iPage + 1).Cells(CELL_FILE)
             End If
         Catch ee As Exception
         End Try

@@ -93,7 +93,7 @@ Partial Public Class frmMetilMain
 
         ' sz.Width becomes the width kept for the body text; everything to its right in the line
         ' rectangle is treated as the ruby column.
-        Dim sz As Size = Me.Text2Size(dgr.Cells(CELL_NOMBRE - 1).Value)
+        Dim sz As Size = Me.Text2Size(dgr.Cells(CELL_MOJI).Value)
 
         ' Despite its name, BodyWidth is the width left over for ruby, so rctBody gets width
         ' sz.Width and rctRubi covers the rightmost BodyWidth pixels; for a line at x=100 with

@@ -482,22 +482,22 @@ ByVal e As System.EventArgs) Handles btnPage_Line.Click, btnPage_Group.Click, bt
 		' count, 4 the page-number flag, 8 the angle, 9 the estimated size and 13 the level.
 		Dim gridRow As DataGridViewRow = gridDir.SelectedRows.Item(0)
 		If radPageType_Tate.Checked Then
-			gridRow.Cells(2).Value = "縦書"
+			gridRow.Cells(CELL_TYPE).Value = "縦書"
 		ElseIf radPageType_Yoko.Checked Then
-			gridRow.Cells(2).Value = "横書"
+			gridRow.Cells(CELL_TYPE).Value = "横書"
 		ElseIf radPageType_Pic.Checked Then
-			gridRow.Cells(2).Value = "挿絵"
+			gridRow.Cells(CELL_TYPE).Value = "挿絵"
 		End If
-		gridRow.Cells(8).Value = numPageAngle.Value.ToString("0.00")
+		gridRow.Cells(CELL_ANGLE).Value = numPageAngle.Value.ToString("0.00")
 
-		m_NovelAnalyze.Level = Text2Level(gridRow.Cells(13).Value)
+		m_NovelAnalyze.Level = Text2Level(gridRow.Cells(CELL_LEVEL).Value)
 
 		Dim MergineTate, MergineYoko As Integer
 
 		' The margin for merging blocks starts from the setting's default and is replaced by the
 		' estimated width times the merge ratio once a width is known.
 		MergineTate = m_Setting.分布_初期仮定文字幅
-		m_NovelAnalyze.EstSize = Text2Size(CStr(gridRow.Cells(9).Value))
+		m_NovelAnalyze.EstSize = Text2Size(CStr(gridRow.Cells(CELL_MOJI).Value))
 		If m_NovelAnalyze.EstSize.Width > 0 Then
 			MergineTate = m_NovelAnalyze.EstSize.Width * m_Setting.暫定_上下グループ融合割合
 		End If
@@ -507,7 +507,7 @@ ByVal e As System.EventArgs) Handles btnPage_Line.Click, btnPage_Group.Click, bt
 		' Vertical pages are regrouped directly, horizontal pages reload the role image before
 		' grouping, and picture pages get a single picture block bounded by the image's minimal
 		' rectangle.
-		Select Case gridRow.Cells(2).Value
+		Select Case gridRow.Cells(CELL_TYPE).Value
 			Case "縦書"
 				m_NovelAnalyze.Analyze1_MakeGroup(MergineTate, False)
 				m_GroupList = m_NovelAnalyze.GroupList
@@ -521,9 +521,9 @@ ByVal e As System.EventArgs) Handles btnPage_Line.Click, btnPage_Group.Click, bt
 		End Select
 
 		' The new block list is stored under the page's key so that it stays with that row.
-		m_AnalyzeList(gridRow.Cells(0).Value) = m_GroupList
+		m_AnalyzeList(gridRow.Cells(CELL_GROUP_CODE).Value) = m_GroupList
 
-		gridRow.Cells(9).Value = IIf(m_NovelAnalyze.EstSize.Width = 0, "-", Size2Text(m_NovelAnalyze.EstSize))
+		gridRow.Cells(CELL_MOJI).Value = IIf(m_NovelAnalyze.EstSize.Width = 0, "-", Size2Text(m_NovelAnalyze.EstSize))
 
 		' The page-number rectangle is scaled from working size to original size; with
 		' OrignalWidth 2000 and Width 1000 the factor is 2, so (10,20,30,40) becomes
@@ -537,12 +537,12 @@ ByVal e As System.EventArgs) Handles btnPage_Line.Click, btnPage_Group.Click, bt
 					   CType(rorg.Height * fitWidthAngle, Integer))
 		' A zero width means no page number was found, shown as "-" with an empty flag cell.
 		gridRow.Cells(CELL_NOMBRE).Value = IIf(rect.Width = 0, "-", Rectangle2Text(rect))
-		gridRow.Cells(4).Value = IIf(rect.Width = 0, "", "あり")
+		gridRow.Cells(CELL_NOMBRE_OK).Value = IIf(rect.Width = 0, "", "あり")
 		Dim linecount As Integer
 		linecount = CMeTilAnalyze.GetColumnCount(m_GroupList)
 
 		' A column count of 0 is shown as a blank cell.
-		gridRow.Cells(3).Value = IIf(linecount = 0, "", linecount.ToString)
+		gridRow.Cells(CELL_COL).Value = IIf(linecount = 0, "", linecount.ToString)
 
 		SetEditing(True)
 		SetCellColor(gridRow)
@@ -611,7 +611,7 @@ ByVal e As System.EventArgs) Handles btnPage_Line.Click, btnPage_Group.Click, bt
 			Exit Sub
 		End If
 		Dim gridRow As DataGridViewRow = gridDir.SelectedRows.Item(0)
-		gridRow.Cells(5).Value = sender.text
+		gridRow.Cells(CELL_MEMO).Value = sender.text
 		SetEditing(True)
 		SetCellColor(gridRow)
 		SetButton(True)

@@ -225,15 +225,15 @@ Partial Public Class frmMetilMain
         With row
             ' The tone dialog opens only if the selected row's image loads. The path, column 1 and
             ' size cells identify the image.
-            If LoadImage(labInput.Text, .Cells(CELL_PATH).Value, .Cells(1).Value, .Cells(CELL_SIZE).Value, _
+            If LoadImage(labInput.Text, .Cells(CELL_PATH).Value, .Cells(CELL_FILE).Value, .Cells(CELL_SIZE).Value, _
                         m_ArcMode, m_Option.プレビュー補間法) = True Then
 
                 'ヒストグラムの表示/終了(OKならヒストグラム情報を更新)
-                sHist = Text2Level(.Cells(13).Value)
+                sHist = Text2Level(.Cells(CELL_LEVEL).Value)
                 fHist = New frmHist
                 ' The row is changed and marked as edited only when the dialog returns True.
                 If fHist.ShowDlg(Me, m_SrcImage, sHist) = True Then
-                    .Cells(13).Value = Level2Text(sHist)   'ヒストグラムをキャプション化して保持
+                    .Cells(CELL_LEVEL).Value = Level2Text(sHist)   'ヒストグラムをキャプション化して保持
                     'Undo用にプレビュー画像を記憶
                     SetEditing(True)
                     SetCellColor(row)   'セルの色を変更
@@ -258,7 +258,7 @@ Partial Public Class frmMetilMain
                 fTestView = New frmTestView
             End If
             ' Column 9 holds a size as text, parsed for the dialog.
-            fTestView.ShowDlg(Me, m_NovelAnalyze, m_GroupList, Text2Size(.Cells(9).Value))
+            fTestView.ShowDlg(Me, m_NovelAnalyze, m_GroupList, Text2Size(.Cells(CELL_MOJI).Value))
             ' The preview is redrawn after the dialog closes.
             SetSelectedRowChange(True, False, 0, 127, 255, True)
         End With

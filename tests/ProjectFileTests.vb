@@ -118,7 +118,7 @@ Public Class ProjectFileTests
         Dim moji As CCompMoji = comp.MojiList(0)
         moji.IsUpKinsoku = True : moji.IsLast = True
         moji.RubiList.Add(New COnceMoji(New Rectangle(5, 6, 7, 8), False))
-        Grid(f).Rows(1).Cells(5).Value = "しおり"
+        Grid(f).Rows(1).Cells(frmMetilMain.CELL_MEMO).Value = "しおり"
         Dim before As String = Dump(f)
 
         Dim fn As String = Path.Combine(m_Dir, "book.prj")
@@ -139,7 +139,7 @@ Public Class ProjectFileTests
         Dim pages As ArrayList = CType(Field(f, "m_AnalyzeList"), ArrayList)
         Assert.Same(pages(0), Field(f, "m_GroupList"))
 
-        Grid(f).CurrentCell = Grid(f).Rows(1).Cells(1)
+        Grid(f).CurrentCell = Grid(f).Rows(1).Cells(frmMetilMain.CELL_FILE)
         Assert.Same(pages(1), Field(f, "m_GroupList"))
         ' The row shown selected again (Mono does so on a click on it) keeps the selected group.
         SetField(f, "m_SelectObject", pages(1)(0))
@@ -149,12 +149,12 @@ Public Class ProjectFileTests
 
         ' Sorted by file name descending, p01 comes first: the rows keep their odd/even colours
         ' and the page shown is the selected row's.
-        Grid(f).Sort(Grid(f).Columns(1), System.ComponentModel.ListSortDirection.Descending)
-        Assert.Equal("p01.png", Grid(f).Rows(0).Cells(1).Value)
-        Assert.Equal(Color.Red, Grid(f).Rows(0).Cells(1).Style.ForeColor)
-        Assert.Equal(Color.Blue, Grid(f).Rows(1).Cells(1).Style.ForeColor)
+        Grid(f).Sort(Grid(f).Columns(frmMetilMain.CELL_FILE), System.ComponentModel.ListSortDirection.Descending)
+        Assert.Equal("p01.png", Grid(f).Rows(0).Cells(frmMetilMain.CELL_FILE).Value)
+        Assert.Equal(Color.Red, Grid(f).Rows(0).Cells(frmMetilMain.CELL_FILE).Style.ForeColor)
+        Assert.Equal(Color.Blue, Grid(f).Rows(1).Cells(frmMetilMain.CELL_FILE).Style.ForeColor)
         Dim row As DataGridViewRow = Grid(f).SelectedRows(0)
-        Assert.Same(pages(CInt(row.Cells(0).Value)), Field(f, "m_GroupList"))
+        Assert.Same(pages(CInt(row.Cells(frmMetilMain.CELL_GROUP_CODE).Value)), Field(f, "m_GroupList"))
     End Sub
 
     <Theory>
