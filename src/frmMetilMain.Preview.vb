@@ -132,16 +132,12 @@ Partial Public Class frmMetilMain
                         ' groups get a pink triangle above the top-right corner.
                         If tabEditMode.SelectedTab.Text = "グループ編集" AndAlso .IsDangumi Then
                             Dim ptl() As PointF
-                            Dim plist() As PointF
                             ReDim ptl(2)
                             ptl(0) = New PointF(.Rect.Right - 20, .Rect.Top - 20)
                             ptl(1) = New PointF(.Rect.Right - 10, .Rect.Top - 10)
                             ptl(2) = New PointF(.Rect.Right, .Rect.Top - 20)
 
-                            ' ptl is already a PointF array, so this CType only copies the
-                            ' reference.
-                            plist = CType(ptl, Drawing.PointF())
-                            g.FillPolygon(System.Drawing.Brushes.DeepPink, plist)
+                            g.FillPolygon(System.Drawing.Brushes.DeepPink, ptl)
 
                         End If
 
@@ -325,38 +321,32 @@ NextGroup:
                                 If tabEditMode.SelectedTab.Text = "行編集" OrElse tabEditMode.SelectedTab.Text = "文字編集" Then
                                     If ctate.IsPageHead Then
                                         Dim ptl() As PointF
-                                        Dim plist() As PointF
                                         ReDim ptl(2)
                                         ptl(0) = New PointF(ctate.Rect.Right - ctate.Rect.Width / 2, ctate.Rect.Top - 30)
                                         ptl(1) = New PointF(ctate.Rect.Right, ctate.Rect.Top - 30)
                                         ptl(2) = New PointF(ctate.Rect.Right, ctate.Rect.Top - 10)
 
-                                        plist = CType(ptl, Drawing.PointF())
-                                        g.FillPolygon(System.Drawing.Brushes.DarkGreen, plist)
+                                        g.FillPolygon(System.Drawing.Brushes.DarkGreen, ptl)
                                     End If
 
                                     If ctate.IsPageFoot Then
                                         Dim ptl() As PointF
-                                        Dim plist() As PointF
                                         ReDim ptl(2)
                                         ptl(0) = New PointF(ctate.Rect.Left + ctate.Rect.Width / 2, ctate.Rect.Top - 30)
                                         ptl(1) = New PointF(ctate.Rect.Left, ctate.Rect.Top - 30)
                                         ptl(2) = New PointF(ctate.Rect.Left, ctate.Rect.Top - 10)
 
-                                        plist = CType(ptl, Drawing.PointF())
-                                        g.FillPolygon(System.Drawing.Brushes.DarkGreen, plist)
+                                        g.FillPolygon(System.Drawing.Brushes.DarkGreen, ptl)
                                     End If
 
                                     If ctate.IsDown Then
                                         Dim ptl() As PointF
-                                        Dim plist() As PointF
                                         ReDim ptl(2)
                                         ptl(0) = New PointF(ctate.Rect.Left, ctate.Rect.Top - 25)
                                         ptl(1) = New PointF(ctate.Rect.Left + ctate.Rect.Width / 2, ctate.Rect.Top - 15)
                                         ptl(2) = New PointF(ctate.Rect.Right, ctate.Rect.Top - 25)
 
-                                        plist = CType(ptl, Drawing.PointF())
-                                        g.FillPolygon(System.Drawing.Brushes.DeepPink, plist)
+                                        g.FillPolygon(System.Drawing.Brushes.DeepPink, ptl)
                                     End If
 
                                     If ctate.IsHead Then
@@ -440,8 +430,8 @@ NextGroup:
                     sbr.Dispose()
                     sbr = New SolidBrush(Color.FromArgb(128, 255, 255, 128))
                 End If
-                g.FillRectangle(sbr, CType(m_SelectObject, Object).rect)
-                g.DrawRectangle(Pens.Blue, CType(m_SelectObject, Object).rect)
+                g.FillRectangle(sbr, m_SelectObject.rect)
+                g.DrawRectangle(Pens.Blue, m_SelectObject.rect)
                 sbr.Dispose()
 
                 ' Resize handles are drawn only in group editing and only while m_SelectMode is
