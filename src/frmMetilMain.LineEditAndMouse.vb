@@ -95,14 +95,14 @@ Partial Public Class frmMetilMain
         ' rectangle is treated as the ruby column.
         Dim sz As Size = Me.Text2Size(dgr.Cells(CELL_MOJI).Value)
 
-        ' Despite its name, BodyWidth is the width left over for ruby, so rctBody gets width
-        ' sz.Width and rctRubi covers the rightmost BodyWidth pixels; for a line at x=100 with
+        ' RubiWidth is the width left over for ruby, so rctBody gets width
+        ' sz.Width and rctRubi covers the rightmost RubiWidth pixels; for a line at x=100 with
         ' width 60 and sz.Width 40, the body is x 100 to 140 and the ruby strip is x 140 to 160.
-        Dim BodyWidth As Integer = Me.m_SelectObject.rect.width - sz.Width
+        Dim RubiWidth As Integer = Me.m_SelectObject.rect.width - sz.Width
         Dim rctBody As Rectangle = New Rectangle(Me.m_SelectObject.rect.x, Me.m_SelectObject.rect.y, _
-                                                    Me.m_SelectObject.rect.width - BodyWidth, Me.m_SelectObject.rect.height)
+                                                    Me.m_SelectObject.rect.width - RubiWidth, Me.m_SelectObject.rect.height)
 
-        Dim rctRubi As Rectangle = New Rectangle(Me.m_SelectObject.rect.right - BodyWidth, Me.m_SelectObject.rect.y, BodyWidth, Me.m_SelectObject.rect.height)
+        Dim rctRubi As Rectangle = New Rectangle(Me.m_SelectObject.rect.right - RubiWidth, Me.m_SelectObject.rect.y, RubiWidth, Me.m_SelectObject.rect.height)
 
         ' Body characters are taken as squares whose side equals the body width; this value is
         ' passed to TransCompMoji as the character size.
