@@ -535,7 +535,7 @@ Partial Public Class frmMetilMain
         Dim rRect As Rectangle
 
         Dim dleft As Integer
-        Dim drightbtn As Integer
+        Dim dright As Integer
         Dim dtop As Integer
         Dim dbottom As Integer
         Dim sTemp As String
@@ -560,21 +560,21 @@ Partial Public Class frmMetilMain
                 dleft = rRect.Left
                 dtop = rRect.Top
                 dbottom = rRect.Bottom
-                drightbtn = rRect.Right
+                dright = rRect.Right
                 ' A move outside the image, or a shrink to no width, is dropped but the key is
                 ' still reported as handled. With a width of 1000, a right edge of 999 is the
                 ' largest accepted; Shift+Right from there gives 1000, which is rejected.
                 If dleft < 0 Then Return True
                 If dtop < 0 Then Return True
-                If drightbtn >= m_Size.Width Then Return True
+                If dright >= m_Size.Width Then Return True
                 If dbottom >= m_Size.Height Then Return True
-                If drightbtn <= dleft Then Return True
+                If dright <= dleft Then Return True
                 ' Marks the page as edited before the rect is written, so the confirmation prompts
                 ' apply from the first keystroke.
                 Me.SetEditing(True)
                 ' Rebuilding from left, top, right and bottom gives the same rectangle as rRect;
                 ' the preview is then rebuilt and painted at once with Refresh.
-                m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, drightbtn, dbottom)
+                m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, dright, dbottom)
                 Call SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)
                 Me.picView.Refresh()
                 Return True
@@ -596,13 +596,13 @@ Partial Public Class frmMetilMain
                 dleft = rRect.Left
                 dtop = rRect.Top
                 dbottom = rRect.Bottom
-                drightbtn = rRect.Right
+                dright = rRect.Right
                 If dleft < 0 Then Return True
                 If dtop < 0 Then Return True
-                If drightbtn >= m_Size.Width Then Return True
+                If dright >= m_Size.Width Then Return True
                 If dbottom >= m_Size.Height Then Return True
                 Me.SetEditing(True)
-                m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, drightbtn, dbottom)
+                m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, dright, dbottom)
                 Call SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)
                 Me.picView.Refresh()
                 Return True
@@ -624,14 +624,14 @@ Partial Public Class frmMetilMain
                 dleft = rRect.Left
                 dtop = rRect.Top
                 dbottom = rRect.Bottom
-                drightbtn = rRect.Right
+                dright = rRect.Right
                 If dleft < 0 Then Return True
                 If dtop < 0 Then Return True
-                If drightbtn >= m_Size.Width Then Return True
+                If dright >= m_Size.Width Then Return True
                 If dbottom >= m_Size.Height Then Return True
                 If dbottom <= dtop Then Return True
                 Me.SetEditing(True)
-                m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, drightbtn, dbottom)
+                m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, dright, dbottom)
                 Call SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)
                 Me.picView.Refresh()
                 Return True
@@ -653,13 +653,13 @@ Partial Public Class frmMetilMain
                 dleft = rRect.Left
                 dtop = rRect.Top
                 dbottom = rRect.Bottom
-                drightbtn = rRect.Right
+                dright = rRect.Right
                 If dleft < 0 Then Return True
                 If dtop < 0 Then Return True
-                If drightbtn >= m_Size.Width Then Return True
+                If dright >= m_Size.Width Then Return True
                 If dbottom >= m_Size.Height Then Return True
                 Me.SetEditing(True)
-                m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, drightbtn, dbottom)
+                m_SelectObject.rect = System.Drawing.Rectangle.FromLTRB(dleft, dtop, dright, dbottom)
                 Call SetPreview(m_SrcImage, m_RoleImage, m_BWImage, m_GroupList, m_Option.プレビュー補間法)
                 Me.picView.Refresh()
                 Return True
