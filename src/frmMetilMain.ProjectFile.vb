@@ -144,8 +144,7 @@ Partial Public Class frmMetilMain
             ' Only AnalyzeCount and EOF lines are acted on; the loop has no other exit than an EOF
             ' line (a file without one ends in the Catch below).
             Do
-                Dim value_1 As String = s.ReadLine
-                work = value_1.Split(","c)
+                work = s.ReadLine.Split(","c)
                 Select Case Trim(work(0))
                     Case "AnalyzeCount"
                         LoadAnalyze(s, CInt(work(1)), Me.m_AnalyzeList)
