@@ -556,14 +556,14 @@ Public Class CImageConv
 			.UnlockBits(srcData)
 		End With
 
-		' The checks above keep both divisors non-zero. With Min 20 and Half 120, dRightYou is
+		' The checks above keep both divisors non-zero. With Min 20 and Half 120, dLeftYou is
 		' 1.27, and input 70 maps to 63.5, which CLng rounds to 64.
-		dLeftYou = 127 / (nMax - nHalf)
-		dRightYou = 127 / (nHalf - nMin)
+		dRightYou = 127 / (nMax - nHalf)
+		dLeftYou = 127 / (nHalf - nMin)
 		Dim TmpData(255) As Byte
 
 		For i As Integer = 0 To 255
-			d = CLng(IIf(i < nHalf, (i - nMin) * dRightYou, (i - nHalf + 1) * dLeftYou + 128))
+			d = CLng(IIf(i < nHalf, (i - nMin) * dLeftYou, (i - nHalf + 1) * dRightYou + 128))
 			If d < 0 Then d = 0
 			If d > 255 Then d = 255
 			TmpData(i) = CByte(d)
