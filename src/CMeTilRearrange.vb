@@ -84,7 +84,7 @@ Partial Public Class CMeTilRearrange
     ''' Output container derived from the format setting in StartRelocation; only the PDF case
     ''' changes how ImageDoc is created and how SaveNumber behaves in a counting run.
     ''' </summary>
-    Private bDocFile As eDocMode = eDocMode.File
+    Private DocMode As eDocMode = eDocMode.File
 
     Private ImageDoc As CImage2Doc
     Private FileInfo As CImage2Doc.sFileInfo
@@ -194,24 +194,24 @@ Partial Public Class CMeTilRearrange
 
         Select Case Setting.出力画像形式
             Case CMeTilSetting.e画像形式.PDF
-                bDocFile = eDocMode.PDF
+                DocMode = eDocMode.PDF
             Case CMeTilSetting.e画像形式.LRF
-                bDocFile = eDocMode.LRF
+                DocMode = eDocMode.LRF
             Case CMeTilSetting.e画像形式.Lha
-                bDocFile = eDocMode.Lha
+                DocMode = eDocMode.Lha
             Case CMeTilSetting.e画像形式.Zip
-                bDocFile = eDocMode.Zip
+                DocMode = eDocMode.Zip
             Case Else
-                bDocFile = eDocMode.File
+                DocMode = eDocMode.File
         End Select
         ' A counting run never calls StartDoc, so nothing is opened until the drawing run.
         Me.bRelocation = bRelocation
         If bRelocation = False Then
-            If bDocFile = eDocMode.PDF Then
+            If DocMode = eDocMode.PDF Then
                 ImageDoc = New CImage2Doc(FileInfo, DocInfo)
             End If
         Else
-            If bDocFile <> eDocMode.PDF Then
+            If DocMode <> eDocMode.PDF Then
                 ImageDoc = New CImage2Doc(FileInfo, DocInfo)
             End If
             If ImageDoc.StartDoc() = False Then
@@ -1146,7 +1146,7 @@ Partial Public Class CMeTilRearrange
                 PageCount += 1
                 If Setting._連番反転 Then SaveCount -= 1 Else SaveCount += 1
                 If bRelocation = False Then
-                    If bDocFile = eDocMode.PDF Then ImageDoc.SetPdfPageInfo(m_Memo)
+                    If DocMode = eDocMode.PDF Then ImageDoc.SetPdfPageInfo(m_Memo)
                 Else
                     Dim fileName As String = FilePath & "\" & Setting.連番先頭文字 & Format(SaveCount, New String("0"c, Setting.連番桁数))
                     If Setting.しおり適用 <> 0 Then
@@ -1189,7 +1189,7 @@ Partial Public Class CMeTilRearrange
                 PageCount += 1
                 If Setting._連番反転 Then SaveCount -= 1 Else SaveCount += 1
                 If bRelocation = False Then
-                    If bDocFile = eDocMode.PDF Then ImageDoc.SetPdfPageInfo("")
+                    If DocMode = eDocMode.PDF Then ImageDoc.SetPdfPageInfo("")
                 Else
                     ' Each deferred page is forced to picture settings and, for container formats,
                     ' re-checked for color before format, quality, depth, dither and gray are
