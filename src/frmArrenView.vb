@@ -5,16 +5,16 @@
 ''' </summary>
 Public Class frmArrenView
     Private objOwner As frmMetilMain
-    Private m_Png As CiNonome
+    Private m_Nonome As CiNonome
 
-    Public Sub ShowDlg(ByRef rOwner As frmMetilMain, ByRef rPng As CiNonome)
+    Public Sub ShowDlg(ByRef rOwner As frmMetilMain, ByRef rNonome As CiNonome)
         Dim i As Integer
         objOwner = rOwner
-        m_Png = rPng
+        m_Nonome = rNonome
         With cmbPage
             .Items.Clear()
-            For i = 1 To m_Png.Pages.Count
-                .Items.Add(i.ToString + "/" + m_Png.Pages.Count.ToString)
+            For i = 1 To m_Nonome.Pages.Count
+                .Items.Add(i.ToString + "/" + m_Nonome.Pages.Count.ToString)
             Next
             If .Items.Count > 0 Then .SelectedIndex = 0
         End With
@@ -27,7 +27,7 @@ Public Class frmArrenView
     Private Sub cmbPage_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPage.SelectedIndexChanged
         Dim oldImage As Image = picPage.Image
         ' A 32-bit copy is shown: Mono's PictureBox shows no 24-bit bitmap.
-        Dim page As Bitmap = CType(m_Png.Pages(cmbPage.SelectedIndex), CiNonome.CPageInfo).GetPageImage()
+        Dim page As Bitmap = CType(m_Nonome.Pages(cmbPage.SelectedIndex), CiNonome.CPageInfo).GetPageImage()
         picPage.Image = New Bitmap(page)
         page.Dispose()
         If oldImage IsNot Nothing Then oldImage.Dispose()

@@ -557,11 +557,11 @@ Partial Public Class frmMetilMain
         Dim i As Integer
         ' One CiNonome, sized from the output image size setting, is shared by every row, and the
         ' same instance is handed to frmArrenView at the end.
-        Dim png As CiNonome = New CiNonome(Me.m_Setting, Me.m_Option, Me.DOC_DocInfo, m_Setting.出力画像サイズ.Width, m_Setting.出力画像サイズ.Height)
+        Dim nonome As CiNonome = New CiNonome(Me.m_Setting, Me.m_Option, Me.DOC_DocInfo, m_Setting.出力画像サイズ.Width, m_Setting.出力画像サイズ.Height)
         With gridDir
             For i = StartIndex To EndIndex
                 item = .Rows(i)
-                SetConvCiNonome(item, png)
+                SetConvCiNonome(item, nonome)
                 ' The caller must size rProgressBar1 so its Maximum covers one step per converted
                 ' row, or assigning Value past it throws.
                 rProgressBar1.Value += 1
@@ -576,14 +576,14 @@ Partial Public Class frmMetilMain
         End With
         ' The result view opens even after a stop, showing the rows converted so far.
         Dim GridPage As frmArrenView = New frmArrenView
-        GridPage.ShowDlg(Me, png)
+        GridPage.ShowDlg(Me, nonome)
     End Sub
 
     ''' <summary>
     ''' Lays one grid row's page out onto the shared CiNonome pages, from the row's file, angle,
     ''' level, groups and character size.
     ''' </summary>
-    Private Sub SetConvCiNonome(ByVal row As DataGridViewRow, ByRef png As CiNonome)
+    Private Sub SetConvCiNonome(ByVal row As DataGridViewRow, ByRef nonome As CiNonome)
         Dim FileInfo As CiNonome.sFileInfo
         Dim EstSize As Size
         Dim GroupList As ArrayList = LoadConvRow(row, EstSize)
@@ -594,7 +594,7 @@ Partial Public Class frmMetilMain
         FileInfo.Filename = row.Cells(CELL_FILE).Value
         FileInfo.Len = CLng(row.Cells(CELL_SIZE).Value)
         FileInfo.Memo = row.Cells(CELL_MEMO).Value
-        png.Analyze2Page(m_NovelAnalyze, GroupList, EstSize, FileInfo)
+        nonome.Analyze2Page(m_NovelAnalyze, GroupList, EstSize, FileInfo)
     End Sub
 
 #Region "文字列変換"

@@ -137,14 +137,14 @@ Public Class EngineTests
             Dim bmp As Bitmap = DrawTatePage(5, 3, 0, False)
             bmp.Save(Path.Combine(dir, "page.png"), Imaging.ImageFormat.Png)
             Dim a As CMeTilAnalyze = Analyze(bmp)
-            Dim png As New CiNonome(a.Setting, New CMeTilOption, New CDocInfo.sDocInfo, 200, 300)
+            Dim nonome As New CiNonome(a.Setting, New CMeTilOption, New CDocInfo.sDocInfo, 200, 300)
             Dim fi As New CiNonome.sFileInfo
             fi.ArcMode = Arc.eArcMode.File : fi.Path = dir : fi.Filename = "page.png"
-            png.Analyze2Page(a, a.GroupList, a.EstSize, fi)
+            nonome.Analyze2Page(a, a.GroupList, a.EstSize, fi)
             ' 6 columns of 11 cells fill the first page; the other 59 cells go on the second, and the
             ' page foot of the source opens an empty third page for the next source.
-            Assert.Equal("66,59,0", String.Join(",", png.Pages.Cast(Of CiNonome.CPageInfo).Select(Function(p) p.Elaments.Count)))
-            Dim first As CiNonome.CPageInfo = CType(png.Pages(0), CiNonome.CPageInfo)
+            Assert.Equal("66,59,0", String.Join(",", nonome.Pages.Cast(Of CiNonome.CPageInfo).Select(Function(p) p.Elaments.Count)))
+            Dim first As CiNonome.CPageInfo = CType(nonome.Pages(0), CiNonome.CPageInfo)
             Dim cell As CiNonome.CPageInfo.sElament = CType(first.Elaments(1), CiNonome.CPageInfo.sElament)
             Assert.Equal(New Rectangle(170, 34, 20, 24), cell.descRect)
             Using img As Bitmap = first.GetPageImage()
@@ -158,12 +158,12 @@ Public Class EngineTests
             ' fewer than 58. A second source whose file is missing lays out the same cells, which
             ' are left blank on its pages.
             CType(a.GroupList.Cast(Of CGroup).First(Function(g) g.GroupStatus = CGroup.eGroupStatus.Text).CompTategaki(0), CCompTate).IsAddCr = True
-            png = New CiNonome(a.Setting, New CMeTilOption, New CDocInfo.sDocInfo, 200, 300)
-            png.Analyze2Page(a, a.GroupList, a.EstSize, fi)
+            nonome = New CiNonome(a.Setting, New CMeTilOption, New CDocInfo.sDocInfo, 200, 300)
+            nonome.Analyze2Page(a, a.GroupList, a.EstSize, fi)
             fi.Filename = "missing.png"
-            png.Analyze2Page(a, a.GroupList, a.EstSize, fi)
-            Assert.Equal("47,66,12,47,66,12,0", String.Join(",", png.Pages.Cast(Of CiNonome.CPageInfo).Select(Function(p) p.Elaments.Count)))
-            Using img As Bitmap = CType(png.Pages(png.Pages.Count - 2), CiNonome.CPageInfo).GetPageImage()
+            nonome.Analyze2Page(a, a.GroupList, a.EstSize, fi)
+            Assert.Equal("47,66,12,47,66,12,0", String.Join(",", nonome.Pages.Cast(Of CiNonome.CPageInfo).Select(Function(p) p.Elaments.Count)))
+            Using img As Bitmap = CType(nonome.Pages(nonome.Pages.Count - 2), CiNonome.CPageInfo).GetPageImage()
                 Assert.True(img.GetPixel(171, 40).GetBrightness > 0.5)
             End Using
         Finally
