@@ -172,7 +172,7 @@ Public Class frmLevelCopy
 					' 範囲が’全体’あるいはページタイプと一致している時
 					Dim bPageType As Boolean
 					If cmbPageType.SelectedIndex <> 0 Then
-						' Cell 2 must hold exactly the combo's label text to match.
+						' The type cell must hold exactly the combo's label text to match.
 						If strRow(frmMetilMain.CELL_TYPE) = cmbPageType.Text Then
 							bPageType = True
 						Else
@@ -210,7 +210,7 @@ Public Class frmLevelCopy
 			.ResumeLayout(True)
 		End With
 		objOwner.bBusy = False
-		objOwner.gridDir.CurrentCell = objOwner.gridDir.Rows(iRow).Cells(1)
+		objOwner.gridDir.CurrentCell = objOwner.gridDir.Rows(iRow).Cells(frmMetilMain.CELL_FILE)
 
 		' Redraws the preview and marks the document edited.
 		objOwner.SetSelectedRowChange(True, False, 0, 127, 255, True)	' プレビューの更新
