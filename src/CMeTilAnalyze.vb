@@ -1082,12 +1082,12 @@ Partial Public Class CMeTilAnalyze
         Dim LastMojiRect As Rectangle
         Dim NowMojiRect As Rectangle
         ' Values above 199 are never counted, so a size estimate can never exceed 199.
-        Dim nRubiWidth(199) As Integer
-        Dim nRubiHeight(199) As Integer
+        Dim nWidthHist(199) As Integer
+        Dim nHeightHist(199) As Integer
         Dim compTate As CCompTate
         Dim compMoji As CCompMoji
-        Dim rRubiHeight As Integer
-        Dim rRubiWidth As Integer
+        Dim nHeight As Integer
+        Dim nWidth As Integer
         For Each rGroup In rPreGroup
             If Not rGroup.bYokogaki Then
                 ' Groups that already have composed lines are measured from those, not from raw
@@ -1096,10 +1096,10 @@ Partial Public Class CMeTilAnalyze
                     For Each compTate In rGroup.CompTategaki
                         For Each compMoji In compTate.MojiList
                             If compMoji.Rect.Height <= 199 AndAlso compMoji.Rect.Height > 0 Then
-                                nRubiHeight(compMoji.Rect.Height) += 1
+                                nHeightHist(compMoji.Rect.Height) += 1
                             End If
                             If compMoji.Rect.Width <= 199 AndAlso compMoji.Rect.Width > 0 Then
-                                nRubiWidth(compMoji.Rect.Width) += 1
+                                nWidthHist(compMoji.Rect.Width) += 1
                             End If
                         Next
                     Next
@@ -1108,15 +1108,15 @@ Partial Public Class CMeTilAnalyze
                     For Each preTate In rGroup.PreTategaki
                         If preTate.PreMojiList.Count > 1 Then
                             LastMojiRect = CType(preTate.PreMojiList(0), Rectangle)
-                            If LastMojiRect.Width <= 199 Then nRubiWidth(LastMojiRect.Width) += 1
+                            If LastMojiRect.Width <= 199 Then nWidthHist(LastMojiRect.Width) += 1
                             For nPreMoji = 1 To preTate.PreMojiList.Count - 1
                                 NowMojiRect = CType(preTate.PreMojiList(nPreMoji), Rectangle)
                                 ' The pitch from one run's top to the next run's top serves as the
                                 ' height of one character cell.
-                                rRubiHeight = NowMojiRect.Top - LastMojiRect.Top
-                                If rRubiHeight <= 199 Then nRubiHeight(rRubiHeight) += 1
+                                nHeight = NowMojiRect.Top - LastMojiRect.Top
+                                If nHeight <= 199 Then nHeightHist(nHeight) += 1
                                 LastMojiRect = NowMojiRect
-                                If LastMojiRect.Width <= 199 AndAlso LastMojiRect.Width > 0 Then nRubiWidth(LastMojiRect.Width) += 1
+                                If LastMojiRect.Width <= 199 AndAlso LastMojiRect.Width > 0 Then nWidthHist(LastMojiRect.Width) += 1
                             Next
                         End If
                     Next
@@ -1125,15 +1125,15 @@ Partial Public Class CMeTilAnalyze
                 For Each preYoko In rGroup.PreYokogaki
                     If preYoko.PreMojiList.Count > 1 Then
                         LastMojiRect = CType(preYoko.PreMojiList(0), Rectangle)
-                        If LastMojiRect.Height <= 199 Then nRubiHeight(LastMojiRect.Height) += 1
+                        If LastMojiRect.Height <= 199 Then nHeightHist(LastMojiRect.Height) += 1
                         For nPreMoji = 1 To preYoko.PreMojiList.Count - 1
                             NowMojiRect = CType(preYoko.PreMojiList(nPreMoji), Rectangle)
                             ' ScanH lists runs right to left, so the previous left minus the
                             ' current left is a positive pitch.
-                            rRubiWidth = LastMojiRect.Left - NowMojiRect.Left
-                            If rRubiWidth <= 199 Then nRubiWidth(rRubiWidth) += 1
+                            nWidth = LastMojiRect.Left - NowMojiRect.Left
+                            If nWidth <= 199 Then nWidthHist(nWidth) += 1
                             LastMojiRect = NowMojiRect
-                            If LastMojiRect.Height <= 199 AndAlso LastMojiRect.Height > 0 Then nRubiHeight(LastMojiRect.Height) += 1
+                            If LastMojiRect.Height <= 199 AndAlso LastMojiRect.Height > 0 Then nHeightHist(LastMojiRect.Height) += 1
                         Next
                     End If
                 Next
@@ -1144,17 +1144,17 @@ Partial Public Class CMeTilAnalyze
         ' Bins below Limit are ignored when finding the mode, which keeps specks and ruby out of
         ' the width.
         For nPreMoji = Limit To 199
-            If nRubiWidth(nPreMoji) > MaxBetween Then
+            If nWidthHist(nPreMoji) > MaxBetween Then
                 MaxWidth = nPreMoji
-                MaxBetween = nRubiWidth(nPreMoji)
+                MaxBetween = nWidthHist(nPreMoji)
             End If
         Next
         Dim SeconWidth As Integer = 0
         Dim SeconBetween As Integer = 0
         For nPreMoji = MaxWidth + 1 To 199
-            If nRubiWidth(nPreMoji) > SeconBetween Then
+            If nWidthHist(nPreMoji) > SeconBetween Then
                 SeconWidth = nPreMoji
-                SeconBetween = nRubiWidth(nPreMoji)
+                SeconBetween = nWidthHist(nPreMoji)
             End If
         Next
         ' A later peak with more than half the mode's count replaces it. A count of zero makes
@@ -1163,7 +1163,7 @@ Partial Public Class CMeTilAnalyze
         ' The estimate then climbs through adjacent non-empty bins; for counts 40:20, 41:12, 42:3,
         ' 43:0, the mode 40 gives way to 41 and then 42.
         For nPreMoji = MaxWidth + 1 To 199
-            If nRubiWidth(nPreMoji) <= 0 Then Exit For
+            If nWidthHist(nPreMoji) <= 0 Then Exit For
             MaxWidth = nPreMoji
         Next
         '↑横の大きさ↓縦の大きさ
@@ -1171,22 +1171,22 @@ Partial Public Class CMeTilAnalyze
         Dim MaxHeightBetween As Integer = 0
         ' The height uses the same mode, second-peak and climb rules as the width.
         For nPreMoji = Limit To 199
-            If nRubiHeight(nPreMoji) > MaxHeightBetween Then
+            If nHeightHist(nPreMoji) > MaxHeightBetween Then
                 MaxHeight = nPreMoji
-                MaxHeightBetween = nRubiHeight(nPreMoji)
+                MaxHeightBetween = nHeightHist(nPreMoji)
             End If
         Next
         Dim SeconHeight As Integer = 0
         Dim SeconHeightBetween As Integer = 0
         For nPreMoji = MaxHeight + 1 To 199
-            If nRubiHeight(nPreMoji) > SeconHeightBetween Then
+            If nHeightHist(nPreMoji) > SeconHeightBetween Then
                 SeconHeight = nPreMoji
-                SeconHeightBetween = nRubiHeight(nPreMoji)
+                SeconHeightBetween = nHeightHist(nPreMoji)
             End If
         Next
         If SeconHeightBetween / MaxHeightBetween > 0.5 Then MaxHeight = SeconHeight
         For nPreMoji = MaxHeight + 1 To 199
-            If nRubiHeight(nPreMoji) <= 0 Then Exit For
+            If nHeightHist(nPreMoji) <= 0 Then Exit For
             MaxHeight = nPreMoji
         Next
         Return New Size(MaxWidth, MaxHeight)
@@ -1200,34 +1200,32 @@ Partial Public Class CMeTilAnalyze
         Dim nPreMoji As Integer
         Dim LastMojiRect As Rectangle
         Dim NowMojiRect As Rectangle
-        Dim nRubiWidth(199) As Integer
-        Dim nRubiHeight(199) As Integer
+        Dim nHeightHist(199) As Integer
+        Dim nWidthHist(199) As Integer
         Dim preTate As CPreTate
-        Dim rRubiHeight As Integer
-        Dim rRubiWidth As Integer
+        Dim nHeight As Integer
+        Dim nWidth As Integer
         Dim preYoko As CPreYoko
-        Dim rTateaki As Integer
+        Dim nExtent As Integer
         If Not curGroup.bYokogaki Then
             For Each preTate In curGroup.PreTategaki
                 If preTate.PreMojiList.Count > 1 Then
                     LastMojiRect = CType(preTate.PreMojiList(0), Rectangle)
                     ' The extent is measured from the line's left edge to the run's right edge;
                     ' with the line at x 100 and a run ending at 140, it is 40.
-                    rTateaki = LastMojiRect.Right - preTate.Rect.Left
+                    nExtent = LastMojiRect.Right - preTate.Rect.Left
                     ' Runs narrower than half of Limit do not count toward the extent, and only
                     ' extents above Limit are counted.
-                    If LastMojiRect.Width < Limit * 0.5 Then rTateaki = 0
-                    If rTateaki <= 199 And rTateaki > Limit Then nRubiHeight(rTateaki) += 1
+                    If LastMojiRect.Width < Limit * 0.5 Then nExtent = 0
+                    If nExtent <= 199 And nExtent > Limit Then nWidthHist(nExtent) += 1
                     For nPreMoji = 1 To preTate.PreMojiList.Count - 1
                         NowMojiRect = CType(preTate.PreMojiList(nPreMoji), Rectangle)
-                        rRubiHeight = NowMojiRect.Top - LastMojiRect.Top
-                        ' Despite the array's name, vertical pitches go into nRubiWidth, which
-                        ' later becomes the returned Height.
-                        If rRubiHeight <= 199 Then nRubiWidth(rRubiHeight) += 1
+                        nHeight = NowMojiRect.Top - LastMojiRect.Top
+                        If nHeight <= 199 Then nHeightHist(nHeight) += 1
                         LastMojiRect = NowMojiRect
-                        rTateaki = LastMojiRect.Right - preTate.Rect.Left
-                        If LastMojiRect.Width < Limit * 0.5 Then rTateaki = 0
-                        If rTateaki <= 199 And rTateaki > Limit Then nRubiHeight(rTateaki) += 1
+                        nExtent = LastMojiRect.Right - preTate.Rect.Left
+                        If LastMojiRect.Width < Limit * 0.5 Then nExtent = 0
+                        If nExtent <= 199 And nExtent > Limit Then nWidthHist(nExtent) += 1
                     Next
                 End If
             Next
@@ -1237,63 +1235,63 @@ Partial Public Class CMeTilAnalyze
                     LastMojiRect = CType(preYoko.PreMojiList(0), Rectangle)
                     ' For horizontal lines the extent runs from the line's top to the run's
                     ' bottom.
-                    rTateaki = LastMojiRect.Bottom - preYoko.Rect.Top
-                    If LastMojiRect.Height < Limit * 0.5 Then rTateaki = 0
-                    If rTateaki <= 199 And rTateaki > Limit Then nRubiWidth(rTateaki) += 1
+                    nExtent = LastMojiRect.Bottom - preYoko.Rect.Top
+                    If LastMojiRect.Height < Limit * 0.5 Then nExtent = 0
+                    If nExtent <= 199 And nExtent > Limit Then nHeightHist(nExtent) += 1
                     For nPreMoji = 1 To preYoko.PreMojiList.Count - 1
                         NowMojiRect = CType(preYoko.PreMojiList(nPreMoji), Rectangle)
                         ' The right-to-left order of ScanH makes the previous left minus the
                         ' current left positive.
-                        rRubiWidth = LastMojiRect.Left - NowMojiRect.Left
-                        If rRubiWidth <= 199 Then nRubiHeight(rRubiWidth) += 1
+                        nWidth = LastMojiRect.Left - NowMojiRect.Left
+                        If nWidth <= 199 Then nWidthHist(nWidth) += 1
                         LastMojiRect = NowMojiRect
-                        rTateaki = LastMojiRect.Bottom - preYoko.Rect.Top
-                        If LastMojiRect.Height < Limit * 0.5 Then rTateaki = 0
-                        If rTateaki <= 199 And rTateaki > Limit Then nRubiWidth(rTateaki) += 1
+                        nExtent = LastMojiRect.Bottom - preYoko.Rect.Top
+                        If LastMojiRect.Height < Limit * 0.5 Then nExtent = 0
+                        If nExtent <= 199 And nExtent > Limit Then nHeightHist(nExtent) += 1
                     Next
                 End If
             Next
         End If
         '↑-文字本文-----------------------------------------------↓-文字の高さ-
-        Dim MaxRubiGumi As Integer = 0
+        Dim MaxWidth As Integer = 0
         ' Extent mode taken from Limit upward, with the same more-than-half second-peak rule as
         ' the list overload but without the climb.
-        Dim MaxRubiBetween As Integer = 0
+        Dim MaxBetween As Integer = 0
         For nPreMoji = Limit To 199
-            If nRubiHeight(nPreMoji) > MaxRubiBetween Then
-                MaxRubiGumi = nPreMoji
-                MaxRubiBetween = nRubiHeight(nPreMoji)
+            If nWidthHist(nPreMoji) > MaxBetween Then
+                MaxWidth = nPreMoji
+                MaxBetween = nWidthHist(nPreMoji)
             End If
         Next
-        Dim SeconRubiGumi As Integer = 0
-        Dim SeconRubiBetween As Integer = 0
-        For nPreMoji = MaxRubiGumi + 1 To 199
-            If nRubiHeight(nPreMoji) > SeconRubiBetween Then
-                SeconRubiGumi = nPreMoji
-                SeconRubiBetween = nRubiHeight(nPreMoji)
+        Dim SeconWidth As Integer = 0
+        Dim SeconBetween As Integer = 0
+        For nPreMoji = MaxWidth + 1 To 199
+            If nWidthHist(nPreMoji) > SeconBetween Then
+                SeconWidth = nPreMoji
+                SeconBetween = nWidthHist(nPreMoji)
             End If
         Next
-        If SeconRubiBetween / MaxRubiBetween > 0.5 Then MaxRubiGumi = SeconRubiGumi
+        If SeconBetween / MaxBetween > 0.5 Then MaxWidth = SeconWidth
         ' The pitch mode is taken from bin 1, so Limit does not filter pitches.
-        Dim MaxTateaki As Integer = 0
-        Dim MaxTateakiBetween As Integer = 0
+        Dim MaxHeight As Integer = 0
+        Dim MaxHeightBetween As Integer = 0
         For nPreMoji = 1 To 199
-            If nRubiWidth(nPreMoji) > MaxTateakiBetween Then
-                MaxTateaki = nPreMoji
-                MaxTateakiBetween = nRubiWidth(nPreMoji)
+            If nHeightHist(nPreMoji) > MaxHeightBetween Then
+                MaxHeight = nPreMoji
+                MaxHeightBetween = nHeightHist(nPreMoji)
             End If
         Next
-        Dim SeconTateaki As Integer = 0
-        Dim SeconTateakiBetween As Integer = 0
-        For nPreMoji = MaxTateaki + 1 To 199
-            If nRubiWidth(nPreMoji) > SeconTateakiBetween Then
-                SeconTateaki = nPreMoji
-                SeconTateakiBetween = nRubiWidth(nPreMoji)
+        Dim SeconHeight As Integer = 0
+        Dim SeconHeightBetween As Integer = 0
+        For nPreMoji = MaxHeight + 1 To 199
+            If nHeightHist(nPreMoji) > SeconHeightBetween Then
+                SeconHeight = nPreMoji
+                SeconHeightBetween = nHeightHist(nPreMoji)
             End If
         Next
         ' Any non-empty bin above the pitch mode replaces it, however small its count.
-        If SeconTateakiBetween > 0 Then MaxTateaki = SeconTateaki
-        Return New Size(MaxRubiGumi, MaxTateaki)
+        If SeconHeightBetween > 0 Then MaxHeight = SeconHeight
+        Return New Size(MaxWidth, MaxHeight)
     End Function
     ''' <summary>
     ''' Straightens the working image when the measured tilt lies within the correction range. It
