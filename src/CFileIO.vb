@@ -121,20 +121,20 @@ Public Class CFileIO
 	''' </summary>
 	Public Function ReadSplitString(Optional ByVal Kakko As Boolean = True, Optional ByVal Comment As Boolean = True) As String
 		Dim c As Char
-		Dim bCraw As Boolean
+		Dim bQuoted As Boolean
 		Dim bNext As Boolean
 		Do
 			ReadSplitString = ""
-			bCraw = False
+			bQuoted = False
 			bNext = True
 			Do
 				If m_bEof Then Exit Do
 
 				c = ReadChar()
 				Keizoku = False
-				If bCraw = True Then
+				If bQuoted = True Then
 					If c = """"c Then
-						bCraw = False
+						bQuoted = False
 					Else
 						ReadSplitString = ReadSplitString & c.ToString
 					End If
@@ -154,7 +154,7 @@ Public Class CFileIO
 							bNext = False
 							Exit Do
 						Case 34
-							bCraw = True
+							bQuoted = True
 						Case 40
 							ReadSplitString = ReadSplitString & c.ToString
 							If Kakko = True Then

@@ -191,24 +191,24 @@ Partial Public Class CMeTilAnalyze
     ''' It returns -1 on success and 0 when the file cannot be opened or decoded.
     ''' </summary>
     Public Function Analyze(ByRef filename As String) As Single
-        Dim rFired As Single = 0
+        Dim rResult As Single = 0
         If Load(filename, CBool(Setting.内部リサイズ処理)) Then
             Analyze()
-            rFired = -1
+            rResult = -1
         End If
-        Return rFired
+        Return rResult
     End Function
     ''' <summary>
     ''' Same as the path overload, but reads from an open stream; Load always closes and disposes
     ''' that stream, even when decoding fails.
     ''' </summary>
     Public Function Analyze(ByRef fs As Stream) As Single
-        Dim rFired As Single = 0
+        Dim rResult As Single = 0
         If Load(fs, CBool(Setting.内部リサイズ処理)) Then
             Analyze()
-            rFired = -1
+            rResult = -1
         End If
-        Return rFired
+        Return rResult
     End Function
     ''' <summary>
     ''' Clones the caller's bitmap, so the caller keeps ownership of the original. Unlike Load, this
@@ -1664,14 +1664,14 @@ Partial Public Class CMeTilAnalyze
     ''' </summary>
     Public Function Load(ByVal FileName As String, ByVal bResize As Boolean) As Boolean
         Dim fi As FileStream
-        Dim Load1Flag As Boolean = False
+        Dim bOpened As Boolean = False
         Try
             fi = New FileStream(FileName, FileMode.Open, FileAccess.Read)
-            Load1Flag = True
+            bOpened = True
         Catch ex As Exception
-            Load1Flag = False
+            bOpened = False
         End Try
-        If Load1Flag Then
+        If bOpened Then
             Me.FileName = FileName
             ' Ownership of the stream passes to Load(Stream), which closes it.
             Return Load(fi, bResize)

@@ -286,8 +286,8 @@ Partial Public Class CMeTilRearrange
                 ' A zero-width rectangle means nothing was found, so nothing is deferred.
                 If PictureRect.Width > 0 Then
                     PictureRect.Inflate(Setting.領域膨張サイズ, Setting.領域膨張サイズ)
-                    Dim webImgPiece As Bitmap = ImageTrim(NovelAnalyze.Image, PictureRect)
-                    DelayImage.Add(webImgPiece)
+                    Dim imgPiece As Bitmap = ImageTrim(NovelAnalyze.Image, PictureRect)
+                    DelayImage.Add(imgPiece)
                     bPictureDelay = True
                 End If
             Else
@@ -1179,10 +1179,10 @@ Partial Public Class CMeTilRearrange
                     ' pictures give one spread of 0 and 1, then picture 2 alone.
                     i += 1
                 Else
-                    Dim webImgPiece As Bitmap = CType(DelayImage(i), Bitmap)
-                    ImageFit(webImgPiece)
+                    Dim imgPiece As Bitmap = CType(DelayImage(i), Bitmap)
+                    ImageFit(imgPiece)
                     If bRelocation Then
-                        If bRelocation Then webImgPiece.Dispose()
+                        If bRelocation Then imgPiece.Dispose()
                     End If
                 End If
 

@@ -439,17 +439,17 @@ Public Class CPDF
     ''' </summary>
     Private Function GetHexString(ByVal Text As String) As String
         If Text Is Nothing Then Return "<>"
-        Dim MJ As Boolean = False
+        Dim bNonAscii As Boolean = False
 
         Dim c As String
         For Each c In Text
             If AscW(c) > &H7F Then
-                MJ = True
+                bNonAscii = True
                 Exit For
             End If
         Next c
 
-        If (MJ = False) Then
+        If (bNonAscii = False) Then
             Return ("(" + Text.Replace("\", "\\").Replace("(", "\(").Replace(")", "\)") + ")")
         End If
         GetHexString = "FEFF"
