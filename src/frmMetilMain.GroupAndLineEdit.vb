@@ -449,7 +449,7 @@ Partial Public Class frmMetilMain
         Dim nRigth As CCompTate = Nothing
 
         Dim EstSize As Size
-        Dim nCrue As CPreTate
+        Dim nPreTate As CPreTate
         Dim nRect As Rectangle
         Dim nComp As CCompTate
 
@@ -502,17 +502,17 @@ Partial Public Class frmMetilMain
 
         ' A square of the merged width becomes the column size for the rebuilt characters.
         EstSize = New Size(nRect.Width, nRect.Width)
-        nCrue = New CPreTate(nRect)
-        m_NovelAnalyze.ScanV(nCrue.Rect, nCrue.PreMojiList, False) 'この時適応レベルを直接計測しない場合、レベル１０下限で、２分した時MojiEdgeにかからないと切り出せないことが多い為
-        'nCrue.PreMojiListの切り分け
+        nPreTate = New CPreTate(nRect)
+        m_NovelAnalyze.ScanV(nPreTate.Rect, nPreTate.PreMojiList, False) 'この時適応レベルを直接計測しない場合、レベル１０下限で、２分した時MojiEdgeにかからないと切り出せないことが多い為
+        'nPreTate.PreMojiListの切り分け
         If m_Setting.暫定_成立前文字分類 Then
-            m_NovelAnalyze.Classified(nCrue)
-            m_NovelAnalyze.MeltOnceTategakiNew(nCrue)
+            m_NovelAnalyze.Classified(nPreTate)
+            m_NovelAnalyze.MeltOnceTategakiNew(nPreTate)
         Else
-            m_NovelAnalyze.MeltOnceTategakiOld(nCrue)
+            m_NovelAnalyze.MeltOnceTategakiOld(nPreTate)
         End If
 
-        nComp = m_NovelAnalyze.TransCompMoji(nCrue, EstSize.Width)
+        nComp = m_NovelAnalyze.TransCompMoji(nPreTate, EstSize.Width)
         Dim nGroup As CGroup
         Dim nIndex As Integer
         For Each nGroup In m_GroupList
@@ -608,20 +608,20 @@ Partial Public Class frmMetilMain
                 nRect = New Rectangle(nRect.X, nRect.Y, EstSize.Width, nRect.Height)
         End Select
 
-        Dim nCrue As New CPreTate(nRect)
+        Dim nPreTate As New CPreTate(nRect)
         ' The resized rectangle goes through the same scan and pre-line pipeline as the other line
         ' handlers.
-        m_NovelAnalyze.ScanV(nCrue.Rect, nCrue.PreMojiList, False) 'この時適応レベルを直接計測しない場合、レベル１０下限で、２分した時MojiEdgeにかからないと切り出せないことが多い為
-        'nCrue.PreMojiListの切り分け
+        m_NovelAnalyze.ScanV(nPreTate.Rect, nPreTate.PreMojiList, False) 'この時適応レベルを直接計測しない場合、レベル１０下限で、２分した時MojiEdgeにかからないと切り出せないことが多い為
+        'nPreTate.PreMojiListの切り分け
         If m_Setting.暫定_成立前文字分類 Then
-            m_NovelAnalyze.Classified(nCrue)
-            m_NovelAnalyze.MeltOnceTategakiNew(nCrue)
+            m_NovelAnalyze.Classified(nPreTate)
+            m_NovelAnalyze.MeltOnceTategakiNew(nPreTate)
         Else
-            m_NovelAnalyze.MeltOnceTategakiOld(nCrue)
+            m_NovelAnalyze.MeltOnceTategakiOld(nPreTate)
         End If
 
         ' Characters are built with the analyser's estimated width, not the line's own width.
-        Dim nComp As CCompTate = m_NovelAnalyze.TransCompMoji(nCrue, EstSize.Width)
+        Dim nComp As CCompTate = m_NovelAnalyze.TransCompMoji(nPreTate, EstSize.Width)
         Dim nGroup As CGroup
         Dim nIndex As Integer
         ' The rebuilt line takes the old one's index in its text group, so reading order does not
